@@ -1,0 +1,579 @@
+Imports System.Web
+Imports System.Threading
+Imports telvivik.Sub_Main
+Imports System.Runtime.InteropServices
+Imports System.Web.HttpUtility
+Imports telvivik.ModSub
+Imports System.IO
+Imports System.Net
+Partial Public Class FormNet
+    Inherits System.Windows.Forms.Form
+
+    '当前Web中编程要点！
+    '1,所有的内容显示都依随TextLockYN变量
+
+    Private Sub TreeView1_BeforeSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles TreeView1.BeforeSelect
+        Try
+            ' Collapses the previously selected node before the new one is selected. When nothing
+            ' is selected yet, SelectedNode is Nothing and the exception is swallowed.
+            TreeView1.SelectedNode.Collapse()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WebBrowser1_Navigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles WebBrowser1.Navigated
+
+        ' Navigation events are ignored until blnStart is set.
+        If Not blnStart Then Exit Sub
+
+        ' Each navigation brings a new Document, so the click handler has to be attached again
+        ' every time.
+        WebBrowser1.Document.AttachEventHandler("onclick", New EventHandler(AddressOf web_click))
+
+        Dim tName As String = WebBrowser1.Document.ActiveElement.TagName
+
+        If tName = "A" Then
+            Dim tURL As String = WebBrowser1.Document.ActiveElement.GetAttribute("href")
+            ' Holds the last four characters of the link, upper-cased, so the extension test
+            ' ignores case.
+            Dim tUrlLeft As String = UCase(Microsoft.VisualBasic.Right(tURL, 4))
+            If tUrlLeft = ".WMA" OrElse tUrlLeft = ".MP3" OrElse tUrlLeft = ".WAV" OrElse tUrlLeft = ".MID" Then
+                ' The file name is the text after the last "#". For example, "list.htm#a.mp3"
+                ' becomes ".../allmusic/a.mp3", and .MID files go under "midi/". A link without
+                ' "#" does nothing.
+                Dim intNum As Integer = InStrRev(tURL, "#")
+                If intNum > 0 Then
+                    If tUrlLeft = ".MID" Then
+                        tUrlLeft = Mid(tURL, intNum + 1)
+                        tURL = "http://www.media-site.example/allmusic/midi/" & tUrlLeft
+                    Else
+                        tUrlLeft = Mid(tURL, intNum + 1)
+                        tURL = "http://www.media-site.example/allmusic/" & tUrlLeft
+                    End If
+                    ' Clicking the link that is already loaded does not restart playback.
+                    If MeNet.APlayer.URL <> tURL Then
+                        Cursor = New Cursor(DhGb)
+                        MeNet.APlayer.URL = tURL
+                        MeNet.APlayer.Ctlcontrols.play()
+                        MeNet.APlayer.Visible = True
+                        MeNet.Label2.Visible = False
+                    End If
+                End If
+            ElseIf InStr(Microsoft.VisualBasic.Right(tURL, 6), "#图片") > 0 Then '图片到位时，按下列传过来的色，再看大小再锁定才修改
+                ' The link must end in "#图片" plus three digits. The digits are an index into
+                ' SzcySz, so "#图片007" gives 7.
+                Dim tPnt As Integer = Microsoft.VisualBasic.Right(tURL, 3)
+                tURL = SzcySz(tPnt)
+                ' oldTp skips reloading the same picture. It is updated before the download, so a
+                ' failed download of that link is not retried on the next click.
+                If oldTp <> tURL Then
+                    oldTp = tURL
+                    Cursor = New Cursor(DhGb)
+
+                    Dim requestPic As HttpWebRequest
+                    requestPic = HttpWebRequest.Create(tURL)
+                    ' Waits at most 5000 ms for the response.
+                    requestPic.Timeout = 5000
+                    Try
+                        Dim pic As HttpWebResponse
+                        pic = requestPic.GetResponse()
+                        requestPic.KeepAlive = False
+                        System.Net.ServicePointManager.DefaultConnectionLimit = 50
+                        Dim wqqr As System.IO.Stream
+                        wqqr = pic.GetResponseStream()
+                        Dim naryteDatas As Bitmap = New Bitmap(wqqr)
+                        wqqr.Close()
+                        wqqr = Nothing
+                        requestPic.Abort()
+                        pic.Close()
+
+                        '这句不可加快！所以在你停止过后在才用。
+                        If LrcGch = "qj" Then
+                            ' ForeLockYN stays True while all foreground fields are replaced, and
+                            ' is cleared only after the last one is set.
+                            ForeLockYN = True
+                            ForeImgWebPath = tURL
+                            ' Cloned so the stored image outlives the Dispose of naryteDatas
+                            ' below.
+                            ForeImg = naryteDatas.Clone
+                            Dim frameDimension = New System.Drawing.Imaging.FrameDimension(ForeImg.FrameDimensionsList(0))
+                            ' Frame count is more than 1 for animated images.
+                            ForeDhzs = ForeImg.GetFrameCount(frameDimension)
+
+                            fw = ForeImg.Width
+                            fh = ForeImg.Height
+                            ' Centred horizontally and placed 10 pixels above the bottom. For
+                            ' example, x00=0, xcW=800, fw=200 gives fx=300; y00=0, xcH=600, fh=100
+                            ' gives fy=490.
+                            fx = x00 + (xcW - fw) / 2 '这仅是一片一片背景的居中设置
+                            fy = y00 + xcH - fh - 10 '这仅是一片一片背景的底部设置
+                            ForeLockYN = False
+                            CoBoxQjtwz.Enabled = True
+                            CoBoxQjtdx.Enabled = True
+                            CoBoxQjtmove.Enabled = True
+                        ElseIf LrcGch = "bj" Then
+                            BackLockYN = True
+                            BackImgWebPath = tURL
+                            BackImg = naryteDatas.Clone
+                            Dim frameDimension = New System.Drawing.Imaging.FrameDimension(BackImg.FrameDimensionsList(0))
+                            BackDhzs = BackImg.GetFrameCount(frameDimension)
+                            If BackDhzs = 1 Then '即便是张图，背景也是动态的，入存前就处理，这样ondraw时快一点
+                                ' Only single-frame images are scaled to xcW by xcH. Redrawing
+                                ' into a new Bitmap would keep just one frame of an animation.
+                                BackImg = New Bitmap(BackImg, xcW, xcH)
+                            End If
+                            BackLockYN = False
+
+                        End If
+                        naryteDatas.Dispose()
+                        naryteDatas = Nothing
+                        requestPic.Abort()
+                        pic.Close()
+
+                    Catch ex As Exception
+                    End Try
+
+                    Cursor = Cursors.Arrow
+
+                End If
+
+            End If
+        ElseIf tName = "BODY" Then
+            Invoke(New szwyht(AddressOf wyht))
+        ElseIf tName = "INPUT" Then
+            Dim tInput As String = WebBrowser1.Document.ActiveElement.Name
+            ' The B212 button returns to the main page and hides the browser.
+            If tInput = "B212" Then
+                WebBrowser1.Navigate("http://www.media-site.example/telvivik/main.htm")
+                WebBrowser1.Visible = False
+
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads one word per line from d:\old.txt and overwrites d:\new.txt (UTF-8) with "word |
+    ''' [pronunciation] | meanings" lines.
+    ''' </summary>
+    Private Sub 从百度词典上取东西ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 从百度词典上取东西ToolStripMenuItem.Click
+        Dim dsd() As String
+        ReadFileToArray2("d:\old.txt", dsd)
+
+        Dim url1, url2, mySt, hy, hyy, otext, sp1, sp2 As String
+        Dim al1 As New ArrayList, al2 As New ArrayList, Sr, Sr1 As String
+
+        Dim wqqr As New System.IO.StreamWriter("d:\new.txt", False, System.Text.Encoding.UTF8)
+        CxFs = "英语"
+        For shu As Integer = 0 To dsd.Length - 1
+            hy = Trim(dsd(shu))
+            hyy = " "
+            Try
+                ' The first empty line ends the whole run.
+                If hy = Nothing Then Exit For
+
+                url1 = "http://www.iciba.com/" & hy
+
+                mySt = ReadWebCode(url1, "utf")
+                Dim d As Integer
+                ' The marker is 5 characters long. The US pronunciation runs from after it up to
+                ' the next "</". If the marker is missing, the pronunciation stays " ".
+                d = InStr(mySt, "-US"">")
+
+                If d > 0 Then
+                    otext = Mid(mySt, d + 5)
+                    d = InStr(otext, "</")
+                    hyy = "[" & Mid(otext, 1, d - 1) & "]"
+                End If
+
+                ' "asplay('" is 8 characters. d + 3 keeps ".mp3" in the URL.
+                d = InStr(mySt, "asplay('")
+                If d > 0 Then
+                    otext = Mid(mySt, d + 8)
+                    d = InStr(otext, ".mp3")
+                    url2 = Mid(otext, 1, d + 3)
+
+                    Dim cldio As New DownFileThread
+                    cldio.urlfile = url2
+                    cldio.bdfile = "F:\telvivik-.Net5.0\wordmp3\" & hy & ".mp3"
+
+                    ' Each audio download runs on its own thread and is not waited for. The file
+                    ' is named after the word.
+                    Dim witdd As New Thread(AddressOf cldio.down)
+                    witdd.Start()
+
+                End If
+
+                al1.Clear()
+                al2.Clear()
+
+                ' The marker is 23 characters long.
+                d = InStr(mySt, "<div class=""group_pos"">")
+                If d > 0 Then
+                    otext = Mid(mySt, d + 23)
+                    d = InStr(otext, "</div>")
+                    If d > 0 Then
+                        otext = Mid(otext, 1, d - 1)
+                        ' Spaces and tabs are stripped, which is why the tag is matched below as
+                        ' "<strongclass=" (13 characters).
+                        otext = otext.Replace(" ", "")
+                        otext = otext.Replace(vbTab, "")
+                        otext = otext.Replace("<p>", "|")
+                        Dim p() As String = otext.Split("|")
+                        For i As Integer = 0 To p.Length - 1
+                            Sr = p(i)
+                            Sr = Sr.Replace(Chr(10), "")
+                            Sr = Sr.Replace(Chr(13), "")
+                            If Mid(Sr, 1, 13) = "<strongclass=" Then
+                                sp1 = Mid(Sr, 19)
+                                sp1 = Mid(sp1, 1, InStr(sp1, "</") - 1)
+                                al1.Add(sp1)
+
+                                ' "label_list"">" is 12 characters. Each "<label>" starts one
+                                ' meaning, cut at its closing tag and concatenated.
+                                Sr = Mid(Sr, InStr(Sr, "label_list"">") + 12)
+                                Sr = Sr.Replace("<label>", "|")
+                                Dim bm() As String = Sr.Split("|")
+                                sp2 = Nothing
+                                For j As Integer = 0 To bm.Length - 1
+                                    Sr = bm(j)
+
+                                    If Sr <> "" Then
+                                        If InStr(Sr, "</") > 0 Then
+                                            Sr = Mid(Sr, 1, InStr(Sr, "</") - 1)
+                                        End If
+                                        sp2 &= Sr
+                                    End If
+                                Next
+                                al2.Add(sp2)
+
+                            End If
+
+                        Next
+                    End If
+                End If
+
+                ' A line is written only when every part of speech found has its meaning list.
+                If al1.Count > 0 AndAlso al1.Count = al2.Count Then
+                    Sr1 = Nothing
+                    For i As Integer = 0 To al1.Count - 1
+                        Sr1 &= al1.Item(i) & " " & al2.Item(i) & "  "
+                    Next
+                    wqqr.WriteLine(dsd(shu) & " | " & hyy & " | " & Sr1)
+                End If
+
+                ' The title shows the index of the word being processed as progress.
+                Me.Text = shu
+
+            Catch ex As Exception
+                ' An error on one word shows a box and moves on to the next word.
+                MsgBox("err")
+            End Try
+        Next
+        wqqr.Close()
+        Me.Text = "ok!"
+    End Sub
+
+    Private Sub FLPJ_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPj.Click
+        If CxFs <> "英语" Then
+            ' pjMs keeps a second FormPj from opening. It is only offered outside 英语 mode.
+            If Not pjMs Then
+                pjMs = True
+                Dim a As New FormPj
+                a.Show()
+                a.Left = 0
+                a.Top = Top - 428
+            End If
+        End If
+    End Sub
+
+    Private Sub 从网页上自动取拼音ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 从网页上自动取拼音ToolStripMenuItem.Click
+        Dim cm As String = "F:\wma总集\声效\打架的声音.swf"
+
+        APlayer.URL = cm
+        APlayer.Ctlcontrols.play()
+
+    End Sub
+
+    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
+        Dim zfc As String = Trim(mnuTxtBox.Text)
+        If zfc <> Nothing Then
+            ' The encrypted form is appended after the original text instead of replacing it.
+            zfc &= "加密结果：" & DcJmJmZf(zfc, "1", YSMM)
+            mnuTxtBox.Text = zfc
+
+        End If
+
+    End Sub
+
+
+    Private Sub mnuTCBox_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles mnuTCBox.MouseUp
+
+    End Sub
+
+    Private Sub mnuGxjg2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGxjg.Click
+
+        Cursor = New Cursor(DhGb) '使鼠标静止不能动
+        If CxFs = "英语" Then
+            Dim dsd() As String
+            ' In 英语 mode this lists similar words for the selected node. Fewer than two results
+            ' leave CyjlStr unchanged, with no message.
+            SeekXsdc(TreeView2.SelectedNode.Text, dsd)
+            If Not dsd Is Nothing Then
+                Dim i As Integer = UBound(dsd)
+                Dim us As String = Nothing
+                If i >= 1 Then
+                    For f As Integer = 0 To i
+                        us &= dsd(f) & vbCrLf
+                    Next
+                End If
+                If us <> Nothing Then
+                    TextLockYN = True
+                    CyjlStr = us
+                    TextLockYN = False
+                End If
+            Else
+
+                DrawInfor("没找到相似词！", False, "嘎")
+
+            End If
+
+            Cursor = Cursors.Arrow
+            Exit Sub
+
+        End If
+
+        Dim ds As New DataSet
+        Dim cd As System.Data.OleDb.OleDbCommand = Nothing
+        Dim Cn As System.Data.OleDb.OleDbConnection
+
+        Dim tName, pName As String
+        Dim SQL1, sql As String
+        Dim strBmz As String
+        Dim ilk As Boolean
+
+        Dim dAdp As System.Data.OleDb.OleDbDataAdapter
+        Dim strLmz As String = DirPath & "data\hzck.db"
+        If File.Exists(strLmz) Then
+            ' The decrypted copy is expected at hzckme.db. It is renamed to hzck.mdb so Jet can
+            ' open it.
+            ilk = JmjmFile(strLmz, YSMM, "out")
+
+            strBmz = DirPath & "data\hzckme.db"
+            If ilk = False Then
+                DrawInfor("更新结果库失败！", False, "失败")
+                If File.Exists(strBmz) Then
+                    File.Delete(strBmz)
+                End If
+                Exit Sub
+            End If
+            tName = DirPath & "data\hzck.mdb"
+            Try
+                If File.Exists(tName) Then File.Delete(tName)
+                If File.Exists(strBmz) Then Rename(strBmz, tName)
+            Catch ex As Exception
+                DrawInfor("词库文件损坏！", False, "失败")
+                Try
+                    If File.Exists(strBmz) Then File.Delete(strBmz)
+                    If File.Exists(tName) Then File.Delete(tName)
+                Catch
+
+                End Try
+                Exit Sub
+            End Try
+
+        Else
+            DrawInfor("词库文件损坏！", False, "失败")
+            Exit Sub
+        End If
+
+        pName = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password = <DB_PASSWORD>;Data Source = " & tName
+
+        Cn = New OleDb.OleDbConnection(pName)
+
+        ' If the delete fails it is swallowed, and the inserts still run.
+        SQL1 = "delete from cxjg "
+        Try
+            Cn.Open()
+            dAdp = New OleDb.OleDbDataAdapter(SQL1, Cn)
+
+            cd = New OleDb.OleDbCommand(SQL1, Cn)
+            cd.ExecuteNonQuery()
+
+            Cn.Close()
+        Catch ex As Exception
+            Cn.Close()
+        End Try
+
+        ' WordInfor holds 11 columns per row, so 660 elements gives 60 rows.
+        Dim gs As Integer = WordInfor.Length / 11
+        Cn.Open()
+        Dim tTols As Boolean = True
+        Dim id, ishow As Integer, bm, zm, ky, qt1, qt2, rj, gxrq As String
+        Dim sDk, sVal, sshow, template As String
+        For i As Integer = 0 To gs - 1
+            id = WordInfor(i, 0)
+            bm = WordInfor(i, 1)
+            zm = WordInfor(i, 2)
+            ky = WordInfor(i, 3)
+            qt1 = WordInfor(i, 4)
+
+            qt2 = WordInfor(i, 5)
+            rj = WordInfor(i, 6)
+            gxrq = WordInfor(i, 7)
+            template = WordInfor(i, 8)
+            ' An empty column 9 is stored as 3.
+            If WordInfor(i, 9) = "" Then ishow = 3 Else ishow = WordInfor(i, 9)
+            sshow = WordInfor(i, 10)
+
+            sDk = "insert into cxjg  "
+            sVal = "values (?,?,?,?,?,?,?,?,?,?,?)"
+            sql = sDk & sVal
+            Try
+                cd = New OleDb.OleDbCommand(sql, Cn)
+                cd.Parameters.AddWithValue("?", CStr(id))
+                cd.Parameters.AddWithValue("?", bm & "")
+                cd.Parameters.AddWithValue("?", zm & "")
+                cd.Parameters.AddWithValue("?", ky & "")
+                cd.Parameters.AddWithValue("?", qt1 & "")
+                cd.Parameters.AddWithValue("?", qt2 & "")
+                cd.Parameters.AddWithValue("?", rj & "")
+                cd.Parameters.AddWithValue("?", gxrq & "")
+                cd.Parameters.AddWithValue("?", template & "")
+                cd.Parameters.AddWithValue("?", CStr(ishow))
+                cd.Parameters.AddWithValue("?", sshow & "")
+                cd.ExecuteNonQuery()
+            Catch ex As Exception
+                Cn.Close()
+                tTols = False
+                DrawInfor("更新失败！", False, "失败")
+                ' The first failed insert stops the loop, and the database is not written back.
+                Exit For
+            End Try
+        Next
+
+        Cn.Close()
+
+        If tTols = True Then
+
+            If File.Exists(tName) Then
+                Try
+
+                    ' hzckmi.mdb is the encrypted output of the "in" step. Any stale copy is
+                    ' removed first.
+                    strBmz = DirPath & "data\hzckmi.mdb"
+                    If File.Exists(strBmz) Then File.Delete(strBmz)
+
+                    ilk = JmjmFile(tName, YSMM, "in")
+
+                    If ilk Then
+                        strBmz = DirPath & "data\hzck-bak.db"
+                        strLmz = DirPath & "data\hzck.db"
+                        ' The backup is made only once. Later runs delete hzck.db without backing
+                        ' it up again.
+                        If Not File.Exists(strBmz) Then Rename(strLmz, strBmz)
+                        File.Delete(strLmz)
+
+                        tName = DirPath & "data\hzckmi.mdb" '临时的
+                        Rename(tName, strLmz)
+                        File.Delete(tName) '把这个临时的文件删除
+                        DrawInfor("更新成功！", False, "通")
+                    Else
+                        DrawInfor("更新失败！", False, "失败")
+                    End If
+
+                Catch ex As Exception
+
+                End Try
+            End If
+        Else
+            DrawInfor("更新失败！", False, "失败")
+        End If
+
+        ' The decrypted hzck.mdb is removed whether or not the update succeeded.
+        tName = DirPath & "data\hzck.mdb"
+        If File.Exists(tName) Then
+            File.Delete(tName)
+        End If
+
+        Cursor = Cursors.Arrow
+        Try
+            ds.Dispose()
+            ds.Dispose()
+            cd.Dispose()
+            Cn.Dispose()
+        Catch ex As Exception
+
+        End Try
+        ' Also removes any cached hzck.gif from the Internet cache folder.
+        tName = Environment.GetFolderPath(Environment.SpecialFolder.InternetCache) & "\"
+        tName &= "hzck.gif"
+        If File.Exists(tName) Then
+            File.Delete(tName)
+        End If
+
+    End Sub
+
+    Private Sub mnuWljs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWljs.Click
+
+
+        ' Needs a current word, registration and a working network, checked in that order.
+        If Word.cm = Nothing Or Word.cm = "" Then Exit Sub
+        If Not RegYN Then
+            DrawInfor("未注册时用IE人工搜索！", False, "嘎")
+            Exit Sub
+        End If
+
+        If Not NetLinkYN Then
+            DrawInfor("当前网络有问题！", False, "失败")
+            Exit Sub
+        End If
+        Dim GjHy As String
+        If CxFs = "英语" Then
+            GjHy = TreeView2.SelectedNode.Text
+        Else
+            ' Non-English words are sent as upper-cased UTF-8 percent codes, so "中" becomes
+            ' "%E4%B8%AD". English mode sends the node text as is.
+            GjHy = HttpUtility.UrlEncode(Word.cm, System.Text.Encoding.UTF8).ToUpper()
+        End If
+
+        Try
+            System.Diagnostics.Process.Start("http://dict.baidu.com/s?wd=" & GjHy)
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
+    Private Sub mnuTCBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTCBox.SelectedIndexChanged
+
+        If Not blnStart Then Exit Sub
+
+        Select Case sender.text
+            Case "原库"
+            Case "新库"
+                ' With 60 rows or fewer, the choice goes back to 原库 without rebuilding.
+                Dim gs As Integer = WordInfor.Length / 11
+                If gs <= 60 Then
+                    DrawInfor("词目数少无需到新库中搜索！", False, "嘎")
+                    sender.text = "原库"
+                    Exit Sub
+                End If
+
+                ' When ylYN is set, no rebuild is done and the choice goes back to 原库.
+                If Not ylYN Then
+                    mnuGxjg2_Click(sender, e)
+                    mnuTCBox.Text = "新库"
+                Else
+                    sender.text = "原库"
+                End If
+
+                ' The update menu stays disabled in 娱乐 and 英语 modes.
+                If CxFs <> "娱乐" AndAlso CxFs <> "英语" Then
+                    MeNet.mnuGxjg.Enabled = True
+                    mnuTCBox.Enabled = True
+                End If
+
+        End Select
+
+    End Sub
+
+End Class
