@@ -211,7 +211,7 @@ Partial Public Class FormNet
             strSql = "Select YY from yyjz where (LX='成语' and instr(HY,'" & Replace(Word.cm, "'", "''") & "')>0 )" '冰肌玉骨
             strData = DirPath & "data\yyjz.mdb"
             tableName = "yyjz"
-            If DataSeek(strData, tableName, strSql) Then
+            If ModSub.DataSeek(strData, tableName, strSql) Then
                 MdbRow = MdbTable.Rows(0)
                 Word.zj = MdbRow.Item(0)
             Else
@@ -220,7 +220,7 @@ Partial Public Class FormNet
                 Dim strH As String = DcJmJmZf(Word.cm & "；", 1, YSMM) '冰肌玉骨；
                 strSql = "select CM from zhck where ( instr(CY,'" & Replace(strH, "'", "''") & "')>0 )"
                 strData = DirPath & "data\zhck.mdb"
-                If DataSeek(strData, "zhck", strSql) Then '找到
+                If ModSub.DataSeek(strData, "zhck", strSql) Then '找到
                     MdbRow = MdbTable.Rows(0)
                     Word.zj = MdbRow.Item(0)
                 End If
@@ -232,7 +232,7 @@ Partial Public Class FormNet
             Dim strH2 As String = DcJmJmZf(Word.cm & "的；", 1, YSMM) ' 肌玉骨的；
             strSql = "select CM from zhck where ( instr(CY,'" & Replace(strH1, "'", "''") & "')>0 or instr(CY,'" & Replace(strH2, "'", "''") & "')>0)"
             strData = DirPath & "data\zhck.mdb"
-            If DataSeek(strData, "zhck", strSql) Then '找到
+            If ModSub.DataSeek(strData, "zhck", strSql) Then '找到
                 For idx = 0 To MdbTable.Rows.Count - 1
                     MdbRow = MdbTable.Rows(idx)
                     Word.zj &= MdbRow.Item(0) & " ; "

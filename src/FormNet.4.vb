@@ -113,7 +113,7 @@ Partial Public Class FormNet
         If NetLinkYN Then
             strData = DirPath & "data\hzck.mdb"
             strSql = "select ID from hzck"
-            If DataSeek(strData, "hzck", strSql) Then
+            If ModSub.DataSeek(strData, "hzck", strSql) Then
                 recodNum = MdbTable.Rows.Count
                 MdbTable.Dispose()
                 MdbRow.Delete()

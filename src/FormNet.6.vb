@@ -192,13 +192,13 @@ Partial Public Class FormNet
                     d = InStr(otext, ".mp3")
                     url2 = Mid(otext, 1, d + 3)
 
-                    Dim cldio As New DownFileThread
-                    cldio.urlfile = url2
-                    cldio.bdfile = "F:\telvivik-.Net5.0\wordmp3\" & hy & ".mp3"
+                    Dim cldio As New ImgDownlad
+                    cldio.ImgUrl = url2
+                    cldio.ImgName = "F:\telvivik-.Net5.0\wordmp3\" & hy & ".mp3"
 
                     ' Each audio download runs on its own thread and is not waited for. The file
                     ' is named after the word.
-                    Dim witdd As New Thread(AddressOf cldio.down)
+                    Dim witdd As New Thread(AddressOf cldio.DownImg)
                     witdd.Start()
 
                 End If

@@ -77,7 +77,7 @@ Partial Public Class FormNet
                     ' text tells the player one more is left to find.
                     For z = 0 To 3
                         cxsj = "select CY from " & bhstr & " where (ID=" & Val(WordInfor(z * 4 + 3, 4)) & ")"
-                        If DataSeek(path, bhstr, cxsj) Then
+                        If ModSub.DataSeek(path, bhstr, cxsj) Then
                             MdbRow = MdbTable.Rows(0)
                             cxsj = MdbRow.Item(0)
                             ss = Microsoft.VisualBasic.Right(WordInfor(z * 4 + 3, 4), 4)
@@ -563,7 +563,7 @@ Partial Public Class FormNet
             ' The word must have a space on each side, so it is found only inside space-separated
             ' text in FY. Single quotes are doubled for the SQL literal.
             bhstr = "select FY from fycb where (instr(FY,' " & Replace(strTxt, "'", "''") & " ') > 0)"
-            If DataSeek(DirPath & "data\yyjf.mdb", "fycb", bhstr) = True Then
+            If ModSub.DataSeek(DirPath & "data\yyjf.mdb", "fycb", bhstr) = True Then
                 For k = 0 To MdbTable.Rows.Count - 1
                     MdbRow = MdbTable.Rows(k)
                     hcjg = hcjg & (k + 1).ToString & ". " & MdbRow.Item(0) & vbCrLf
@@ -600,7 +600,7 @@ Partial Public Class FormNet
                         bhstr = "select CM from hzck where (ZF= '" & zf & "' and JB= " & 1 & ")"
                 End Select
                 Dim bbm As String = "hzck"
-                If DataSeek(DirPath & "data\hzck.mdb", bbm, bhstr) = True Then
+                If ModSub.DataSeek(DirPath & "data\hzck.mdb", bbm, bhstr) = True Then
                     Dim ghz As String
                     For k = 0 To MdbTable.Rows.Count - 1
                         MdbRow = MdbTable.Rows(k)

@@ -13,7 +13,7 @@ Partial Public Class FormNet
             ' The space before the word means only matches preceded by a space in JY count. Single
             ' quotes are doubled to stay inside the SQL literal.
             SqlStr = "select * from jycb where (instr(JY,' " & sWord.Replace("'", "''") & "') > 0)"
-            If DataSeek(DirPath & "data\yyjf.mdb", "fycb", SqlStr) Then   '先试英语近义词
+            If ModSub.DataSeek(DirPath & "data\yyjf.mdb", "fycb", SqlStr) Then   '先试英语近义词
                 n = MdbTable.Rows.Count
                 Randomize()
                 ' Picks a row index from 0 to n - 1; with n = 4 it is 0 to 3.
@@ -61,7 +61,7 @@ Partial Public Class FormNet
                 End Select
 
                 Dim SelectTableName As String = "hzck"  '找近意字
-                If DataSeek(DirPath & "data\hzck.mdb", SelectTableName, SqlStr) Then
+                If ModSub.DataSeek(DirPath & "data\hzck.mdb", SelectTableName, SqlStr) Then
                     Dim n As Integer = MdbTable.Rows.Count
                     Dim i As Integer
                     For i = 0 To n - 1

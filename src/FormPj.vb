@@ -1079,7 +1079,7 @@ line100:
         ' The column order fixes the indices below: 0 CX 词性, 1 JG 结构, 2 FL1 分类, 3 FL2 频度, 4 FL3
         ' 词类, 5 JB 等次, 6 ZF 正反.
         sqlstr = "select CX,JG,FL1,FL2,FL3,JB,ZF from " & tbname & " where (ID=" & Word.ID & ")"
-        If DataSeek(mdb, tbname, sqlstr) = True Then
+        If ModSub.DataSeek(mdb, tbname, sqlstr) = True Then
             ' Only the first returned row is used.
             MdbRow = MdbTable.Rows(0)
             Label3.Text = "词性:" & MdbRow(0)

@@ -14,16 +14,6 @@ Imports System.Runtime.InteropServices
 Imports System.Xml
 
 Module ModFunction
-    Declare Function LoadCursorFromFile Lib "user32" Alias "LoadCursorFromFileA" _
-  (ByVal lpFileName As String) As IntPtr
-    '函数内存回收
-    Declare Auto Function SetProcessWorkingSetSize Lib "kernel32.dll" ( _
-           ByVal procHandle As IntPtr, ByVal min As Int32, ByVal max As Int32) As Boolean
-    Declare Function InternetCheckConnection Lib "wininet.dll" _
-               Alias "InternetCheckConnectionA" _
-           (ByVal lpszUrl As String, ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
-    '检查是否存在文件
-    Private Declare Function PathFileExists Lib "shlwapi.dll" Alias "PathFileExistsA" (ByVal pszPath As String) As Long
 
     Friend Function GetFileExists(ByVal FileName As String) As Boolean
         '********************函数说明*******************

@@ -1045,7 +1045,7 @@ ExitFor:
                     tableName = "hzck"
                     strData = DirPath & "data\" & tableName & ".mdb"
                     strSql = "select * from " & tableName & " Order By ID ASC"
-                    cnJg = DataSeek(strData, tableName, strSql)
+                    cnJg = ModSub.DataSeek(strData, tableName, strSql)
                     If cnJg = True Then
                         Dim recodNum2 As Integer = MdbTable.Rows.Count
                         Dim I1, I2 As Integer

@@ -24,6 +24,11 @@ Module Sub_Main
         lover
         粒子
         hxball
+        无
+    End Enum
+    Public Enum DcDm As Integer '字符串加密解密方式(DcJmJmZf)
+        加密 = 1
+        解密 = 2
     End Enum
     Public MjpdNo As Integer '密集排列的图片数量
     Public Structure PartStruc
