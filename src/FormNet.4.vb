@@ -119,7 +119,7 @@ Partial Public Class FormNet
                 MdbRow.Delete()
             End If
         End If
-        curePage = 1
+        curePage = 0
         TreeView1.Enabled = True
         Dim Aiblj As String = DirPath & "data\config.xml"
         Dim MRegValue As String

@@ -21,6 +21,132 @@ Partial Public Class FormNet
         End Try
     End Sub
 
+    '分类树：选中节点时定查询方式，有下级选项的加入子节点，分类的末级节点直接查询，搜索方式开放文本框
+    Private Sub TreeView1_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
+        treePath = TreeView1.SelectedNode.FullPath.Split("\")
+        Dim jb As Integer = TreeView1.SelectedNode.Level
+        Dim lb() As String = Nothing
+        CxFs = treePath(0)
+        Select Case treePath(0)
+            Case "记录号"
+                If jb = 0 Then lb = {"第一页", "上一页", "下一页", "最后页"}
+            Case "词目"
+                If jb = 0 Then lb = {"任意个字", "第一个字", "第二个字", "第三个字", "第四个字", "最后一字", "包含某字", "第一二字", "第一三字", "第一四字", "第二三字", "第二四字", "第三四字"}
+            Case "字数"
+                If jb = 0 Then lb = {"1", "2", "3", "4", "5", "6", "7", "8", "9", "10", "11以上"}
+            Case "句子"
+                If jb = 0 Then lb = {"4", "5", "6", "7", "8", "9", "10", "11", "12", "13", "14", "15以上"}
+            Case "叠字"
+                If jb = 0 Then lb = {"AA", "ABB", "AAB", "ABA", "ABC", "AABC", "ABAC", "ABCA", "ABBC", "ABCB", "ABCC", "AABB"}
+            Case "结构"
+                If jb = 0 Then lb = {"主谓", "并列", "偏正", "动宾", "补充", "其它"}
+            Case "词性"
+                If jb = 0 Then
+                    lb = {"名词", "动词", "形容", "其它", "句子"}
+                ElseIf jb = 1 Then
+                    Select Case treePath(1)
+                        Case "名词" : lb = {"人物", "动物", "植物", "器物", "景物", "时间", "空间", "人性", "人生", "人文", "情感", "事物", "社会"}
+                        Case "动词" : lb = {"动作", "行为", "存在", "变化", "心理", "意愿", "趋向", "判断", "使令"}
+                        Case "形容" : lb = {"形状", "性质", "状态", "量值"}
+                        Case "其它" : lb = {"数词", "量词", "代词", "叹词", "连词"}
+                        Case "句子" : lb = {"风光", "意志", "事业", "哲理", "情感", "战争", "时光", "生活", "爱心", "励志"}
+                    End Select
+                ElseIf jb = 2 Then
+                    Select Case treePath(1) & treePath(2)
+                        Case "名词人物" : lb = {"达人", "凡人", "小人", "坏人", "仇敌", "亲友", "鬼神", "官职", "器官", "形貌"}
+                        Case "名词动物" : lb = {"飞禽", "走兽", "爬虫", "器官"}
+                        Case "名词植物" : lb = {"花叶", "草木", "器官"}
+                        Case "名词器物" : lb = {"建筑", "家居", "器具", "钱财", "服饰", "饮食", "军品", "杂货"}
+                        Case "名词景物" : lb = {"星辰", "天地", "山水", "景观", "气象", "物质"}
+                        Case "名词时间" : lb = {"时量", "时期", "时刻", "次序"}
+                        Case "名词空间" : lb = {"地区", "地点", "处所", "方位", "线路", "界域"}
+                        Case "名词人性" : lb = {"性格", "能力", "品德", "意志", "思想", "声望"}
+                        Case "名词人生" : lb = {"言论", "计策", "职业", "生活", "交际", "成败", "规则", "行为"}
+                        Case "名词人文" : lb = {"文本", "作品", "文法", "音乐", "戏曲", "书画", "科教", "体育", "真理"}
+                        Case "名词情感" : lb = {"友情", "恋情", "关情", "欢情", "悲情", "情欲", "情态"}
+                        Case "名词事物" : lb = {"情势", "组成", "信息", "事件", "发展", "因果", "变化", "声色"}
+                        Case "名词社会" : lb = {"机构", "政务", "法制", "经贸", "军事", "世态", "生产", "医务"}
+                        Case "动词动作" : lb = {"四肢", "五官", "躯体", "内脏", "大脑"}
+                        Case "形容形状" : lb = {"人物", "动物", "植物", "物体", "事物", "意识"}
+                        Case "形容性质" : lb = {"好的", "坏的"}
+                        Case "形容状态" : lb = {"表现", "本质", "性状", "差别"}
+                        Case "句子风光" : lb = {"山水", "日月", "气象", "花草"}
+                    End Select
+                End If
+            Case "趣味"
+                If jb = 0 Then
+                    lb = {"动物类", "植物类", "数字类", "人体类"}
+                ElseIf jb = 1 Then
+                    Select Case treePath(1)
+                        Case "动物类" : lb = {"走兽类", "飞禽类", "昆虫类", "爬游类"}
+                        Case "植物类" : lb = {"树木", "花草", "根叶果"}
+                        Case "数字类" : lb = {"零无半少空倍多", "一单只孤独", "二两三四五", "六七八九十", "百千万亿多"}
+                        Case "人体类" : lb = {"头部", "四肢", "躯体"}
+                    End Select
+                End If
+            Case "娱乐"
+                If jb = 0 Then
+                    lb = {"图片词展", "名句配对", "成语接龙", "五词魔方", "衔尾相随", "音乐词展"}
+                Else
+                    CxFs = treePath(1)
+                End If
+            Case "英语"
+                If yyqzcm Is Nothing Then
+                    Dim strYycz As String = DirPath & "data\yycz.mdb"
+                    GetArrData(yyqzcm, strYycz, "yyqz", "select CM from yyqz", "") : GetArrData(yyqzcy, strYycz, "yyqz", "select CY from yyqz", "")
+                    GetArrData(yyhzcm, strYycz, "yyhz", "select CM from yyhz", "") : GetArrData(yyhzcy, strYycz, "yyhz", "select CY from yyhz", "")
+                    GetArrData(yycgcm, strYycz, "yycg", "select CM from yycg", "") : GetArrData(yycgcy, strYycz, "yycg", "select CY from yycg", "")
+                End If
+                If jb = 0 Then
+                    lb = {"词缀", "词汇"}
+                ElseIf jb = 1 AndAlso treePath(1) = "词缀" Then
+                    lb = {"前缀", "后缀", "词根"}
+                ElseIf jb = 2 Then
+                    Select Case treePath(2)
+                        Case "前缀" : lb = yyqzcm
+                        Case "后缀" : lb = yyhzcm
+                        Case "词根" : lb = yycgcm
+                    End Select
+                End If
+        End Select
+        If lb IsNot Nothing Then
+            fill_treeleaf(lb, 1)
+            TreeView1.SelectedNode.Expand()
+        End If
+
+        '名句配对的句子类型、成语接龙的深度由mnuTCBox选择，其余方式由它选择原库或新库
+        Dim tcItems() As String = {"原库", "新库"}
+        If CxFs = "名句配对" Then tcItems = {"8字句", "10字句", "14字句", "任意句"}
+        If CxFs = "成语接龙" Then tcItems = {"3", "4", "5", "6", "7", "8", "9", "10"}
+        If mnuTCBox.Items(0) <> tcItems(0) Then
+            mnuTCBox.Items.Clear()
+            mnuTCBox.Items.AddRange(tcItems)
+            mnuTCBox.Text = If(CxFs = "名句配对", "句子类型", If(CxFs = "成语接龙", "5", "原库"))
+            mnuTCBox.Enabled = (CxFs = "名句配对" OrElse CxFs = "成语接龙")
+        End If
+
+        Select Case CxFs
+            Case "记录号", "字数", "句子", "叠字", "结构", "趣味", "分类", "词性"
+                '分类的末级节点(词性每级)直接查询
+                If lb Is Nothing OrElse CxFs = "词性" Then
+                    GetHyck(treePath(Math.Max(jb - 1, 0)), TreeView1.SelectedNode.Text, mnuTCBox.Text, TreeView1.SelectedNode.FullPath)
+                End If
+                If CxFs = "记录号" AndAlso jb = 0 Then DrawInfor("", True, Nothing)
+            Case "音码", "词义", "清词丽句", "成语接龙"
+                DrawInfor("", True, Nothing)
+            Case "词目"
+                If jb > 0 Then DrawInfor("", True, Nothing)
+            Case "英语"
+                '选中词缀时把它放入文本框
+                If jb = 3 Then DrawInfor(TreeView1.SelectedNode.Text, True, Nothing)
+                If jb = 1 AndAlso treePath(1) = "词汇" OrElse jb = 2 Then DrawInfor("", True, Nothing)
+        End Select
+        If treePath(0) <> "娱乐" Then
+            mnuPj.Enabled = True : mnuHyyy.Enabled = True : mnuWljs.Enabled = True
+            mnuFyc.Enabled = True : mnuJyc.Enabled = True
+        End If
+    End Sub
+
     Private Sub WebBrowser1_Navigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles WebBrowser1.Navigated
 
         ' Navigation events are ignored until blnStart is set.

@@ -840,10 +840,10 @@ ExitFor:
                 Select Case cxKey
                     Case "第一页"
                         strSql = "select * from " & tableName & " where (ID <= " & count1 & ")"
-                        curePage = 1
+                        curePage = 0
                     Case "上一页"
                         ' At the first or last page strSql stays Nothing, and no query runs.
-                        If curePage <= 1 Then Exit Select
+                        If curePage <= 0 Then Exit Select
                         curePage = curePage - 1
                         strSql = "select * from " & tableName & " where (ID >= " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
                     Case "下一页"

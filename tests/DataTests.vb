@@ -1,6 +1,8 @@
 '词库：加密的data\hzck.db经DataSeek解密，用Jet的SQL查询(stubs/OleDb.vb把它交给SQLite)
 Imports Mono.Data.Sqlite
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class DataTests
     Implements IDisposable
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "telvivik-data-" & Guid.NewGuid().ToString("N"))
@@ -13,17 +15,38 @@ Public Class DataTests
         SjkLsWjj = dir & "\"
         Dzlb = New String() {}
         Const cols As String = " (ID integer, PY text, CM text, YM text, CX text, JG text, FL1 text, FL2 text, ZF text, JB integer, FL3 text);"
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "data", "hzck.mdb"))
+        MakeDatabase("hzck", "create table hzck" & cols & "create table cxjg" & cols &
+            "insert into hzck (ID, PY, CM, YM) values (1, 'g', '高高兴兴', 'gaogaoxingxing'), (2, 'y', '一心一意', 'yixinyiyi'), (3, 'h', '哈哈哈哈哈', 'hahahahaha'), (40, 'm', '明明白白', 'mingmingbaibai'), (70, 't', '天天向上', 'tiantianxiangshang');" &
+            "insert into cxjg (ID) values (99)")
+        MakeDatabase("zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
+            "insert into zhck values ('apple', 'ˈæpl', '苹果', 'XC'), ('apply', 'əˈplaɪ', '申请', 'G'), ('ape', 'eɪp', '猿', 'X')")
+    End Sub
+
+    '程序的sjkYcl：X.mdb加密成X.db
+    Private Sub MakeDatabase(ByVal name As String, ByVal sql As String)
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "data", name & ".mdb"))
             cn.Open()
-            Dim cmd As New SqliteCommand("create table hzck" & cols & "create table cxjg" & cols &
-                "insert into hzck (ID, PY, CM, YM) values (1, 'g', '高高兴兴', 'gaogaoxingxing'), (2, 'y', '一心一意', 'yixinyiyi'), (3, 'h', '哈哈哈哈哈', 'hahahahaha'), (4, 'm', '明明白白', 'mingmingbaibai'), (5, 't', '天天向上', 'tiantianxiangshang');" &
-                "insert into cxjg (ID) values (99)", cn)
-            cmd.ExecuteNonQuery()
+            Call New SqliteCommand(sql, cn).ExecuteNonQuery()
         End Using
-        '程序的sjkYcl：X.mdb加密成X.db
-        Assert.True(JmjmFile(DirPath & "data\hzck.mdb", Sub_Main.YSMM, "in"))
-        File.Move(Path.Combine(dir, "data", "hzckmi.mdb"), Path.Combine(dir, "data", "hzck.db"))
-        File.Delete(Path.Combine(dir, "data", "hzck.mdb"))
+        Assert.True(JmjmFile(DirPath & "data\" & name & ".mdb", Sub_Main.YSMM, "in"))
+        File.Move(Path.Combine(dir, "data", name & "mi.mdb"), Path.Combine(dir, "data", name & ".db"))
+        File.Delete(Path.Combine(dir, "data", name & ".mdb"))
+    End Sub
+
+    Private Function Listed() As IEnumerable(Of String)
+        Return MeNet.TreeView2.Nodes.Cast(Of Windows.Forms.TreeNode)().Select(Function(n) n.Text)
+    End Function
+
+    '在分类树中选中一条路径，如 叠字\AABB
+    Private Sub SelectPath(ByVal ParamArray texts() As String)
+        Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle) '有窗口句柄才有选中事件
+        MeNet.TreeView1.Nodes.Clear()
+        Dim node = MeNet.TreeView1.Nodes.Add(texts(0))
+        MeNet.TreeView1.SelectedNode = node
+        For Each nodeText In texts.Skip(1)
+            node = node.Nodes.Cast(Of Windows.Forms.TreeNode)().First(Function(n) n.Text = nodeText)
+            MeNet.TreeView1.SelectedNode = node
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -32,18 +55,45 @@ Public Class DataTests
     End Sub
 
     <Fact>
-    Public Sub DieziAabbDecryptsTheDatabaseAndUsesJetLenAndMid()
-        CxFs = "叠字"
-        GetHyck("叠字", "AABB", "原库", "叠字\AABB")
-        Assert.Equal({"高高兴兴", "明明白白"}, MeNet.TreeView2.Nodes.Cast(Of Windows.Forms.TreeNode)().Select(Function(n) n.Text))
+    Public Sub BrowsingDieziAabbListsItsEntriesFromTheEncryptedDatabase()
+        SelectPath("叠字", "AABB")
+        Assert.Equal({"高高兴兴", "明明白白"}, Listed())
+        Assert.Equal("查到的记录数：2", MeNet.mnuTxtBox.Text)
         Assert.True(File.Exists(Path.Combine(dir, "hzck.gif")))
     End Sub
 
     <Fact>
-    Public Sub LastCharacterSearchUsesJetRight()
-        CxFs = "词目"
-        SearchChAn("白", "原库", "最后一字", "白")
-        Assert.Equal({"明明白白"}, MeNet.TreeView2.Nodes.Cast(Of Windows.Forms.TreeNode)().Select(Function(n) n.Text))
+    Public Sub KeywordSearchInCimuAndEnglishModes()
+        SelectPath("词目", "最后一字")
+        MeNet.mnuTxtBox.Text = "白"
+        MeNet.mnuSeek.PerformClick()
+        Assert.Equal({"明明白白"}, Listed())
+        JCFW = "小学英语"
+        SelectPath("英语", "词汇")
+        MeNet.mnuTxtBox.Text = "ap"
+        MeNet.mnuSeek.PerformClick()
+        Assert.Equal({"apple", "ape"}, Listed())
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyOrUnmatchedKeyGivesItsMessage()
+        SelectPath("词目", "第一个字")
+        MeNet.mnuTxtBox.Text = " "
+        MeNet.mnuSeek.PerformClick()
+        Assert.Equal("请在文本框中输入自己的内容！", MeNet.mnuTxtBox.Text)
+        MeNet.mnuTxtBox.Text = "龙"
+        MeNet.mnuSeek.PerformClick()
+        Assert.Equal("查询失败！", MeNet.mnuTxtBox.Text)
+    End Sub
+
+    <Fact>
+    Public Sub RecordNumberPagesFollowEachOther()
+        CxFs = "记录号"
+        recodNum = 70
+        For Each page In {({"第一页"}, {"高高兴兴", "一心一意", "哈哈哈哈哈"}), ({"下一页"}, {"明明白白"}), ({"下一页"}, {"天天向上"}), ({"上一页"}, {"明明白白"})}
+            GetHyck("记录号", page.Item1(0), "原库", "记录号\" & page.Item1(0))
+            Assert.Equal(page.Item2, Listed())
+        Next
     End Sub
 
     <Fact>
