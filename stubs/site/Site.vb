@@ -78,16 +78,16 @@ Module Site
             For i As Integer = 0 To EncodedColumns.GetUpperBound(0)
                 If EncodedColumns(i, 0) <> db Then Continue For
                 Dim table As String = EncodedColumns(i, 1), column As String = EncodedColumns(i, 2)
-                Dim values As New List(Of String)
-                Using cmd As New SqliteCommand("select distinct " & column & " from " & table, conn), reader = cmd.ExecuteReader()
+                Dim rows As New Dictionary(Of Long, String)
+                Using cmd As New SqliteCommand("select rowid, " & column & " from " & table, conn), reader = cmd.ExecuteReader()
                     While reader.Read()
-                        If Not reader.IsDBNull(0) Then values.Add(reader.GetString(0))
+                        If Not reader.IsDBNull(1) Then rows(reader.GetInt64(0)) = reader.GetString(1)
                     End While
                 End Using
-                For Each value In values
-                    Using cmd As New SqliteCommand("update " & table & " set " & column & " = @new where " & column & " = @old", conn)
-                        cmd.Parameters.AddWithValue("@new", DcJmJmZf(value, DcDm.加密, key))
-                        cmd.Parameters.AddWithValue("@old", value)
+                For Each row In rows
+                    Using cmd As New SqliteCommand("update " & table & " set " & column & " = @value where rowid = @row", conn)
+                        cmd.Parameters.AddWithValue("@value", DcJmJmZf(row.Value, DcDm.加密, key))
+                        cmd.Parameters.AddWithValue("@row", row.Key)
                         cmd.ExecuteNonQuery()
                     End Using
                 Next
