@@ -1390,7 +1390,7 @@ Module ModSub
             BackLockYN = False '解锁
 
             '大模式下显示看图的内容；
-            Dim t1 As New Thread(AddressOf FormNet.ShowDmt) With {.IsBackground = True}
+            Dim t1 As New Thread(AddressOf MeNet.ShowDmt) With {.IsBackground = True}
             t1.Start()
         End If
 

@@ -1248,7 +1248,7 @@ ExitFor:
                     CyjlHx(strKey, chjlTmp)
                 End If
                 If CyjlStr <> Nothing Then
-                    FormNet.DrawCyjl(yyjs)
+                    MeNet.DrawCyjl(yyjs)
                 End If
                 ' The chain is drawn by FormNet, so GetSeekData is skipped.
                 Exit Sub
