@@ -481,7 +481,7 @@ Public Class FormMain
             End If
 
         End If
-        Me.Hide()
+        Me.Close() '对话框用Close结束，Mono下Hide后主窗体仍被禁用
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click

@@ -580,8 +580,8 @@ Partial Public Class FormNet
             Dim x, y, xy As Integer
             x = Me.TreeView2.SelectedNode.Index
             y = 0
-            ' y is always 0, so node n reads row 2n of WordInfor.
-            xy = x * 2 + y
+            ' WordInfor holds one row per TreeView2 node.
+            xy = x + y
             Dim jb As Integer = WordInfor(xy, 9)
             ' An empty string also counts as Nothing here, so no query runs for it.
             If WordInfor(xy, 8) <> Nothing Then
@@ -617,12 +617,14 @@ Partial Public Class FormNet
                     Word.cy = Word.cy & vbCrLf & "【反义词】：" & vbCrLf & hcjg
                     Word.cyheight = PanelUp.Height / 2
                     TextLockYN = False
+                    If ShowMode = "纯文本" Then Label1.Text = Word.cy
+                    If ShowMode = "最简式" Then Help.ShowPopup(Me, Word.cy, New Point(Left, Top))
                 Else
                     Me.mnuTxtBox.Text = "没有查到数据！"
                     PlaySx("失败")
                 End If
             Else
-                Me.Text = "没有查到数据！"
+                Me.mnuTxtBox.Text = "没有查到数据！"
                 PlaySx("失败")
             End If
         End If

@@ -44,10 +44,10 @@ Partial Public Class FormNet
         Else    '找同根词的近义词
             Dim iTgc As Integer = TreeView2.SelectedNode.Index '第几个同根词
             Dim iYysj As Integer = 0                '要用第几个用指向
-            ' WordInfor holds two rows per same-root word, so the row is index * 2 + iYysj, and
-            ' iYysj is fixed at 0. Column 8 is the text to search and column 9 its level.
-            Dim sZF As String = WordInfor(iTgc * 2 + iYysj, 8)
-            Dim iJB As Integer = WordInfor(iTgc * 2 + iYysj, 9)
+            ' WordInfor holds one row per TreeView2 node, and iYysj is fixed at 0. Column 8 is the
+            ' text to search and column 9 its level.
+            Dim sZF As String = WordInfor(iTgc + iYysj, 8)
+            Dim iJB As Integer = WordInfor(iTgc + iYysj, 9)
             If sZF <> Nothing Then
                 ' Levels 1 and 2 are fetched together, as are levels 4 and 5, with the lower level
                 ' first. Level 3 is fetched alone. Any other level leaves SqlStr as Nothing.
@@ -82,6 +82,8 @@ Partial Public Class FormNet
                     ' For example, a panel 600 high gives 300.
                     Word.cyheight = PanelUp.Height / 2
                     TextLockYN = False
+                    If ShowMode = "纯文本" Then Label1.Text = Word.cy
+                    If ShowMode = "最简式" Then Help.ShowPopup(Me, Word.cy, New Point(Left, Top))
                 Else
                     mnuTxtBox.Text = "没有查到数据！"
                     PlaySx("失败")

@@ -124,7 +124,9 @@ Partial Public Class FormNet
             End If
             mnuTgc.Enabled = False
             mnuXsc.Enabled = False
+            If treePath(0) <> "娱乐" Then mnuJyc.Enabled = True : mnuFyc.Enabled = True '选中词条后才可查反义词、近义词
             Label2.Visible = False
+            Word.cm = strContent '附加菜单与词条编辑都作用于当前词条
             Select Case ShowMode
                 Case "多媒体"
                     '目地清空image文件下没用的xml文件
@@ -445,8 +447,9 @@ Partial Public Class FormNet
                         Label2.Visible = True
                         APlayer.Visible = False
                     End If
-                Case "纯文本"
+                Case "纯文本", "最简式"
                     If CxFs = "英语" Then
+                        mnuTgc.Enabled = True : mnuXsc.Enabled = True
                         Select Case TreeView1.SelectedNode.Parent.Text
                             Case "前缀", "后缀", "词根"
                                 Dim strYyzWz As String = WordInfor(I, 0)
@@ -482,6 +485,7 @@ Partial Public Class FormNet
                         '将音序转成中文
                         Dim strPy2 As String = Nothing
                         Dim strCy = GetCyPy(WordInfor(I, 0), strPy2)
+                        Word.ID = WordInfor(I, 0) : Word.py = strPy2
                         strMm = vbCrLf & Space(4) & strPy2
                         strMm &= vbCrLf & Vbcrlf & Space(4) & CStr(strContent)
                         strMm &= vbCrLf & Vbcrlf & Space(4) & strCy
@@ -490,6 +494,7 @@ Partial Public Class FormNet
                             strMm &= vbCrLf & Vbcrlf & hyzj
                         End If
                     End If
+                    Word.cy = strMm
                     Label1.Text = strMm
             End Select
 

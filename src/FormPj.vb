@@ -165,9 +165,9 @@ Public Class FormPj
             Dim a As String = Nothing
 
             Dim b As String = Word.cy
-            ' The meaning comes from a multi-line text and has to fit in one line, so carriage
-            ' returns are removed before joining.
-            b = b.Replace(vbCr, "")
+            ' The meaning comes from a multi-line text and has to fit in one line, so line breaks
+            ' are removed before joining.
+            b = b.Replace(vbCr, "").Replace(vbLf, "")
 
             ' The line has ten fields separated by "+": pinyin, headword, meaning, 词性, 结构, 分类, 频度,
             ' 正反, 等次, 词类. This differs from the column order read in Load, where 词类 (FL3) comes
@@ -1096,6 +1096,7 @@ line100:
     End Sub
 
     Friend Sub FormPj_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        pjMs = False '关闭后可再打开
     End Sub
 
 

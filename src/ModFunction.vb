@@ -123,6 +123,7 @@ Module ModFunction
         cmgs = Nothing
         cmm = MeNet.TreeView2.SelectedNode.Text '获取词目
         cyys = GetCyPy(CInt(WordInfor(jsid, 0)), cmpy) '获取词目解喹意义
+        Word.ID = WordInfor(jsid, 0) : Word.py = cmpy
         cmgs = vbCrLf & Space(4) & cmpy
         If ShowMode = "多媒体" Then
             cmgs = cmgs & vbCrLf & Space(4) & cmm    '加入词目

@@ -1335,6 +1335,7 @@ ExitFor:
         End Select
         MeNet.mnuJyc.Enabled = False
         MeNet.mnuFyc.Enabled = False
+        MeNet.mnuTgc.Enabled = False : MeNet.mnuXsc.Enabled = False '新的结果列出后，选中词条才可用
         ' The browser is hidden only when it exactly covers the tree's width.
         If MeNet.WebBrowser1.Visible AndAlso MeNet.WebBrowser1.Width = MeNet.TreeView2.Width Then
             MeNet.WebBrowser1.Visible = False

@@ -1,0 +1,146 @@
+'菜单的各项：附加(反义词、近义词、网络解释、相似词、同根词)、词条编辑、注册、系统配置、窗口
+Imports Mono.Data.Sqlite
+Imports System.Reflection
+Imports System.Windows.Forms
+
+Public Class MenuTests
+    Implements IDisposable
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "telvivik-menu-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly oldYsmm As String = Sub_Main.YSMM, oldCjyy As String() = CjyyArray, oldNet As Boolean = NetLinkYN
+
+    Public Sub New()
+        MeNet.TreeView2.Nodes.Clear()
+        Directory.CreateDirectory(Path.Combine(dir, "data"))
+        Directory.CreateDirectory(Path.Combine(dir, "tempImg"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "config.xml"), Path.Combine(dir, "data", "config.xml"))
+        Sub_Main.YSMM = "abcd1234"
+        DirPath = dir & "\"
+        SjkLsWjj = dir & "\"
+        Dzlb = New String() {}
+        CjyyArray = New String() {}
+        ShowMode = "纯文本"
+        Jqm = "T1"
+        Word = Nothing
+        Const cols As String = " (ID integer, PY text, CM text, YM text, CX text, JG text, FL1 text, FL2 text, ZF text, JB integer, FL3 text);"
+        MakeDatabase("hzck", "create table hzck" & cols & "create table cxjg" & cols &
+            "insert into hzck values (1, 'y', '一心一意', 'yxyy', '形容', '并列', '素质', '常用', '专心', 1, '成语'), (2, 's', '三心二意', 'sxey', '形容', '并列', '素质', '常用', '专心', 5, '成语')," &
+            "(3, 'z', '专心致志', 'zxzz', '形容状态表现', '并列动名', '素质意志', '常用－阳性', '专心', 2, '成语'), (4, 'x', '心不在焉', 'xbzy', '形容', '主谓', '素质', '常用', '专心', 4, '成语')")
+        MakeDatabase("hfck", "create table hfck (ID integer, PY text, CY text); insert into hfck values (3, 'zhuān xīn zhì zhì', '把心思全放在上面。')")
+        MakeDatabase("zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
+            "insert into zhck values ('care', '[ke@]', '关心', 'X'), ('cure', '[kjU@]', '治愈', 'C'), ('dare', '[de@]', '敢', 'C'), ('careless', '[ke@l@s]', '粗心的', 'C'), ('less', '[les]', '较少的', 'C')")
+    End Sub
+
+    '程序的sjkYcl：X.mdb加密成X.db
+    Private Sub MakeDatabase(ByVal name As String, ByVal sql As String)
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "data", name & ".mdb"))
+            cn.Open()
+            Call New SqliteCommand(sql, cn).ExecuteNonQuery()
+        End Using
+        Assert.True(JmjmFile(DirPath & "data\" & name & ".mdb", Sub_Main.YSMM, "in"))
+        File.Move(Path.Combine(dir, "data", name & "mi.mdb"), Path.Combine(dir, "data", name & ".db"))
+        File.Delete(Path.Combine(dir, "data", name & ".mdb"))
+    End Sub
+
+    '像用户那样：左边选查询方式，输入关键字搜索，再在结果中选第 index 条
+    Private Sub SearchAndSelect(ByVal way As String, ByVal key As String, ByVal index As Integer)
+        Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle) '有窗口句柄才有选中事件
+        Assert.NotEqual(IntPtr.Zero, MeNet.TreeView2.Handle)
+        MeNet.TreeView1.Nodes.Clear()
+        Dim node = MeNet.TreeView1.Nodes.Add(way.Split("\"c)(0))
+        MeNet.TreeView1.SelectedNode = node
+        MeNet.TreeView1.SelectedNode = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = way.Split("\"c)(1))
+        MeNet.mnuTxtBox.Text = key
+        MeNet.mnuSeek.PerformClick()
+        MeNet.TreeView2.SelectedNode = MeNet.TreeView2.Nodes(index)
+    End Sub
+
+    Private Shared Sub Raise(ByVal target As Object, ByVal method As String)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        MeNet.TreeView2.Nodes.Clear()
+        Sub_Main.YSMM = oldYsmm : CjyyArray = oldCjyy : NetLinkYN = oldNet
+        ShowMode = Nothing
+        FormNet.blnStart = False
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub AntonymAndSynonymLinesJoinTheSelectedChineseEntry()
+        SearchAndSelect("词目\包含某字", "心", 2)
+        Assert.Equal("专心致志", Word.cm)
+        MeNet.mnuFyc.PerformClick()
+        MeNet.mnuJyc.PerformClick()
+        Assert.Contains("把心思全放在上面。", MeNet.Label1.Text)
+        Assert.EndsWith(vbCrLf & "【反义词】：" & vbCrLf & "心不在焉" & vbCrLf & "【近义词】：" & vbCrLf & "一心一意、专心致志", MeNet.Label1.Text)
+        MeNet.mnuWljs.PerformClick()
+        Assert.Equal("未注册时用IE人工搜索！", MeNet.mnuTxtBox.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SimilarAndSameRootWordsOfAnEnglishWordShowAsAPage()
+        JCFW = "小学英语"
+        SearchAndSelect("英语\词汇", "care", 0)
+        MeNet.mnuXsc.PerformClick()
+        Dim page As String = File.ReadAllText(Path.Combine(dir, "data", "temp.htm"))
+        Assert.Contains("cure  治愈", page)
+        Assert.Contains("dare  敢", page)
+        MeNet.mnuTgc.PerformClick()
+        Assert.Contains("careless : 粗心的【组合部分：less:较少的】", File.ReadAllText(Path.Combine(dir, "data", "temp.htm")))
+    End Sub
+
+    <Fact>
+    Public Sub EntryEditingOpensOnTheSelectedEntrySavesOneRecordLineAndOpensAgain()
+        SearchAndSelect("词目\包含某字", "心", 2)
+        MeNet.mnuPj.PerformClick()
+        Dim pj As FormPj = Application.OpenForms.OfType(Of FormPj)().Single()
+        Assert.Equal({"zhuān xīn zhì zhì", "专心致志", "词性:形容状态表现", "结构:并列动名"}, {pj.Label10.Text, pj.Label1.Text, pj.Label3.Text, pj.Label4.Text})
+        Raise(pj.Label6, "OnClick")
+        pj.TreeView1.SelectedNode = pj.TreeView1.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "少用－中性")
+        Assert.Equal("频度:少用－中性", pj.Label6.Text)
+        pj.Button1.PerformClick()
+        Dim record = File.ReadAllLines(Path.Combine(dir, "data", "yhpj-T1.txt")).Single().Split("+"c)
+        Assert.Equal({"zhuān xīn zhì zhì", "专心致志"}, record.Take(2))
+        Assert.Contains("把心思全放在上面。", record(2))
+        Assert.Equal({"形容状态表现", "并列动名", "素质意志", "少用－中性", "专心", "2", "成语"}, record.Skip(3))
+        pj.Close()
+        MeNet.mnuPj.PerformClick()
+        Dim again As FormPj = Application.OpenForms.OfType(Of FormPj)().Single()
+        Assert.NotSame(pj, again)
+        again.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TheTypedCodeIsStoredAndAWrongCodeStaysUnregisteredAtTheNextStart()
+        Dim config As String = DirPath & "data\config.xml"
+        ModifyXml(config, "显示模式", "title", "多媒体")
+        Dim reg As New FormMain With {.Text = "注册"}
+        reg.TextBox1.Text = "ABC123"
+        Raise(reg.Button1, "OnClick")
+        Assert.Equal("ABC123", ReadXml(config, "用户注册", "title"))
+        NetLinkYN = True
+        Raise(MeNet, "OnShown")
+        Assert.False(RegYN)
+        Assert.True(MeNet.mnuReg.Enabled)
+        Assert.Equal("多媒体", MeNet.设置显示模式.Text)
+        Assert.Equal("纯文本", ShowMode) '未注册不以多媒体启动
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingADisplayModeSwitchesTheWindowAndWritesIt()
+        FormNet.blnStart = True
+        For Each mode In {"纯文本", "最简式"}
+            MeNet.设置显示模式.SelectedItem = mode
+        Next
+        Assert.Equal(290, MeNet.Width)
+        Assert.Equal("最简式", ReadXml(DirPath & "data\config.xml", "显示模式", "title"))
+    End Sub
+
+    <Fact>
+    Public Sub TheMinimiseItemMinimisesTheWindow()
+        MeNet.mnuZxh.PerformClick()
+        Assert.Equal(FormWindowState.Minimized, MeNet.WindowState)
+        MeNet.WindowState = FormWindowState.Normal
+    End Sub
+End Class
