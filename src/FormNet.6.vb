@@ -88,7 +88,16 @@ Partial Public Class FormNet
                 If jb = 0 Then
                     lb = {"图片词展", "名句配对", "成语接龙", "五词魔方", "衔尾相随", "音乐词展"}
                 Else
+                    '四个游戏的状态在选定时分配：成语(五词魔方为CM加ID)、记录、位置、魔方格，由游戏自己的按钮开局
+                    If treePath(1) = "成语接龙" OrElse treePath(1) = "五词魔方" Then
+                        GetArrData(Szcy, DirPath & "data\hzck.mdb", "hzck", "select " & If(treePath(1) = "五词魔方", "*", "CM") & " from hzck where ( instr(CM,'，' ) = 0 and len(CM)=4 )", treePath(1))
+                        GetBcfCysz(New Collection, False)
+                    End If
                     CxFs = treePath(1)
+                    If CxFs <> "图片词展" AndAlso CxFs <> "音乐词展" Then
+                        ReDim jlMj(14, 2) : ReDim ylWz(14, 3) : ReDim WordInfor(16, 4) : ForeImg0 = My.Resources.鸟欢快 : ForeImg = Nothing
+                        MjpdNo = 9 : clickJs = 0 : ForeLockYN = False : TextLockYN = False : PartLockYN = (CxFs <> "五词魔方") : WebBrowser1.Visible = False
+                    End If
                 End If
             Case "英语"
                 If yyqzcm Is Nothing Then

@@ -329,7 +329,6 @@ ExitFor:
         ' 1-based Collection; with Count 101, values from 1.0 to under 101.0 round to 1..101.
         idx = (Rnd() * (Bcfsz.Count - 1)) + 1
         CurR = Bcfsz(idx)
-        CurR = DcJmJmZf(CurR, 1, YSMM)
         BcfCollect = New Collection
         BcfCollect.Add(CurR, CurR)
         collZjz = New Collection
