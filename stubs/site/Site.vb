@@ -105,8 +105,9 @@ Module Site
                 If String.IsNullOrEmpty(requestLine) Then Exit Sub
                 Dim parts = requestLine.Split(" "c)
                 Dim status As String = "404 Not Found", body As Byte() = Encoding.ASCII.GetBytes("not found"), type As String = "text/plain"
-                If parts.Length >= 2 AndAlso Uri.IsWellFormedUriString(parts(1), UriKind.Absolute) Then
-                    Dim url As New Uri(parts(1))
+                Dim url As Uri = Nothing
+                '搜图网址的查询是GB2312字节，Mono的IsWellFormedUriString会拒收其中一些
+                If parts.Length >= 2 AndAlso Uri.TryCreate(parts(1), UriKind.Absolute, url) Then
                     Dim found As Byte() = Find(url)
                     If found IsNot Nothing Then
                         status = "200 OK" : body = found : type = ContentType(url.AbsolutePath)
