@@ -56,6 +56,7 @@ Namespace AxWMPLib
             If play = playing AndAlso Not play Then Exit Sub
             playing = play
             endTimer.Enabled = play
+            Console.WriteLine("AxWindowsMediaPlayer: " & If(play, "play ", "stop ") & mURL)
             RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent(If(play, 3, 1)))
         End Sub
 

@@ -1,6 +1,7 @@
 ' Stand-in for the program's web sites (www.wordsite.example, www.baidu.com and the other hosts
 ' the program names). A small HTTP proxy server on 127.0.0.1: the program reaches it through
-' http_proxy, and it answers `GET http://host/path` from the files in www/<host>/<path>, or 404.
+' http_proxy, and it answers `GET http://host/path` from the files in www/<host>/<path>, or 404;
+' the image search (pic.sogou.com/pics) answers from the names of those pictures.
 ' At start it builds the site's data in the program's own formats from the plain text in data/,
 ' with the program's own code (DcJmJmZf, ClsZip, JmjmFile).
 Imports System.Net
@@ -105,8 +106,8 @@ Module Site
                 If String.IsNullOrEmpty(requestLine) Then Exit Sub
                 Dim parts = requestLine.Split(" "c)
                 Dim status As String = "404 Not Found", body As Byte() = Encoding.ASCII.GetBytes("not found"), type As String = "text/plain"
-                If parts.Length >= 2 AndAlso Uri.IsWellFormedUriString(parts(1), UriKind.Absolute) Then
-                    Dim url As New Uri(parts(1))
+                Dim url As Uri = Nothing
+                If parts.Length >= 2 AndAlso Uri.TryCreate(parts(1), UriKind.Absolute, url) Then
                     Dim found As Byte() = Find(url)
                     If found IsNot Nothing Then
                         status = "200 OK" : body = found : type = ContentType(url.AbsolutePath)
@@ -127,12 +128,23 @@ Module Site
     End Sub
 
     Private Function Find(ByVal url As Uri) As Byte()
+        If url.Host = "pic.sogou.com" AndAlso url.AbsolutePath = "/pics" Then Return SeekImages(url)
         Dim name As String = url.Host & Uri.UnescapeDataString(url.AbsolutePath)
         If Made.ContainsKey(name) Then Return Made(name)
         If name.EndsWith("/") Then name &= "index.htm"
         Dim file As String = Path.Combine("www", name)
         If name.Contains("..") OrElse Not IO.File.Exists(file) Then Return Nothing
         Return IO.File.ReadAllBytes(file)
+    End Function
+
+    '搜图：名字含查询(GB2312编码)各词的站内jpg图片，每张一项 thumbUrl；一张没有则说未找到任何有关
+    Private Function SeekImages(ByVal url As Uri) As Byte()
+        Dim words As String() = If(Web.HttpUtility.ParseQueryString(url.Query, Gb2312)("query"), "").Split(" "c)
+        Dim found = From f In Directory.GetFiles("www", "*.jpg", SearchOption.AllDirectories)
+                    Where words.All(Function(w) Path.GetFileName(f).IndexOf(w, StringComparison.OrdinalIgnoreCase) >= 0)
+                    Select "{""thumbUrl"":""http://" & f.Substring(4) & """}"
+        If Not found.Any() Then Return Gb2312.GetBytes("<html><body>未找到任何有关" & String.Join(" ", words) & "的图片</body></html>")
+        Return Gb2312.GetBytes("<html><body><script>var items=[" & String.Join(",", found) & "];</script></body></html>")
     End Function
 
     Private Function ContentType(ByVal urlPath As String) As String
