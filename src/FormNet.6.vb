@@ -88,7 +88,9 @@ Partial Public Class FormNet
                 If jb = 0 Then
                     lb = {"图片词展", "名句配对", "成语接龙", "五词魔方", "衔尾相随", "音乐词展"}
                 Else
+                    If treePath(1) = "音乐词展" Then TextLockYN = True '选歌前没有要画的词(Word.zj)
                     CxFs = treePath(1)
+                    If CxFs = "音乐词展" AndAlso jb = 1 Then lb = {"儿歌", "中文金曲", "外文金曲"}
                 End If
             Case "英语"
                 If yyqzcm Is Nothing Then
@@ -134,6 +136,27 @@ Partial Public Class FormNet
                 If CxFs = "记录号" AndAlso jb = 0 Then DrawInfor("", True, Nothing)
             Case "音码", "词义", "清词丽句", "成语接龙"
                 DrawInfor("", True, Nothing)
+                '清词丽句：词句数据中带场景“(背景图-粒子-音序-前景图)”的条目，列名、场景、所配词句
+                If CxFs = "清词丽句" AndAlso ShowMode = "多媒体" AndAlso CjyyArray IsNot Nothing Then
+                    Dim qj() As String = Array.FindAll(CjyyArray, Function(s) InStr(s, ")|") > 0)
+                    ReDim WordInfor(qj.Length - 1, 2)
+                    For i As Integer = 0 To qj.Length - 1
+                        WordInfor(i, 0) = Split(qj(i), "(")(0) : WordInfor(i, 2) = Mid(qj(i), InStr(qj(i), ")|") + 2)
+                        WordInfor(i, 1) = Mid(qj(i), InStr(qj(i), "("), InStr(qj(i), ")|") - InStr(qj(i), "(") + 1)
+                    Next
+                    WriteChToTree(WordInfor)
+                End If
+            Case "图片词展" '词与图轮换：ShowDmt每120帧取下一个词及其图
+                If ShowMode = "多媒体" Then WebBrowser1.Visible = False : timerJs = 120 : TextLockYN = False
+            Case "音乐词展" '歌单：歌曲地址、歌名
+                If jb = 2 AndAlso ShowMode = "多媒体" Then
+                    Dim gd() As String = Split(Replace(ReadWebCode("http://www.musicsite.example/telvivik/musicdata/" & treePath(2) & ".htm", "gb"), vbLf, ""), vbCr)
+                    ReDim WordInfor(gd.Length - 1, 1)
+                    For i As Integer = 0 To gd.Length - 1
+                        WordInfor(i, 0) = "http://www.media-site.example/allmusic/" & gd(i) : WordInfor(i, 1) = IO.Path.GetFileNameWithoutExtension(gd(i))
+                    Next
+                    WriteChToTree(WordInfor)
+                End If
             Case "词目"
                 If jb > 0 Then DrawInfor("", True, Nothing)
             Case "英语"

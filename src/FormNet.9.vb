@@ -354,12 +354,12 @@ Partial Public Class FormNet
                                             GetRainArr(xcW, xcH)
                                         Case "落花"
                                             PartName = PartWay.flower
-                                            Call (New DownPartImg With {.w0 = xcW, .h0 = xcH, .flowerWay = 0}).GetFlowerArr()
+                                            Call (New DownPartImg With {.w0 = xcW, .h0 = xcH, .flowerWay = 0}).GetFlowerArr() : PartLockYN = True
 
                                         Case "落叶"
                                             PartName = PartWay.leaf
                                             PartName = PartWay.flower
-                                            Call (New DownPartImg With {.w0 = xcW, .h0 = xcH, .flowerWay = 0}).GetLeafArr()
+                                            Call (New DownPartImg With {.w0 = xcW, .h0 = xcH, .flowerWay = 0}).GetLeafArr() : PartLockYN = True
                                         Case "飞心"
                                             PartName = PartWay.lover
                                             GetHeartArr(xcW, xcH)

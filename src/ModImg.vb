@@ -142,7 +142,7 @@ Module ModImg
     ''' </summary>
     Friend Sub saveDmtInfor(ByVal cm As String, ByVal musicUrl As String)
         Dim dirImgPath As String
-        dirImgPath = DirPath + "image\" + cm + "\"
+        dirImgPath = Path.GetFullPath(DirPath + "image\" + cm + "\") '图像库(GDI+)自己打开文件，要系统的完整路径
         Dim zipPath As String
         zipPath = DirPath + "image\" + cm + ".tif"
         ' Lets pending window messages run before the blocking file and network work.
@@ -801,8 +801,7 @@ Module ModImg
             Dim w As String
             Dim b As Integer
             Dim s As Integer = 0
-            ' Each URL is stored at i - 1, so pieces without ".jpg" leave Nothing in their slot. A
-            ' Nothing picked later fails its request inside a Try.
+            ' The .jpg URLs are stored one after another, and the list is cut to the s found.
             ReDim SzcySz(jg.Length - 1)
             For i As Integer = 1 To jg.Length - 1
                 a = jg(i)
@@ -818,15 +817,13 @@ Module ModImg
                 b = InStr(w, ".jpg")
                 If b > 0 Then
                     w = Mid(w, 1, b + 3)
-                    SzcySz(i - 1) = w
+                    SzcySz(s) = w
                     s += 1
                 End If
-                ' Stops after 101 URLs, and ReDim Preserve cuts the array to s slots.
-                If s > 100 Then
-                    ReDim Preserve SzcySz(s - 1)
-                    Exit For
-                End If
+                ' Stops after 101 URLs.
+                If s > 100 Then Exit For
             Next
+            If s > 0 Then ReDim Preserve SzcySz(s - 1)
             FormNet.seekImgArr = SzcySz.Clone  '基本参数保存
             If CxFs = "音乐词展" Then
                 ' Files are numbered from 1 in tempImg. A failed download does not advance s, so
@@ -854,7 +851,7 @@ Module ModImg
                         rs.Close()   '关闭image读取流
                         rs = Nothing
                         s += 1
-                        BackImgBdPath = DirPath + "tempImg\" + s.ToString + ".jpg"
+                        BackImgBdPath = Path.GetFullPath(DirPath + "tempImg\" + s.ToString + ".jpg")
                         imgTmp.Save(BackImgBdPath, Imaging.ImageFormat.Jpeg)
                         imgTmp.Dispose()
                         imgTmp = Nothing
@@ -1482,11 +1479,6 @@ Module ModImg
             End Try
         Next
         Erase bitL
-        a1.Dispose()
-        a2.Dispose()
-        a3.Dispose()
-        a4.Dispose()
-        a5.Dispose()
     End Sub
 #End Region
 #Region "向日葵"

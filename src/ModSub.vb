@@ -332,7 +332,7 @@ Module ModSub
                             BackImg = GetImgForArray(xmlFile0)
                             BackImg = New Bitmap(BackImg, FormNet.xcW, FormNet.xcH)
                         Else
-                            BackImg = Bitmap.FromFile(xmlFile0)
+                            BackImg = Bitmap.FromFile(Path.GetFullPath(xmlFile0))
                         End If
                         BackImg0 = BackImg
                     Else
@@ -347,7 +347,7 @@ Module ModSub
                             If ForeDhzs = 1 Then
                                 ForeImg = GetImgForArray(xmlFile0)
                             Else
-                                ForeImg = Bitmap.FromFile(xmlFile0)
+                                ForeImg = Bitmap.FromFile(Path.GetFullPath(xmlFile0))
                             End If
 
                             ForeLockYN = False
@@ -1401,6 +1401,8 @@ Module ModSub
             .Navigate("http://www.ourhost.example/telvivik/main.htm")
             .Visible = True
         End With
+        MeNet.TreeView1.Nodes.Clear()
+        fill_treeleaf(New String() {"清词丽句", "结果库总", "记录号", "音码", "词目", "字数", "句子", "叠字", "词性", "结构", "音韵", "趣味", "词义", "分类", "相对", "娱乐", "英语"}, 0)
 
     End Sub
 
@@ -1705,7 +1707,7 @@ Module ModSub
 
             If strOk Is Nothing = False Then
                 strLrcFile = DirPath & "tempImg\" & yyname & ".lrc"
-                Dim sw As New StreamWriter(strLrcFile, False, System.Text.Encoding.Default)
+                Dim sw As New StreamWriter(strLrcFile, False, System.Text.Encoding.Default) With {.NewLine = vbCrLf} 'GetLrc按回车分行
                 For k As Integer = 0 To UBound(strOk)
                     strOk(k) = strOk(k).Replace(vbLf, "")
                     sw.WriteLine(strOk(k))

@@ -24,7 +24,7 @@ Module Sub_Main
         lover
         粒子
         hxball
-        无
+        无 = fire 'ShowDmt对“无”画焰火，即焰花(fire)
     End Enum
     Public Enum DcDm As Integer '字符串加密解密方式(DcJmJmZf)
         加密 = 1
