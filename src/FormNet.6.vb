@@ -93,7 +93,9 @@ Partial Public Class FormNet
                         GetArrData(Szcy, DirPath & "data\hzck.mdb", "hzck", "select " & If(treePath(1) = "五词魔方", "*", "CM") & " from hzck where ( instr(CM,'，' ) = 0 and len(CM)=4 )", treePath(1))
                         GetBcfCysz(New Collection, False)
                     End If
+                    If treePath(1) = "音乐词展" Then TextLockYN = True '选歌前没有要画的词(Word.zj)
                     CxFs = treePath(1)
+                    If CxFs = "音乐词展" AndAlso jb = 1 Then lb = {"儿歌", "中文金曲", "外文金曲"}
                     If CxFs <> "图片词展" AndAlso CxFs <> "音乐词展" Then
                         ReDim jlMj(14, 2) : ReDim ylWz(14, 3) : ReDim WordInfor(16, 4) : ForeImg0 = My.Resources.鸟欢快 : ForeImg = Nothing
                         MjpdNo = 9 : clickJs = 0 : ForeLockYN = False : TextLockYN = False : PartLockYN = (CxFs <> "五词魔方") : WebBrowser1.Visible = False
@@ -143,6 +145,27 @@ Partial Public Class FormNet
                 If CxFs = "记录号" AndAlso jb = 0 Then DrawInfor("", True, Nothing)
             Case "音码", "词义", "清词丽句", "成语接龙"
                 DrawInfor("", True, Nothing)
+                '清词丽句：词句数据中带场景“(背景图-粒子-音序-前景图)”的条目，列名、场景、所配词句
+                If CxFs = "清词丽句" AndAlso ShowMode = "多媒体" AndAlso CjyyArray IsNot Nothing Then
+                    Dim qj() As String = Array.FindAll(CjyyArray, Function(s) InStr(s, ")|") > 0)
+                    ReDim WordInfor(qj.Length - 1, 2)
+                    For i As Integer = 0 To qj.Length - 1
+                        WordInfor(i, 0) = Split(qj(i), "(")(0) : WordInfor(i, 2) = Mid(qj(i), InStr(qj(i), ")|") + 2)
+                        WordInfor(i, 1) = Mid(qj(i), InStr(qj(i), "("), InStr(qj(i), ")|") - InStr(qj(i), "(") + 1)
+                    Next
+                    WriteChToTree(WordInfor)
+                End If
+            Case "图片词展" '词与图轮换：ShowDmt每120帧取下一个词及其图
+                If ShowMode = "多媒体" Then WebBrowser1.Visible = False : timerJs = 120 : TextLockYN = False
+            Case "音乐词展" '歌单：歌曲地址、歌名
+                If jb = 2 AndAlso ShowMode = "多媒体" Then
+                    Dim gd() As String = Split(Replace(ReadWebCode("http://www.musicsite.example/telvivik/musicdata/" & treePath(2) & ".htm", "gb"), vbLf, ""), vbCr)
+                    ReDim WordInfor(gd.Length - 1, 1)
+                    For i As Integer = 0 To gd.Length - 1
+                        WordInfor(i, 0) = "http://www.media-site.example/allmusic/" & gd(i) : WordInfor(i, 1) = IO.Path.GetFileNameWithoutExtension(gd(i))
+                    Next
+                    WriteChToTree(WordInfor)
+                End If
             Case "词目"
                 If jb > 0 Then DrawInfor("", True, Nothing)
             Case "英语"

@@ -3,7 +3,7 @@ Public Class ConfigTests
     Private ReadOnly configFile As String = Path.Combine(Path.GetTempPath(), "telvivik-config-test.xml")
 
     Public Sub New()
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "config.xml"), configFile, True)
+        File.Copy(Path.Combine(Bin, "data", "config.xml"), configFile, True)
     End Sub
 
     <Fact>

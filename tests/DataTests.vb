@@ -1,5 +1,4 @@
 '词库：加密的data\hzck.db经DataSeek解密，用Jet的SQL查询(stubs/OleDb.vb把它交给SQLite)
-Imports Mono.Data.Sqlite
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -15,43 +14,21 @@ Public Class DataTests
         SjkLsWjj = dir & "\"
         Dzlb = New String() {}
         Const cols As String = " (ID integer, PY text, CM text, YM text, CX text, JG text, FL1 text, FL2 text, ZF text, JB integer, FL3 text);"
-        MakeDatabase("hzck", "create table hzck" & cols & "create table cxjg" & cols &
+        MakeDatabase(dir, "hzck", "create table hzck" & cols & "create table cxjg" & cols &
             "insert into hzck (ID, PY, CM, YM) values (1, 'g', '高高兴兴', 'gaogaoxingxing'), (2, 'y', '一心一意', 'yixinyiyi'), (3, 'h', '哈哈哈哈哈', 'hahahahaha'), (40, 'm', '明明白白', 'mingmingbaibai'), (70, 't', '天天向上', 'tiantianxiangshang');" &
             "insert into cxjg (ID) values (99)")
-        MakeDatabase("zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
+        MakeDatabase(dir, "zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
             "insert into zhck values ('apple', 'ˈæpl', '苹果', 'XC'), ('apply', 'əˈplaɪ', '申请', 'G'), ('ape', 'eɪp', '猿', 'X')")
-    End Sub
-
-    '程序的sjkYcl：X.mdb加密成X.db
-    Private Sub MakeDatabase(ByVal name As String, ByVal sql As String)
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "data", name & ".mdb"))
-            cn.Open()
-            Call New SqliteCommand(sql, cn).ExecuteNonQuery()
-        End Using
-        Assert.True(JmjmFile(DirPath & "data\" & name & ".mdb", Sub_Main.YSMM, "in"))
-        File.Move(Path.Combine(dir, "data", name & "mi.mdb"), Path.Combine(dir, "data", name & ".db"))
-        File.Delete(Path.Combine(dir, "data", name & ".mdb"))
     End Sub
 
     Private Function Listed() As IEnumerable(Of String)
         Return MeNet.TreeView2.Nodes.Cast(Of Windows.Forms.TreeNode)().Select(Function(n) n.Text)
     End Function
 
-    '在分类树中选中一条路径，如 叠字\AABB
-    Private Sub SelectPath(ByVal ParamArray texts() As String)
-        Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle) '有窗口句柄才有选中事件
-        MeNet.TreeView1.Nodes.Clear()
-        Dim node = MeNet.TreeView1.Nodes.Add(texts(0))
-        MeNet.TreeView1.SelectedNode = node
-        For Each nodeText In texts.Skip(1)
-            node = node.Nodes.Cast(Of Windows.Forms.TreeNode)().First(Function(n) n.Text = nodeText)
-            MeNet.TreeView1.SelectedNode = node
-        Next
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         Sub_Main.YSMM = oldYsmm
         Directory.Delete(dir, True)
+        FreshMainWindow()
     End Sub
 
     <Fact>

@@ -16,7 +16,7 @@ Public Class GameTests
         SjkLsWjj = dir & "\"
         ShowMode = "多媒体"
         FormNet.xcW = 500 : FormNet.xcH = 384
-        Dim sql As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "site", "data", "hzck.sql"))
+        Dim sql As String = File.ReadAllText(Path.Combine(Bin, "..", "..", "..", "..", "stubs", "site", "data", "hzck.sql"))
         Dzlb = sql.Where(Function(c) c >= "一"c AndAlso c <= "龥"c).Distinct().Select(Function(c) c.ToString()).ToArray()
         Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "data", "hzck.mdb"))
             cn.Open()
@@ -40,13 +40,7 @@ Public Class GameTests
         Sub_Main.YSMM = oldYsmm
         ShowMode = oldMode
         Directory.Delete(dir, True)
-    End Sub
-
-    Private Sub SelectGame(ByVal game As String)
-        Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle) '有窗口句柄才有选中事件
-        MeNet.TreeView1.Nodes.Clear()
-        MeNet.TreeView1.SelectedNode = MeNet.TreeView1.Nodes.Add("娱乐")
-        MeNet.TreeView1.SelectedNode = MeNet.TreeView1.SelectedNode.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = game)
+        FreshMainWindow()
     End Sub
 
     '在面板上点一下：移过去(定手形)、按下、松开，都交给FormNet自己的事件过程
@@ -63,7 +57,7 @@ Public Class GameTests
 
     <Fact>
     Public Sub ChengyuJielongChainsARingFromTheTypedCharacter()
-        SelectGame("成语接龙")
+        SelectPath("娱乐", "成语接龙")
         MeNet.mnuTxtBox.Text = "一h"
         MeNet.mnuSeek.PerformClick()
         Dim chain() As String = CyjlStr.Split(","c) 'DrawCyjl已去掉末尾的逗号
@@ -81,7 +75,7 @@ Public Class GameTests
 
     <Fact>
     Public Sub MingjuPeiduiPairsHalvesAndJudgesTheClickedTile()
-        SelectGame("名句配对")
+        SelectPath("娱乐", "名句配对")
         GetGroupMj("10字句")
         For i As Integer = 0 To 9
             Assert.Contains(FormNet.jlMj(i, 0) & "，" & FormNet.jlMj(i, 1), words)
@@ -101,7 +95,7 @@ Public Class GameTests
 
     <Fact>
     Public Sub WuciMofangBoardHoldsItsHiddenIdiomAndIsSolvedInOrder()
-        SelectGame("五词魔方")
+        SelectPath("娱乐", "五词魔方")
         GetCymf()
         Assert.True(IsIdiom(Word.cm))
         '按原位(列1)摆回：每行一个成语，第fy0字自上而下是隐藏的成语
@@ -121,7 +115,7 @@ Public Class GameTests
 
     <Fact>
     Public Sub XianweiXiangsuiRingIsJudgedClickByClick()
-        SelectGame("衔尾相随")
+        SelectPath("娱乐", "衔尾相随")
         Dim ring = Task.Run(Function() GetXwxsC("衔尾相随")) '找不到环时它会一直重试
         Assert.True(ring.Wait(20000) AndAlso ring.Result)
         Assert.Equal(15, CyjlStr.Length)

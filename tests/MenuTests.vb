@@ -1,5 +1,4 @@
 '菜单的各项：附加(反义词、近义词、网络解释、相似词、同根词)、词条编辑、注册、系统配置、窗口
-Imports Mono.Data.Sqlite
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -12,7 +11,7 @@ Public Class MenuTests
         MeNet.TreeView2.Nodes.Clear()
         Directory.CreateDirectory(Path.Combine(dir, "data"))
         Directory.CreateDirectory(Path.Combine(dir, "tempImg"))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "config.xml"), Path.Combine(dir, "data", "config.xml"))
+        File.Copy(Path.Combine(Bin, "data", "config.xml"), Path.Combine(dir, "data", "config.xml"))
         Sub_Main.YSMM = "abcd1234"
         DirPath = dir & "\"
         SjkLsWjj = dir & "\"
@@ -22,33 +21,18 @@ Public Class MenuTests
         Jqm = "T1"
         Word = Nothing
         Const cols As String = " (ID integer, PY text, CM text, YM text, CX text, JG text, FL1 text, FL2 text, ZF text, JB integer, FL3 text);"
-        MakeDatabase("hzck", "create table hzck" & cols & "create table cxjg" & cols &
+        MakeDatabase(dir, "hzck", "create table hzck" & cols & "create table cxjg" & cols &
             "insert into hzck values (1, 'y', '一心一意', 'yxyy', '形容', '并列', '素质', '常用', '专心', 1, '成语'), (2, 's', '三心二意', 'sxey', '形容', '并列', '素质', '常用', '专心', 5, '成语')," &
             "(3, 'z', '专心致志', 'zxzz', '形容状态表现', '并列动名', '素质意志', '常用－阳性', '专心', 2, '成语'), (4, 'x', '心不在焉', 'xbzy', '形容', '主谓', '素质', '常用', '专心', 4, '成语')")
-        MakeDatabase("hfck", "create table hfck (ID integer, PY text, CY text); insert into hfck values (3, 'zhuān xīn zhì zhì', '把心思全放在上面。')")
-        MakeDatabase("zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
+        MakeDatabase(dir, "hfck", "create table hfck (ID integer, PY text, CY text); insert into hfck values (3, 'zhuān xīn zhì zhì', '把心思全放在上面。')")
+        MakeDatabase(dir, "zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
             "insert into zhck values ('care', '[ke@]', '关心', 'X'), ('cure', '[kjU@]', '治愈', 'C'), ('dare', '[de@]', '敢', 'C'), ('careless', '[ke@l@s]', '粗心的', 'C'), ('less', '[les]', '较少的', 'C')")
-    End Sub
-
-    '程序的sjkYcl：X.mdb加密成X.db
-    Private Sub MakeDatabase(ByVal name As String, ByVal sql As String)
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "data", name & ".mdb"))
-            cn.Open()
-            Call New SqliteCommand(sql, cn).ExecuteNonQuery()
-        End Using
-        Assert.True(JmjmFile(DirPath & "data\" & name & ".mdb", Sub_Main.YSMM, "in"))
-        File.Move(Path.Combine(dir, "data", name & "mi.mdb"), Path.Combine(dir, "data", name & ".db"))
-        File.Delete(Path.Combine(dir, "data", name & ".mdb"))
     End Sub
 
     '像用户那样：左边选查询方式，输入关键字搜索，再在结果中选第 index 条
     Private Sub SearchAndSelect(ByVal way As String, ByVal key As String, ByVal index As Integer)
-        Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle) '有窗口句柄才有选中事件
         Assert.NotEqual(IntPtr.Zero, MeNet.TreeView2.Handle)
-        MeNet.TreeView1.Nodes.Clear()
-        Dim node = MeNet.TreeView1.Nodes.Add(way.Split("\"c)(0))
-        MeNet.TreeView1.SelectedNode = node
-        MeNet.TreeView1.SelectedNode = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = way.Split("\"c)(1))
+        SelectPath(way.Split("\"c))
         MeNet.mnuTxtBox.Text = key
         MeNet.mnuSeek.PerformClick()
         MeNet.TreeView2.SelectedNode = MeNet.TreeView2.Nodes(index)
@@ -64,6 +48,7 @@ Public Class MenuTests
         ShowMode = Nothing
         FormNet.blnStart = False
         Directory.Delete(dir, True)
+        FreshMainWindow()
     End Sub
 
     <Fact>
@@ -115,9 +100,10 @@ Public Class MenuTests
     Public Sub TheTypedCodeIsStoredAndAWrongCodeStaysUnregisteredAtTheNextStart()
         Dim config As String = DirPath & "data\config.xml"
         ModifyXml(config, "显示模式", "title", "多媒体")
-        Dim reg As New FormMain With {.Text = "注册"}
-        reg.TextBox1.Text = "ABC123"
-        Raise(reg.Button1, "OnClick")
+        Using reg As New FormMain With {.Text = "注册"}
+            reg.TextBox1.Text = "ABC123"
+            Raise(reg.Button1, "OnClick")
+        End Using
         Assert.Equal("ABC123", ReadXml(config, "用户注册", "title"))
         NetLinkYN = True
         Raise(MeNet, "OnShown")
@@ -139,8 +125,9 @@ Public Class MenuTests
 
     <Fact>
     Public Sub TheMinimiseItemMinimisesTheWindow()
-        MeNet.mnuZxh.PerformClick()
-        Assert.Equal(FormWindowState.Minimized, MeNet.WindowState)
-        MeNet.WindowState = FormWindowState.Normal
+        Using window As New FormNet '未显示过的窗体：没有窗口管理器时X不记最小化
+            window.mnuZxh.PerformClick()
+            Assert.Equal(FormWindowState.Minimized, window.WindowState)
+        End Using
     End Sub
 End Class

@@ -6,7 +6,6 @@ Imports System.Threading
 Public Class StartTests
     Implements IDisposable
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "telvivik-start-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly bin As String = AppDomain.CurrentDomain.BaseDirectory
     Private program As Process
 
     Public Sub New()

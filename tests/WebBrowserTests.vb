@@ -14,9 +14,9 @@ Public Class WebBrowserTests
     Public Sub PhraseDataReachesCjyyArrayThroughFormMainsHandler()
         Dim txt As String = Path.Combine(Path.GetTempPath(), "汉语对联.txt")
         File.WriteAllText(txt, "春风|秋月" & vbCrLf & "山高|水长")
-        Dim fm As New FormMain
+        Using fm As New FormMain, net As New FormNet
         '替身的类型名在测试里与框架的同名（有歧义），借窗体的字段取一个
-        Dim wb = New FormNet().WebBrowser1
+        Dim wb = net.WebBrowser1
         wb.Name = "myweb"
         fm.Controls.Add(wb)
         AddHandler wb.DocumentCompleted, [Delegate].CreateDelegate(GetType(WebBrowserDocumentCompletedEventHandler), fm, "myWebbrows_DocumentCompleted")
@@ -24,6 +24,7 @@ Public Class WebBrowserTests
         WaitFor(Function() Sub_Main.CjyyArray IsNot Nothing)
         Assert.Equal({"春风|秋月", "山高|水长"}, Sub_Main.CjyyArray)
         Assert.False(fm.Controls.Contains(wb))
+        End Using
     End Sub
 
     <Fact>
