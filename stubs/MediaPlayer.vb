@@ -115,7 +115,6 @@ Namespace WMPLib
     Public Class IWMPSettings
         Private ReadOnly modes As New Dictionary(Of String, Boolean)
         Public Property autoStart As Boolean = True
-        Public Property volume As Integer = 50
         Public Property balance As Integer
         Public Sub setMode(ByVal mode As String, ByVal value As Boolean)
             modes(mode) = value

@@ -31,9 +31,7 @@ Public Class GameTests
                 cmd.ExecuteNonQuery()
             Next
         End Using
-        Assert.True(JmjmFile(DirPath & "data\hzck.mdb", Sub_Main.YSMM, "in"))
-        File.Move(Path.Combine(dir, "data", "hzckmi.mdb"), Path.Combine(dir, "data", "hzck.db"))
-        File.Delete(Path.Combine(dir, "data", "hzck.mdb"))
+        EncryptDatabase(dir, "hzck")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

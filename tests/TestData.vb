@@ -10,6 +10,10 @@ Friend Module TestData
             cn.Open()
             Call New SqliteCommand(sql, cn).ExecuteNonQuery()
         End Using
+        EncryptDatabase(dir, name)
+    End Sub
+
+    Friend Sub EncryptDatabase(ByVal dir As String, ByVal name As String)
         Assert.True(JmjmFile(dir & "\data\" & name & ".mdb", Sub_Main.YSMM, "in"))
         File.Move(Path.Combine(dir, "data", name & "mi.mdb"), Path.Combine(dir, "data", name & ".db"))
         File.Delete(Path.Combine(dir, "data", name & ".mdb"))
