@@ -197,6 +197,7 @@ Partial Public Class FormNet
         End If
         Dim NodeValue() As String = {"清词丽句", "结果库总", "记录号", "音码", "词目", "字数", "句子", "叠字", _
         "词性", "结构", "音韵", "趣味", "词义", "分类", "相对", "娱乐", "英语"}
+        TreeView1.SelectedNode = Nothing
         TreeView1.Nodes.Clear()
         fill_treeleaf(NodeValue, 0)
 

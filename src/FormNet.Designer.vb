@@ -589,7 +589,7 @@ Partial Class FormNet
         'FormNet
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.BackgroundImage = My.Resources.Resources.大界面2
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch

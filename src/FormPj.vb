@@ -30,6 +30,7 @@ Public Class FormPj
     ''' </summary>
     Private Sub Label3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label3.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
 
             Dim lb() As String
@@ -59,6 +60,7 @@ Public Class FormPj
     ''' </summary>
     Private Sub Label4_Click(sender As Object, e As EventArgs) Handles Label4.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
             Dim lb = "主谓,并列,偏正,动宾,补充,其它"
             Dim ar1() As String = lb.Split(",")
@@ -72,6 +74,7 @@ Public Class FormPj
 
     Private Sub Label5_Click(sender As Object, e As EventArgs) Handles Label5.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
             Dim lb() As String
             lb = {"外观", "语言", "能力", "素质", "人生", "情谊", "国政", "文教", "事业", "时空", "事物"}
@@ -89,6 +92,7 @@ Public Class FormPj
     ''' </summary>
     Private Sub Label6_Click(sender As Object, e As EventArgs) Handles Label6.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
             Dim lb() As String
             lb = {"常用－阳性", "常用－中性", "常用－阴性", "少用－阳性", "少用－中性", "少用－阴性"}
@@ -106,6 +110,7 @@ Public Class FormPj
     ''' </summary>
     Private Sub Label7_Click(sender As Object, e As EventArgs) Handles Label7.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
             Dim lb() As String
             lb = {"单字", "词语", "成语", "诗词", "名言", "俗语", "原理", "事件"}
@@ -120,6 +125,7 @@ Public Class FormPj
 
     Private Sub Label8_Click(sender As Object, e As EventArgs) Handles Label8.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
             Dim lb() As String
             lb = {"行为", "品性", "性状", "时空"}
@@ -137,6 +143,7 @@ Public Class FormPj
     ''' </summary>
     Private Sub Label9_Click(sender As Object, e As EventArgs) Handles Label9.Click
         If Len(sender.text) > 2 Then
+            TreeView1.SelectedNode = Nothing
             TreeView1.Nodes.Clear()
             Dim lb() As String
             lb = {"最好", "较好", "中等", "较差", "最差"}

@@ -1336,6 +1336,7 @@ Module ModSub
         MeNet.mnuTxtBox.Width = 100
         MeNet.mnuSeek.Image = Nothing
         MeNet.mnuSeek.Width = 41
+        MeNet.MenuStrip1.PerformLayout() 'Mono改了菜单项宽度不重排
 
         With MeNet.TreeView1
             .Top = 45
@@ -1357,13 +1358,14 @@ Module ModSub
             .Visible = True
         End With
 
+        MeNet.TreeView1.SelectedNode = Nothing
         MeNet.TreeView1.Nodes.Clear()
         fill_treeleaf(New String() {"清词丽句", "结果库总", "记录号", "音码", "词目", "字数", "句子", "叠字", "词性", "结构", "音韵", "趣味", "词义", "分类", "相对", "娱乐", "英语"}, 0)
 
     End Sub
 
     Friend Sub DmtMode()
-        MeNet.Width = MeNet.PanelUp.Right + 7 '即800，字体缩放布局时随面板加宽
+        MeNet.Width = 800
         MeNet.BackgroundImage = My.Resources.大界面2
         Dim Gp As New GraphicsPath
         Gp = DrawYjjx(New Rectangle(0, 0, MeNet.Width, MeNet.Height), 10)
@@ -1376,6 +1378,7 @@ Module ModSub
         MeNet.APlayer.Visible = True
         MeNet.WebBrowser1.Width = MeNet.PanelUp.Width
 
+        MeNet.TreeView2.SelectedNode = Nothing
         MeNet.TreeView2.Nodes.Clear()
         MeNet.TreeView2.Nodes.Add("先在左边列表中选择项目！")
         MeNet.Label1.Visible = False
@@ -1401,6 +1404,7 @@ Module ModSub
             .Navigate("http://www.ourhost.example/telvivik/main.htm")
             .Visible = True
         End With
+        MeNet.TreeView1.SelectedNode = Nothing
         MeNet.TreeView1.Nodes.Clear()
         fill_treeleaf(New String() {"清词丽句", "结果库总", "记录号", "音码", "词目", "字数", "句子", "叠字", "词性", "结构", "音韵", "趣味", "词义", "分类", "相对", "娱乐", "英语"}, 0)
 
@@ -1438,8 +1442,10 @@ Module ModSub
             .Visible = True
         End With
 
+        MeNet.TreeView2.SelectedNode = Nothing
         MeNet.TreeView2.Nodes.Clear()
         MeNet.TreeView2.Nodes.Add("先在左边列表中选择项目！")
+        MeNet.TreeView1.SelectedNode = Nothing
         MeNet.TreeView1.Nodes.Clear()
         fill_treeleaf(New String() {"清词丽句", "结果库总", "记录号", "音码", "词目", "字数", "句子", "叠字", "词性", "结构", "音韵", "趣味", "词义", "分类", "相对", "娱乐", "英语"}, 0)
     End Sub

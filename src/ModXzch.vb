@@ -1310,6 +1310,7 @@ ExitFor:
     End Function
 
     Friend Sub WriteChToTree(ByVal wordInfor(,) As String)
+        MeNet.TreeView2.SelectedNode = Nothing
         MeNet.TreeView2.Nodes.Clear()
         Dim Node1 As TreeNode
         Select Case CxFs

@@ -83,6 +83,7 @@ Public Class MenuTests
         Assert.Equal({"zhuān xīn zhì zhì", "专心致志", "词性:形容状态表现", "结构:并列动名"}, {pj.Label10.Text, pj.Label1.Text, pj.Label3.Text, pj.Label4.Text})
         Raise(pj.Label6, "OnClick")
         pj.TreeView1.SelectedNode = pj.TreeView1.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "少用－中性")
+        Raise(pj.Label3, "OnClick") '换一个属性：清空选项树不改已选的频度
         Assert.Equal("频度:少用－中性", pj.Label6.Text)
         pj.Button1.PerformClick()
         Dim record = File.ReadAllLines(Path.Combine(dir, "data", "yhpj-T1.txt")).Single().Split("+"c)
