@@ -277,9 +277,9 @@ Partial Public Class FormNet
                 For ii As Integer = 0 To tempNodeViewA
                     tempNode = TreeView2.Nodes.Item(ii)
                     tempTextA = tempNode.Text
-                    If Val(tempTextA) = Val(strKey) Then
+                    If IsNumeric(strKey) AndAlso Val(tempTextA) = Val(strKey) Then
                         index = ii
-                    ElseIf InStr(tempTextA, strKey, vbBinaryCompare) > 1 Then
+                    ElseIf InStr(tempTextA, strKey, vbBinaryCompare) > 0 Then
                         index = ii
                     End If
                     If index <> -1 Then Exit For

@@ -171,12 +171,8 @@ Partial Public Class FormNet
             Case "英语"
                 '选中词缀时把它放入文本框
                 If jb = 3 Then DrawInfor(TreeView1.SelectedNode.Text, True, Nothing)
-                If jb = 1 AndAlso treePath(1) = "词汇" OrElse jb = 2 Then DrawInfor("", True, Nothing)
+                If jb = 1 AndAlso treePath(1) = "词汇" Then DrawInfor("", True, Nothing)
         End Select
-        If treePath(0) <> "娱乐" Then
-            mnuPj.Enabled = True : mnuHyyy.Enabled = True : mnuWljs.Enabled = True
-            mnuFyc.Enabled = True : mnuJyc.Enabled = True
-        End If
     End Sub
 
     Private Sub WebBrowser1_Navigated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatedEventArgs) Handles WebBrowser1.Navigated

@@ -124,7 +124,7 @@ Partial Public Class FormNet
             End If
             mnuTgc.Enabled = False
             mnuXsc.Enabled = False
-            If treePath(0) <> "娱乐" Then mnuJyc.Enabled = True : mnuFyc.Enabled = True '选中词条后才可查反义词、近义词
+            If treePath(0) <> "娱乐" Then mnuJyc.Enabled = True : mnuFyc.Enabled = True : mnuPj.Enabled = True : mnuHyyy.Enabled = True : mnuWljs.Enabled = True '选中词条后才可查反义词、近义词，编辑、英译、网络解释
             Label2.Visible = False
             Word.cm = strContent '附加菜单与词条编辑都作用于当前词条
             Select Case ShowMode

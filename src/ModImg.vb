@@ -147,6 +147,7 @@ Module ModImg
         zipPath = DirPath + "image\" + cm + ".tif"
         ' Lets pending window messages run before the blocking file and network work.
         Application.DoEvents()
+        Dim foreLock As Boolean = False '本过程锁定了前景图
         Try
             Try
                 My.Computer.FileSystem.DeleteDirectory(dirImgPath, FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -156,7 +157,7 @@ Module ModImg
             If File.Exists(zipPath) Then
                 File.Delete(zipPath)
             End If
-            ' BackLockYN is raised here and is not lowered on any exit path of this method.
+            ' BackLockYN is raised here and lowered again when this method ends, on every path.
             BackLockYN = True
             Dim backPath As String
             ' The extension is the last four characters of the source path: ".gif" for "x.gif",
@@ -201,8 +202,9 @@ Module ModImg
             ' Comparing a String with Nothing treats Nothing as "", so an empty path also skips
             ' the foreground.
             If ForeLockYN = False AndAlso ForeImgWebPath <> Nothing Then   '//只有完全下载完才能保存
-                ' The flag is still raised when this method returns.
+                ' The flag is lowered again when this method ends.
                 ForeLockYN = True   '锁定： 保证保存的时候不去换新皮
+                foreLock = True
                 Dim forePath As String
                 forePath = dirImgPath + "foreimage" + Right(ForeImgWebPath, 4)
                 '//判断是动态图片还是静态图片
@@ -284,6 +286,9 @@ Module ModImg
             DrawInfor("保存成功!", False, "通")
         Catch ex As Exception
             DrawInfor("保存失败!", False, "失败")
+        Finally
+            BackLockYN = False '保存完解锁，画面照常更新
+            If foreLock Then ForeLockYN = False
         End Try
     End Sub
 #End Region

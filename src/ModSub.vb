@@ -1370,7 +1370,7 @@ Module ModSub
         Dim Gp As New GraphicsPath
         Gp = DrawYjjx(New Rectangle(0, 0, MeNet.Width, MeNet.Height), 10)
         MeNet.Region = New Region(Gp)
-        FormNet.xcW = FormNet.PanelUp.Width
+        FormNet.xcW = MeNet.PanelUp.Width
         MeNet.MenuStrip1.Location = New Point(98, 10)
         MeNet.mnuTxtBox.Width = 310
         MeNet.kcd.Visible = True

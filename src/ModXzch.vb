@@ -371,7 +371,7 @@ ExitFor:
                     curYY0 = Szcy(Idx)
                     If Mid(curYY0, 1, 1) <> curYM0 Then Exit For
                     curYM = Mid(curYY0, 4, 1)
-                    If Bcfsz.Contains(curYM) = True AndAlso collZjz.Contains(curYM) = False Then
+                    If Bcfsz.Contains(curYM) = True AndAlso collZjz.Contains(curYM) = False AndAlso InStr(curZh0, curYY0) = 0 Then '环中的成语各不相同
                         collZjz.Add(curZh0 & curYY0, curYM)
                         ysCollect.Add(curZh0 & curYY0)
                     End If
@@ -398,7 +398,7 @@ ExitFor:
             curYM = Microsoft.VisualBasic.Right(collZjz(Idx1), 1)
             For J = 1 To ysTmp.Count
                 curYY0 = ysTmp(J)
-                If curYM = Mid(curYY0, 1, 1) Then
+                If curYM = Mid(curYY0, 1, 1) AndAlso InStr(collZjz(Idx1), curYY0) = 0 Then
                     fctf0 = True
                     Ysz = collZjz(Idx1) & curYY0
                     Exit For
@@ -597,12 +597,12 @@ ExitFor:
                     ysm0 = Mid(Szcy(i), 1, 4)
                     ysm = Mid(Szcy(i), 5)
                     ' For each character of ysmz, takes the first idiom that has it at column
-                    ' zwsl, is not yet used and shares no character with the idioms already taken,
-                    ' so all 16 tiles differ.
+                    ' zwsl, is not yet used, repeats no character and shares none with the idioms
+                    ' already taken, so all 16 tiles differ.
                     If Mid(ysm0, zwsl, 1) = ysmz(jj) Then
                         If Collect0.IndexOf(ysm0 & ysm) = -1 Then
                             Dim prevChecks() As Char = ysm0.ToCharArray
-                            If ysmufsz.IndexOfAny(prevChecks) = -1 Then
+                            If ysmufsz.IndexOfAny(prevChecks) = -1 AndAlso prevChecks.Distinct().Count() = 4 Then
                                 ysmufsz = ysmufsz & ysm0
                                 Collect0.Add(ysm0 & ysm)
                                 Exit For
@@ -967,6 +967,7 @@ ExitFor:
                 End Select
                 Dim qkCount As Integer
                 QwchCl(GjcLb, ykxk, qkCount)
+                MeNet.mnuTxtBox.Text = "查到的记录数：" & qkCount
                 ' QwchCl fills the tree itself, so the shared query below is skipped.
                 Exit Sub
         End Select
@@ -1419,7 +1420,7 @@ ExitFor:
         Return True
     End Function
 
-    Friend Sub MakeWeb(ByVal strArray() As String, ByVal saveFile As String)
+    Friend Sub MakeWeb(ByVal strArray() As String, ByRef saveFile As String)
         Try
             Dim strWeb As New System.Text.StringBuilder
             strWeb.Append("<html>" & ControlChars.CrLf)
