@@ -119,7 +119,7 @@ Module Site
                     "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
                 Dim headBytes = Encoding.ASCII.GetBytes(head)
                 stream.Write(headBytes, 0, headBytes.Length)
-                If parts(0) <> "HEAD" Then stream.Write(body, 0, body.Length)
+                stream.Write(body, 0, body.Length)
             End Using
         Catch ex As Exception
             Console.WriteLine("site: " & ex.Message)
