@@ -3,7 +3,7 @@
 ' http_proxy, and it answers `GET http://host/path` from the files in www/<host>/<path>, or 404;
 ' the image search (pic.sogou.com/pics) answers from the names of those pictures.
 ' At start it builds the site's data in the program's own formats from the plain text in data/,
-' with the program's own code (DcJmJmZf, ClsZip, JmjmFile).
+' with the program's own code (DcJmJmZf, ClsZip, JmjmFile), in a new temporary folder of its own.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
@@ -48,8 +48,8 @@ Module Site
             Function(l) If(l.Contains("|"), l.Substring(0, l.IndexOf("|") + 1) & DcJmJmZf(l.Substring(l.IndexOf("|") + 1), DcDm.加密, key), l))
         Made(DataHost & "cygs/汉语对联.txt") = Gb2312.GetBytes(String.Join(vbCrLf, phrases))
 
-        Dim work As String = Path.Combine(Path.GetTempPath(), "telvivik-site")
-        If Directory.Exists(work) Then Directory.Delete(work, True)
+        '每次运行用自己的文件夹：同时启动的站点互不干扰
+        Dim work As String = Path.Combine(Path.GetTempPath(), "telvivik-site-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(work)
         Dim home As String = Directory.GetCurrentDirectory()
         For Each db In DataBases
@@ -67,6 +67,7 @@ Module Site
         pack.CreateZip("kysb.zip", "kysb", False, "")
         Made(DataHost & "kysb.rar") = File.ReadAllBytes("kysb.zip")
         Directory.SetCurrentDirectory(home)
+        Directory.Delete(work, True) '数据已在内存(Made)中
         Console.WriteLine("site: data built, " & alphabet.Length & " characters in ckdz.db")
     End Sub
 
