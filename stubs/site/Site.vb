@@ -1,7 +1,8 @@
 ' Stand-in for the program's web sites (www.wordsite.example, www.baidu.com and the other hosts
 ' the program names). A small HTTP proxy server on 127.0.0.1: the program reaches it through
 ' http_proxy, and it answers `GET http://host/path` from the files in www/<host>/<path>, or 404;
-' the image search (pic.sogou.com/pics) answers from the names of those pictures.
+' the image search (pic.sogou.com/pics) lists all the site's .jpg pictures, those whose names
+' hold more of the query's characters first, and says 未找到任何有关 only for an empty query.
 ' At start it builds the site's data in the program's own formats from the plain text in data/,
 ' with the program's own code (DcJmJmZf, ClsZip, JmjmFile), in a new temporary folder of its own.
 Imports System.Net
@@ -139,13 +140,16 @@ Module Site
         Return IO.File.ReadAllBytes(file)
     End Function
 
-    '搜图：名字含查询(GB2312编码)各词的站内jpg图片，每张一项 thumbUrl；一张没有则说未找到任何有关
+    '搜图：站内全部jpg图片，按名字含查询(GB2312编码)的不同字数从多到少排列(同数按名字)，每张一项 thumbUrl；
+    '查询为空才说未找到任何有关
     Private Function SeekImages(ByVal url As Uri) As Byte()
-        Dim words As String() = If(Web.HttpUtility.ParseQueryString(url.Query, Gb2312)("query"), "").Split(" "c)
+        Dim query As String = If(Web.HttpUtility.ParseQueryString(url.Query, Gb2312)("query"), "")
+        Dim chars = query.Replace(" ", "").ToLower().Distinct().ToArray()
+        If chars.Length = 0 Then Return Gb2312.GetBytes("<html><body>未找到任何有关" & query & "的图片</body></html>")
         Dim found = From f In Directory.GetFiles("www", "*.jpg", SearchOption.AllDirectories)
-                    Where words.All(Function(w) Path.GetFileName(f).IndexOf(w, StringComparison.OrdinalIgnoreCase) >= 0)
+                    Let name = Path.GetFileName(f)
+                    Order By chars.Count(Function(c) name.ToLower().Contains(c)) Descending, name
                     Select "{""thumbUrl"":""http://" & f.Substring(4) & """}"
-        If Not found.Any() Then Return Gb2312.GetBytes("<html><body>未找到任何有关" & String.Join(" ", words) & "的图片</body></html>")
         Return Gb2312.GetBytes("<html><body><script>var items=[" & String.Join(",", found) & "];</script></body></html>")
     End Function
 
