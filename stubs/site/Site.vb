@@ -2,7 +2,8 @@
 ' the program names). A small HTTP proxy server on 127.0.0.1: the program reaches it through
 ' http_proxy, and it answers `GET http://host/path` from the files in www/<host>/<path>, or 404;
 ' the image search (pic.sogou.com/pics) lists all the site's .jpg pictures, those whose names
-' hold more of the query's characters first, and says 未找到任何有关 only for an empty query.
+' hold more of the query's characters first, and says 未找到任何有关 only for an empty query;
+' every song of the music lists has a blank placeholder score (www.musicsite.example/telvivik/yp/).
 ' At start it builds the site's data in the program's own formats from the plain text in data/,
 ' with the program's own code (DcJmJmZf, ClsZip, JmjmFile), in a new temporary folder of its own.
 Imports System.Net
