@@ -1,9 +1,11 @@
 ' Stand-in for the program's web sites (www.wordsite.example, www.baidu.com and the other hosts
 ' the program names). A small HTTP proxy server on 127.0.0.1: the program reaches it through
 ' http_proxy, and it answers `GET http://host/path` from the files in www/<host>/<path>, or 404;
-' the image search (pic.sogou.com/pics) answers from the names of those pictures.
+' the image search (pic.sogou.com/pics) lists all the site's .jpg pictures, those whose names
+' hold more of the query's characters first, and says 未找到任何有关 only for an empty query;
+' every song of the music lists has a blank placeholder score (www.musicsite.example/telvivik/yp/).
 ' At start it builds the site's data in the program's own formats from the plain text in data/,
-' with the program's own code (DcJmJmZf, ClsZip, JmjmFile).
+' with the program's own code (DcJmJmZf, ClsZip, JmjmFile), in a new temporary folder of its own.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
@@ -48,8 +50,8 @@ Module Site
             Function(l) If(l.Contains("|"), l.Substring(0, l.IndexOf("|") + 1) & DcJmJmZf(l.Substring(l.IndexOf("|") + 1), DcDm.加密, key), l))
         Made(DataHost & "cygs/汉语对联.txt") = Gb2312.GetBytes(String.Join(vbCrLf, phrases))
 
-        Dim work As String = Path.Combine(Path.GetTempPath(), "telvivik-site")
-        If Directory.Exists(work) Then Directory.Delete(work, True)
+        '每次运行用自己的文件夹：同时启动的站点互不干扰
+        Dim work As String = Path.Combine(Path.GetTempPath(), "telvivik-site-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(work)
         Dim home As String = Directory.GetCurrentDirectory()
         For Each db In DataBases
@@ -67,6 +69,7 @@ Module Site
         pack.CreateZip("kysb.zip", "kysb", False, "")
         Made(DataHost & "kysb.rar") = File.ReadAllBytes("kysb.zip")
         Directory.SetCurrentDirectory(home)
+        Directory.Delete(work, True) '数据已在内存(Made)中
         Console.WriteLine("site: data built, " & alphabet.Length & " characters in ckdz.db")
     End Sub
 
@@ -119,7 +122,7 @@ Module Site
                     "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
                 Dim headBytes = Encoding.ASCII.GetBytes(head)
                 stream.Write(headBytes, 0, headBytes.Length)
-                If parts(0) <> "HEAD" Then stream.Write(body, 0, body.Length)
+                stream.Write(body, 0, body.Length)
             End Using
         Catch ex As Exception
             Console.WriteLine("site: " & ex.Message)
@@ -138,13 +141,16 @@ Module Site
         Return IO.File.ReadAllBytes(file)
     End Function
 
-    '搜图：名字含查询(GB2312编码)各词的站内jpg图片，每张一项 thumbUrl；一张没有则说未找到任何有关
+    '搜图：站内全部jpg图片，按名字含查询(GB2312编码)的不同字数从多到少排列(同数按名字)，每张一项 thumbUrl；
+    '查询为空才说未找到任何有关
     Private Function SeekImages(ByVal url As Uri) As Byte()
-        Dim words As String() = If(Web.HttpUtility.ParseQueryString(url.Query, Gb2312)("query"), "").Split(" "c)
+        Dim query As String = If(Web.HttpUtility.ParseQueryString(url.Query, Gb2312)("query"), "")
+        Dim chars = query.Replace(" ", "").ToLower().Distinct().ToArray()
+        If chars.Length = 0 Then Return Gb2312.GetBytes("<html><body>未找到任何有关" & query & "的图片</body></html>")
         Dim found = From f In Directory.GetFiles("www", "*.jpg", SearchOption.AllDirectories)
-                    Where words.All(Function(w) Path.GetFileName(f).IndexOf(w, StringComparison.OrdinalIgnoreCase) >= 0)
+                    Let name = Path.GetFileName(f)
+                    Order By chars.Count(Function(c) name.ToLower().Contains(c)) Descending, name
                     Select "{""thumbUrl"":""http://" & f.Substring(4) & """}"
-        If Not found.Any() Then Return Gb2312.GetBytes("<html><body>未找到任何有关" & String.Join(" ", words) & "的图片</body></html>")
         Return Gb2312.GetBytes("<html><body><script>var items=[" & String.Join(",", found) & "];</script></body></html>")
     End Function
 
