@@ -94,7 +94,10 @@ Public Class GameTests
     <Fact>
     Public Sub WuciMofangBoardHoldsItsHiddenIdiomAndIsSolvedInOrder()
         SelectPath("娱乐", "五词魔方")
-        GetCymf()
+        For deal As Integer = 1 To 30 '16块各不相同，才能只按字判胜
+            GetCymf()
+            Assert.Equal(16, Enumerable.Range(0, 16).Select(Function(i) WordInfor(i, 0)).Distinct().Count())
+        Next
         Assert.True(IsIdiom(Word.cm))
         '按原位(列1)摆回：每行一个成语，第fy0字自上而下是隐藏的成语
         Dim board = Enumerable.Range(0, 16).Select(Function(i) {WordInfor(i, 0), WordInfor(i, 1), WordInfor(i, 2)}).OrderBy(Function(t) CInt(t(1))).ToArray()
@@ -114,8 +117,11 @@ Public Class GameTests
     <Fact>
     Public Sub XianweiXiangsuiRingIsJudgedClickByClick()
         SelectPath("娱乐", "衔尾相随")
-        Dim ring = Task.Run(Function() GetXwxsC("衔尾相随")) '找不到环时它会一直重试
-        Assert.True(ring.Wait(20000) AndAlso ring.Result)
+        For deal As Integer = 1 To 30 '环中五个成语各不相同，查看才列得出五个
+            Dim ring = Task.Run(Function() GetXwxsC("衔尾相随")) '找不到环时它会一直重试
+            Assert.True(ring.Wait(20000) AndAlso ring.Result)
+            Assert.Equal(5, Enumerable.Range(0, 5).Select(Function(k) CyjlStr.Substring(k * 3, 3)).Distinct().Count())
+        Next
         Assert.Equal(15, CyjlStr.Length)
         For k As Integer = 0 To 4 '五个成语，每个的末字是下一个的首字，最后一个接回第一个
             Assert.True(IsIdiom(CyjlStr.Substring(k * 3, 3) & CyjlStr((k * 3 + 3) Mod 15)))

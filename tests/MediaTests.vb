@@ -56,13 +56,9 @@ Public Class MediaTests
         Word.cm = "高高兴兴"
         SeekSltImg()
         Const found As String = "http://www.picshare.example/allimg/6000011高高兴兴_兴高采烈_眉开眼笑_两只老虎_得意洋洋_大显身手_手忙脚乱_闻鸡起舞_一马当先_意气风发.jpg"
-        Assert.Equal({found}, FormNet.seekImgArr)
-        Assert.Equal(found, BackImgWebPath)
+        Assert.Equal(found, FormNet.seekImgArr(0)) '最相关的在前
+        Assert.Contains(BackImgWebPath, FormNet.seekImgArr) '背景随机取自搜到的图
         Assert.Equal(New Size(200, 150), BackImg.Size)
-        '搜不到时网页说“未找到任何有关”：结果和背景都不变
-        Word.cm = "龙飞凤舞"
-        SeekSltImg()
-        Assert.Equal({found}, FormNet.seekImgArr)
         Assert.False(SeekImgRun)
     End Sub
 

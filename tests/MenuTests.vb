@@ -53,6 +53,8 @@ Public Class MenuTests
 
     <Fact>
     Public Sub AntonymAndSynonymLinesJoinTheSelectedChineseEntry()
+        SelectPath("词目")
+        Assert.DoesNotContain(True, {MeNet.mnuFyc, MeNet.mnuJyc, MeNet.mnuPj, MeNet.mnuHyyy, MeNet.mnuWljs}.Select(Function(m) m.Enabled)) '选中结果前不可用
         SearchAndSelect("词目\包含某字", "心", 2)
         Assert.Equal("专心致志", Word.cm)
         MeNet.mnuFyc.PerformClick()
@@ -117,11 +119,12 @@ Public Class MenuTests
     <Fact>
     Public Sub ChoosingADisplayModeSwitchesTheWindowAndWritesIt()
         FormNet.blnStart = True
-        For Each mode In {"纯文本", "最简式"}
+        For Each mode In {"多媒体", "纯文本", "最简式"}
             MeNet.设置显示模式.SelectedItem = mode
         Next
         Assert.Equal(290, MeNet.Width)
         Assert.Equal("最简式", ReadXml(DirPath & "data\config.xml", "显示模式", "title"))
+        Assert.Equal("False", ReadXml(DirPath & "data\config.xml", "音乐飘移", "title")) '别的选项不变
     End Sub
 
     <Fact>
