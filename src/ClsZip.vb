@@ -2,6 +2,11 @@ Imports System.IO
 Imports ICSharpCode.SharpZipLib.Zip
 Imports ICSharpCode.SharpZipLib.Core
 Public Class ClsZip
+    ''' <summary>
+    ''' The ANSI API fills a caller-supplied buffer and returns the length of the short path, or 0
+    ''' on failure.
+    ''' </summary>
+    Private Declare Function GetShortPathName Lib "kernel32.dll" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
 
     ''' <summary>
     ''' 压缩文件夹

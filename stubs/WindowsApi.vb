@@ -38,15 +38,6 @@ Partial Module ModFunction
     End Function
 End Module
 
-Partial Public Class ClsZip
-    '此系统无短文件名：存在的路径即其短名
-    Private Shared Function GetShortPathName(ByVal lpszLongPath As String, ByRef lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
-        If Not (IO.File.Exists(lpszLongPath) OrElse IO.Directory.Exists(lpszLongPath)) OrElse lpszLongPath.Length > cchBuffer Then Return 0
-        lpszShortPath = lpszLongPath
-        Return lpszLongPath.Length
-    End Function
-End Class
-
 Public Class API
     '整个屏幕的设备上下文
     Public Shared Function GetDC(ByVal hwnd As Integer) As IntPtr
