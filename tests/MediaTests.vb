@@ -43,8 +43,6 @@ Public Class MediaTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        FormNet.dmtRun = False
-        Threading.Thread.Sleep(300) '动画线程画完这一帧就退出
         CjyyArray = Nothing : ShowMode = Nothing : NetLinkYN = False : MeNet.APlayer.URL = Nothing
         Directory.Delete(dir, True)
         FreshMainWindow()
@@ -124,6 +122,35 @@ Public Class MediaTests
         Dim colours = From x In Enumerable.Range(0, 150) From y In Enumerable.Range(0, 150) Select shot.GetPixel(x, y)
         Assert.True(colours.Count(Function(c) c.ToArgb() = Color.Navy.ToArgb()) > 150 * 150 / 2)
         Assert.Contains(colours, Function(c) c.B > 200 AndAlso c.R > 150) '雪花
+    End Sub
+
+    <Fact>
+    Public Sub PictureAndMusicShowsStartFromTheirEntertainmentNodes()
+        Directory.CreateDirectory(Path.Combine(dir, "data"))
+        File.WriteAllText(Path.Combine(dir, "data", "ckdz.db"), "一")
+        File.Copy(Path.Combine(Bin, "data", "config.xml"), Path.Combine(dir, "data", "config.xml"))
+        SjkLsWjj = dir & "\" : Dzlb = {"高", "兴"} : Sub_Main.YSMM = "abcd1234" '数据密钥：8个字符
+        MakeDatabase(dir, "hzck", "create table hzck (CM text, ID integer); insert into hzck values ('" & DcJmJmZf("高高兴兴", DcDm.加密, YSMM) & "', 1)")
+        MakeDatabase(dir, "hfck", "create table hfck (ID integer, CY text); insert into hfck values (1, '非常高兴。')")
+        Cznr = "中文词语" : stwz = "sogou.com" : Word = Nothing : BackImgWebPath = Nothing
+        MeNet.Show()
+        ShowMode = "多媒体"
+        DmtMode()
+        '图片词展：动画线程每120帧取下一个词及其图
+        SelectPath("娱乐", "图片词展")
+        Dim endTime As Date = Now.AddSeconds(15)
+        While Not (Word.cm = "高高兴兴" AndAlso BackImgWebPath IsNot Nothing AndAlso Not SeekImgRun) AndAlso Now < endTime
+            Application.DoEvents()
+        End While
+        Assert.Equal("非常高兴。", Word.cy)
+        Assert.Contains(BackImgWebPath, FormNet.seekImgArr)
+        '音乐词展：选歌单列出歌曲，选歌就播放
+        SelectPath("娱乐", "音乐词展", "儿歌")
+        Assert.Equal({"两只老虎", "咏鹅"}, MeNet.TreeView2.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        MeNet.TreeView2.SelectedNode = MeNet.TreeView2.Nodes(0)
+        Assert.Equal("http://www.media-site.example/allmusic/两只老虎.mp3", MeNet.APlayer.URL)
+        Assert.Equal("两只老虎", Word.cm)
+        MeNet.Hide()
     End Sub
 
     <Fact>

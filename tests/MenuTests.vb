@@ -1,4 +1,5 @@
-'菜单的各项：附加(反义词、近义词、网络解释、相似词、同根词)、词条编辑、注册、系统配置、窗口
+'菜单的各项：词条详情(复制、朗读)、附加(反义词、近义词、网络解释、相似词、同根词)、词条编辑、关于、注册、系统配置、窗口
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -63,6 +64,52 @@ Public Class MenuTests
         Assert.EndsWith(vbCrLf & "【反义词】：" & vbCrLf & "心不在焉" & vbCrLf & "【近义词】：" & vbCrLf & "一心一意、专心致志", MeNet.Label1.Text)
         MeNet.mnuWljs.PerformClick()
         Assert.Equal("未注册时用IE人工搜索！", MeNet.mnuTxtBox.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ASelectedEntryShowsPinyinMeaningAndExamplesToCopyAndHear()
+        CjyyArray = {"专心致志|专心致志：他学习专心致志。"}
+        SearchAndSelect("词目\包含某字", "心", 2)
+        Assert.Contains("zhuān xīn zhì zhì", MeNet.Label1.Text)
+        Assert.Contains("把心思全放在上面。", MeNet.Label1.Text)
+        Assert.Contains("专心致志：他学习专心致志。", MeNet.Label1.Text) '用例来自词句数据
+        MeNet.复制解释.PerformClick()
+        Assert.Equal(MeNet.Label1.Text, Clipboard.GetText())
+        Dim heard As New StringWriter, out As TextWriter = Console.Out
+        Console.SetOut(heard) '语音替身把所读的写到控制台
+        Raise(MeNet.Label2, "OnClick")
+        Console.SetOut(out)
+        Assert.Contains("SpVoice.Speak: 专心致志", heard.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub AboutSaysTheCopyIsNotRegistered()
+        File.WriteAllText(Path.Combine(dir, "data", "ckdz.db"), "一") '主窗体载入要它
+        MeNet.Show()
+        Dim about As Bitmap = Nothing
+        Dim look As New Timer With {.Interval = 100} '关于是模式窗体：显示后取其画面再关掉
+        AddHandler look.Tick,
+            Sub()
+                Dim shown As FormMain = Application.OpenForms.OfType(Of FormMain)().FirstOrDefault(Function(f) f.Text = "关于清词丽句")
+                If shown Is Nothing Then Return
+                look.Stop()
+                about = New Bitmap(shown.Width, shown.Height)
+                shown.DrawToBitmap(about, New Rectangle(Point.Empty, shown.Size))
+                shown.Close()
+            End Sub
+        look.Start()
+        MeNet.mnuAbout.PerformClick()
+        MeNet.Hide()
+        Dim line As New Rectangle(75, 30, 130, 30)
+        For Each regLine In {"暂未注册！", "已注册！"}
+            Dim expected As New Bitmap(about.Width, about.Height)
+            Using g As Graphics = Graphics.FromImage(expected)
+                g.Clear(about.GetPixel(line.Left, line.Top))
+                g.DrawString(regLine, New Font("宋体", 14), Brushes.Red, 80, 35)
+            End Using
+            Dim same As Boolean = Enumerable.Range(line.Left, line.Width).All(Function(x) Enumerable.Range(line.Top, line.Height).All(Function(y) expected.GetPixel(x, y) = about.GetPixel(x, y)))
+            Assert.Equal(regLine = "暂未注册！", same)
+        Next
     End Sub
 
     <Fact>

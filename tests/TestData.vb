@@ -19,8 +19,14 @@ Friend Module TestData
         File.Delete(Path.Combine(dir, "data", name & ".mdb"))
     End Sub
 
-    '测试用过的主窗体(有了窗口句柄)换成新的：Mono在退出时终结没有释放的窗体会出错
+    '测试用过的主窗体(有了窗口句柄)换成新的：Mono在退出时终结没有释放的窗体会出错。
+    '先停动画线程(它画完这一帧就退出)，等搜图线程取完背景图，免得它们改下一个测试的画面
     Friend Sub FreshMainWindow()
+        FormNet.dmtRun = False
+        Dim endTime As Date = Now.AddSeconds(10)
+        Do
+            Threading.Thread.Sleep(300)
+        Loop While SeekImgRun AndAlso Now < endTime
         MeNet.Dispose()
         MeNet = New FormNet
     End Sub

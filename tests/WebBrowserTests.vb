@@ -1,7 +1,12 @@
-'网页（WebBrowser 替身）：启动时的词句数据，页面链接的点击
+'网页（WebBrowser 替身）：启动时经站点取的词句数据，页面链接的点击
 Imports System.Windows.Forms
 
 Public Class WebBrowserTests
+    Implements IClassFixture(Of SiteFixture)
+
+    Public Sub New(ByVal site As SiteFixture)
+    End Sub
+
     '网页在界面线程随后载入：处理消息直到条件成立
     Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
         Dim endTime As Date = Now.AddSeconds(10)
@@ -10,21 +15,30 @@ Public Class WebBrowserTests
         End While
     End Sub
 
+    '启动：启动画面FormMain显示后(Shown)查网、读版本文件、下载补充文件和词句数据，再显示主窗体
     <Fact>
-    Public Sub PhraseDataReachesCjyyArrayThroughFormMainsHandler()
-        Dim txt As String = Path.Combine(Path.GetTempPath(), "汉语对联.txt")
-        File.WriteAllText(txt, "春风|秋月" & vbCrLf & "山高|水长")
-        Using fm As New FormMain, net As New FormNet
-        '替身的类型名在测试里与框架的同名（有歧义），借窗体的字段取一个
-        Dim wb = net.WebBrowser1
-        wb.Name = "myweb"
-        fm.Controls.Add(wb)
-        AddHandler wb.DocumentCompleted, [Delegate].CreateDelegate(GetType(WebBrowserDocumentCompletedEventHandler), fm, "myWebbrows_DocumentCompleted")
-        wb.Navigate(txt)
-        WaitFor(Function() Sub_Main.CjyyArray IsNot Nothing)
-        Assert.Equal({"春风|秋月", "山高|水长"}, Sub_Main.CjyyArray)
-        Assert.False(fm.Controls.Contains(wb))
+    Public Sub TheSplashReadsTheSiteThenShowsTheCategoriesAndLoadsThePhraseData()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "telvivik-start-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(folder, "data"))
+        Directory.CreateDirectory(Path.Combine(folder, "image"))
+        Directory.CreateDirectory(Path.Combine(folder, "tempImg"))
+        Dim config As String = Path.Combine(folder, "data", "config.xml")
+        File.Copy(Path.Combine(Bin, "data", "config.xml"), config)
+        ModifyXml(config, "数据库标签", "title", "2") '与站点的数据库版本相同：不问更新
+        Dim oldYsmm As String = Sub_Main.YSMM
+        DirPath = folder & "\" : CjyyArray = Nothing
+        Using splash As New FormMain
+            splash.Show()
+            WaitFor(Function() Sub_Main.MeNet.Visible AndAlso Sub_Main.CjyyArray IsNot Nothing)
+            Assert.False(splash.Visible)
         End Using
+        Assert.Equal("Kd7Wq2Zm", Sub_Main.YSMM) '版本文件第二行的前8个字符
+        Assert.Equal(17, Sub_Main.MeNet.TreeView1.Nodes.Count)
+        Assert.Contains(Sub_Main.CjyyArray, Function(l) l.StartsWith("一心一意|"))
+        Assert.True(File.Exists(Path.Combine(folder, "data", "ckdz.db")) AndAlso File.Exists(Path.Combine(folder, "data", "fyzb.db")))
+        Sub_Main.YSMM = oldYsmm : CjyyArray = Nothing : NetLinkYN = False
+        FreshMainWindow()
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
