@@ -27,13 +27,40 @@ Public Class StartTests
         program = Process.Start(start)
     End Sub
 
-    '等程序弹出标题为 title 的消息框
-    Private Sub WaitForMessage(ByVal title As String)
-        Dim seen As String = "until for w in $(xdotool search --onlyvisible --name .); do xdotool getwindowname $w; done | grep -qx " & title & "; do sleep 0.5; done"
-        Using search = Process.Start(New ProcessStartInfo("timeout", "60 sh -c '" & seen & "'") With {.UseShellExecute = False})
+    '标题为 title 的窗口：等它出现，返回其窗口号
+    Private Shared Function WindowNamed(ByVal title As String) As String
+        Dim find As String = "until for w in $(xdotool search --onlyvisible --name .); do [ ""$(xdotool getwindowname $w)"" = " & title & " ] && echo $w && exit; done | grep .; do sleep 0.5; done"
+        Using search = Process.Start(New ProcessStartInfo("timeout", "60 sh -c '" & find & "'") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim id As String = search.StandardOutput.ReadToEnd().Trim()
             search.WaitForExit()
             Assert.Equal(0, search.ExitCode)
+            Return id
         End Using
+    End Function
+
+    '窗口的画面(消息框没有标题栏，只有图标、文字和按钮)
+    Private Shared Function Shot(ByVal id As String) As Drawing.Bitmap
+        Threading.Thread.Sleep(500) '等它画完
+        Using geometry = Process.Start(New ProcessStartInfo("xdotool", "getwindowgeometry --shell " & id) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim v = geometry.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Split("="c)).ToDictionary(Function(p) p(0), Function(p) CInt(p(1)))
+            Dim image As New Drawing.Bitmap(v("WIDTH"), v("HEIGHT"))
+            Drawing.Graphics.FromImage(image).CopyFromScreen(v("X"), v("Y"), 0, 0, image.Size)
+            Return image
+        End Using
+    End Function
+
+    '等程序弹出标题为 title 的消息框，其画面在按钮之上要与测试自己弹出的同样的消息框(message, style)相同：认出是哪一项检查
+    Private Sub WaitForMessage(ByVal title As String, ByVal message As String, ByVal style As MsgBoxStyle)
+        Dim programs As String = WindowNamed(title)
+        Dim seen As Drawing.Bitmap = Shot(programs)
+        Dim reference As New Thread(Sub() MsgBox(message, style, "参照")) With {.IsBackground = True}
+        reference.Start()
+        Dim ours As String = WindowNamed("参照")
+        Dim expected As Drawing.Bitmap = Shot(ours)
+        Process.Start("xdotool", "windowfocus --sync " & ours & " key Return").WaitForExit()
+        Process.Start("xdotool", "windowfocus --sync " & programs).WaitForExit()
+        Assert.Equal(expected.Size, seen.Size)
+        Assert.True(Enumerable.Range(0, seen.Width).All(Function(x) Enumerable.Range(0, seen.Height - 45).All(Function(y) seen.GetPixel(x, y) = expected.GetPixel(x, y))))
     End Sub
 
     '按回车关掉消息框后，程序应自行结束
@@ -45,7 +72,7 @@ Public Class StartTests
     <Fact>
     Public Sub WithoutConfigXmlItSaysSoAndEnds()
         StartProgram(9)
-        WaitForMessage("友情提示")
+        WaitForMessage("友情提示", "配置文件【config.xml】损坏，请重新安装！", MsgBoxStyle.Information)
         AnswerAndSeeItEnd()
     End Sub
 
@@ -58,7 +85,7 @@ Public Class StartTests
         Dim port As Integer = CType(closed.LocalEndpoint, IPEndPoint).Port
         closed.Stop()
         StartProgram(port)
-        WaitForMessage("提示")
+        WaitForMessage("提示", "网络可能不通，请检查网络！", 32)
         AnswerAndSeeItEnd()
         Assert.Equal(config, File.ReadAllText(Path.Combine(folder, "data", "config.xml")))
     End Sub
@@ -88,7 +115,7 @@ Public Class StartTests
         server.Start()
         StartProgram(CType(site.LocalEndpoint, IPEndPoint).Port)
         '数据库版本 3 高于本地的 1：问是否更新。之前已把名单中的本机机器码写回 用户注册
-        WaitForMessage("提示")
+        WaitForMessage("提示", "数据库有新数据，是否马上更新？" & vbCrLf & "若此次不升级或升级失败，你还可以选择手工升级！", vbYesNo Or vbDefaultButton1)
         site.Stop()
         Assert.Equal(GetMachineId(), ReadXml(Path.Combine(folder, "data", "config.xml"), "用户注册", "title"))
     End Sub
