@@ -106,8 +106,7 @@ Public Class MediaTests
         Directory.CreateDirectory(Path.Combine(dir, "data"))
         File.WriteAllText(Path.Combine(dir, "data", "ckdz.db"), "一")
         File.Copy(Path.Combine(Bin, "data", "config.xml"), Path.Combine(dir, "data", "config.xml"))
-        MeNet.Show()
-        Application.DoEvents()
+        ShowMainWindow()
         CxFs = "叠字" : Word.cy = Nothing
         DmtMode()
         MeNet.WebBrowser1.Visible = False
@@ -133,7 +132,7 @@ Public Class MediaTests
         MakeDatabase(dir, "hzck", "create table hzck (CM text, ID integer); insert into hzck values ('" & DcJmJmZf("高高兴兴", DcDm.加密, YSMM) & "', 1)")
         MakeDatabase(dir, "hfck", "create table hfck (ID integer, CY text); insert into hfck values (1, '非常高兴。')")
         Cznr = "中文词语" : stwz = "sogou.com" : Word = Nothing : BackImgWebPath = Nothing
-        MeNet.Show()
+        ShowMainWindow()
         ShowMode = "多媒体"
         DmtMode()
         '图片词展：动画线程每120帧取下一个词及其图

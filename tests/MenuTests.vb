@@ -85,7 +85,7 @@ Public Class MenuTests
     <Fact>
     Public Sub AboutSaysTheCopyIsNotRegistered()
         File.WriteAllText(Path.Combine(dir, "data", "ckdz.db"), "一") '主窗体载入要它
-        MeNet.Show()
+        ShowMainWindow()
         Dim about As Bitmap = Nothing
         Dim look As New Timer With {.Interval = 100} '关于是模式窗体：显示后取其画面再关掉
         AddHandler look.Tick,

@@ -31,6 +31,16 @@ Friend Module TestData
         MeNet = New FormNet
     End Sub
 
+    '显示主窗体，等它的Shown(读配置、定显示模式)做完：之后设的模式不再被它改掉
+    Friend Sub ShowMainWindow()
+        ShowMode = Nothing
+        MeNet.Show()
+        Dim endTime As Date = Now.AddSeconds(10)
+        While ShowMode Is Nothing AndAlso Now < endTime
+            Application.DoEvents()
+        End While
+    End Sub
+
     '像用户那样逐级点选，如 叠字、AABB
     Friend Sub SelectPath(ByVal ParamArray texts() As String)
         Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle) '有窗口句柄才有选中事件
