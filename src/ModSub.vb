@@ -1336,7 +1336,6 @@ Module ModSub
         MeNet.mnuTxtBox.Width = 100
         MeNet.mnuSeek.Image = Nothing
         MeNet.mnuSeek.Width = 41
-        MeNet.MenuStrip1.PerformLayout() 'Mono改了菜单项宽度不重排
 
         With MeNet.TreeView1
             .Top = 45
