@@ -171,7 +171,7 @@ Partial Public Class FormNet
             Case "英语"
                 '选中词缀时把它放入文本框
                 If jb = 3 Then DrawInfor(TreeView1.SelectedNode.Text, True, Nothing)
-                If jb = 1 AndAlso treePath(1) = "词汇" Then DrawInfor("", True, Nothing)
+                If jb = 1 AndAlso treePath(1) = "词汇" OrElse jb = 2 Then DrawInfor("", True, Nothing)
         End Select
     End Sub
 

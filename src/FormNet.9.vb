@@ -451,7 +451,7 @@ Partial Public Class FormNet
                     If CxFs = "英语" Then
                         mnuTgc.Enabled = True : mnuXsc.Enabled = True
                         Select Case TreeView1.SelectedNode.Parent.Text
-                            Case "前缀", "后缀", "词根"
+                            Case "前缀", "后缀", "词根", "词缀" '词缀的各级下搜到的都是词缀及其意义两列
                                 Dim strYyzWz As String = WordInfor(I, 0)
                                 Dim strMmWz As String = WordInfor(I, 1)
                                 strMm &= vbCrLf & Vbcrlf & Space(4) & strYyzWz
