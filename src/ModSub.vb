@@ -1364,7 +1364,7 @@ Module ModSub
     End Sub
 
     Friend Sub DmtMode()
-        MeNet.Width = 800
+        MeNet.Width = MeNet.PanelUp.Right + 7 '即800，字体缩放布局时随面板加宽
         MeNet.BackgroundImage = My.Resources.大界面2
         Dim Gp As New GraphicsPath
         Gp = DrawYjjx(New Rectangle(0, 0, MeNet.Width, MeNet.Height), 10)
