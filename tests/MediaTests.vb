@@ -137,10 +137,7 @@ Public Class MediaTests
         DmtMode()
         '图片词展：动画线程每120帧取下一个词及其图
         SelectPath("娱乐", "图片词展")
-        Dim endTime As Date = Now.AddSeconds(15)
-        While Not (Word.cm = "高高兴兴" AndAlso BackImgWebPath IsNot Nothing AndAlso Not SeekImgRun) AndAlso Now < endTime
-            Application.DoEvents()
-        End While
+        WaitFor(Function() Word.cm = "高高兴兴" AndAlso BackImgWebPath IsNot Nothing AndAlso Not SeekImgRun, 15)
         Assert.Equal("非常高兴。", Word.cy)
         Assert.Contains(BackImgWebPath, FormNet.seekImgArr)
         '音乐词展：选歌单列出歌曲，选歌就播放

@@ -31,14 +31,19 @@ Friend Module TestData
         MeNet = New FormNet
     End Sub
 
+    '网页、窗体事件在界面线程随后发生：处理消息直到条件成立(至多 seconds 秒)
+    Friend Sub WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 10)
+        Dim endTime As Date = Now.AddSeconds(seconds)
+        While Not done() AndAlso Now < endTime
+            Application.DoEvents()
+        End While
+    End Sub
+
     '显示主窗体，等它的Shown(读配置、定显示模式)做完：之后设的模式不再被它改掉
     Friend Sub ShowMainWindow()
         ShowMode = Nothing
         MeNet.Show()
-        Dim endTime As Date = Now.AddSeconds(10)
-        While ShowMode Is Nothing AndAlso Now < endTime
-            Application.DoEvents()
-        End While
+        WaitFor(Function() ShowMode IsNot Nothing)
     End Sub
 
     '像用户那样逐级点选，如 叠字、AABB

@@ -7,14 +7,6 @@ Public Class WebBrowserTests
     Public Sub New(ByVal site As SiteFixture)
     End Sub
 
-    '网页在界面线程随后载入：处理消息直到条件成立
-    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim endTime As Date = Now.AddSeconds(10)
-        While Not done() AndAlso Now < endTime
-            Application.DoEvents()
-        End While
-    End Sub
-
     '启动：启动画面FormMain显示后(Shown)查网、读版本文件、下载补充文件和词句数据，再显示主窗体
     <Fact>
     Public Sub TheSplashReadsTheSiteThenShowsTheCategoriesAndLoadsThePhraseData()
