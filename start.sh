@@ -11,4 +11,4 @@ site=$!
 trap 'kill $site' EXIT
 until (echo > /dev/tcp/127.0.0.1/$port) 2>/dev/null; do sleep 0.5; done
 cd src/bin/Debug/net48
-MONO_IOMAP=all http_proxy=http://127.0.0.1:$port mono telvivik.exe
+MONO_IOMAP=all FC_LANG=zh-cn http_proxy=http://127.0.0.1:$port mono telvivik.exe

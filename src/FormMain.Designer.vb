@@ -75,7 +75,7 @@ Partial Class FormMain
         'FormMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(160, Byte), Integer), CType(CType(218, Byte), Integer), CType(CType(229, Byte), Integer))
         Me.BackgroundImage = Global.telvivik.My.Resources.Resources.注册边框2
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch

@@ -264,6 +264,11 @@ Partial Public Class FormNet
         ' in a full-width or half-width exclamation mark.
         If Not CC = "！" AndAlso Not CC = "!" AndAlso e.KeyCode = Keys.Enter AndAlso UCase(Trim(mnuTxtBox.Text)) <> "" Then mnuseek_Click(sender, e)
     End Sub
+    'Mono排工具栏时按文字宽度排文本框，不理会代码设的宽度（最简式100、纯文本250、多媒体310）：排之前把它定住
+    Private Sub MenuStrip1_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles MenuStrip1.Layout
+        mnuTxtBox.TextBox.MinimumSize = New Size(mnuTxtBox.Width, 0)
+        mnuTxtBox.TextBox.MaximumSize = mnuTxtBox.TextBox.MinimumSize
+    End Sub
 #Region "中间工具栏"
     Private Sub mnuseek_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSeek.Click
         If Not TreeView1.SelectedNode Is Nothing Then

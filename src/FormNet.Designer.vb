@@ -534,7 +534,6 @@ Partial Class FormNet
         Me.mnuTxtBox.Name = "mnuTxtBox"
         Me.mnuTxtBox.Padding = New System.Windows.Forms.Padding(1, 0, 1, 0)
         Me.mnuTxtBox.Size = New System.Drawing.Size(310, 14)
-        Me.mnuTxtBox.TextBox.MinimumSize = New System.Drawing.Size(100, 0) 'Mono按文字宽度排工具栏里的文本框，空了就窄到点不着：不窄于最简式的100
         '
         'mnuSeek
         '
@@ -590,7 +589,7 @@ Partial Class FormNet
         'FormNet
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.SystemColors.Control
         Me.BackgroundImage = My.Resources.Resources.大界面2
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch

@@ -1336,6 +1336,7 @@ Module ModSub
         MeNet.mnuTxtBox.Width = 100
         MeNet.mnuSeek.Image = Nothing
         MeNet.mnuSeek.Width = 41
+        MeNet.MenuStrip1.PerformLayout() 'Mono改了定宽项的宽度不重排工具栏
 
         With MeNet.TreeView1
             .Top = 45
@@ -1364,7 +1365,7 @@ Module ModSub
     End Sub
 
     Friend Sub DmtMode()
-        MeNet.Width = MeNet.PanelUp.Right + 7 '即800，字体缩放布局时随面板加宽
+        MeNet.Width = 800
         MeNet.BackgroundImage = My.Resources.大界面2
         Dim Gp As New GraphicsPath
         Gp = DrawYjjx(New Rectangle(0, 0, MeNet.Width, MeNet.Height), 10)

@@ -168,6 +168,11 @@ Public Class MenuTests
         FormNet.blnStart = True
         For Each mode In {"多媒体", "纯文本", "最简式"}
             MeNet.设置显示模式.SelectedItem = mode
+            Application.DoEvents()
+            '按作者的像素排：关闭钮在窗内、不在播放器下面，纯文本的解释不出窗
+            Dim closeAt As New Point(MeNet.MenuStrip1.Left + MeNet.mnuClose.Bounds.X + MeNet.mnuClose.Width \ 2, MeNet.MenuStrip1.Top + MeNet.mnuClose.Bounds.Y)
+            Assert.True(closeAt.X < MeNet.Width AndAlso Not (MeNet.APlayer.Visible AndAlso MeNet.APlayer.Bounds.Contains(closeAt)), mode)
+            If mode = "纯文本" Then Assert.InRange(MeNet.Label1.Right, 0, MeNet.Width)
         Next
         Assert.Equal(290, MeNet.Width)
         Assert.Equal("最简式", ReadXml(DirPath & "data\config.xml", "显示模式", "title"))
