@@ -26,6 +26,7 @@ Partial Public Class FormNet
         treePath = TreeView1.SelectedNode.FullPath.Split("\")
         Dim jb As Integer = TreeView1.SelectedNode.Level
         Dim lb() As String = Nothing
+        Dim oldCxFs As String = CxFs
         CxFs = treePath(0)
         Select Case treePath(0)
             Case "记录号"
@@ -136,6 +137,8 @@ Partial Public Class FormNet
             mnuTCBox.Enabled = (CxFs = "名句配对" OrElse CxFs = "成语接龙")
         End If
 
+        '换了查询方式，右边旧方式的结果按新方式读不了(如清词丽句的场景条目)：先清掉
+        If CxFs <> oldCxFs Then TreeView2.SelectedNode = Nothing : TreeView2.Nodes.Clear()
         Select Case CxFs
             Case "记录号", "字数", "句子", "叠字", "结构", "趣味", "分类", "词性"
                 '分类的末级节点(词性每级)直接查询

@@ -67,6 +67,15 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub ResultsStayWithTheirCategoryAndGoWhenAnotherIsChosen()
+        SearchAndSelect("词目\包含某字", "心", 2)
+        SelectPath("词目", "第一个字")
+        Assert.Equal(4, MeNet.TreeView2.Nodes.Count)
+        SelectPath("字数") '别的方式读不了这些结果
+        Assert.Empty(MeNet.TreeView2.Nodes)
+    End Sub
+
+    <Fact>
     Public Sub ASelectedEntryShowsPinyinMeaningAndExamplesToCopyAndHear()
         CjyyArray = {"专心致志|专心致志：他学习专心致志。"}
         SearchAndSelect("词目\包含某字", "心", 2)
