@@ -81,6 +81,7 @@ Partial Public Class FormNet
             If setJcfw = "选择教材范围" Then Exit Sub
             If ModFunction.ModifyXml(Sub_Main.DirPath & "data\config.xml", "教材范围", "title", setJcfw) Then
                 ModSub.DrawInfor("教材范围 设置成功！", False, "通")
+                Sub_Main.JCFW = setJcfw
             Else
                 ModSub.DrawInfor("设置失败！", False, "失败")
             End If

@@ -173,7 +173,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub ChoosingADisplayModeSwitchesTheWindowAndWritesIt()
+    Public Sub ChoosingADisplayModeOrTextbookAppliesItAtOnceAndWritesIt()
         FormNet.blnStart = True
         For Each mode In {"多媒体", "纯文本", "最简式"}
             MeNet.设置显示模式.SelectedItem = mode
@@ -186,6 +186,10 @@ Public Class MenuTests
         Assert.Equal(290, MeNet.Width)
         Assert.Equal("最简式", ReadXml(DirPath & "data\config.xml", "显示模式", "title"))
         Assert.Equal("False", ReadXml(DirPath & "data\config.xml", "音乐飘移", "title")) '别的选项不变
+        JCFW = "初中英语"
+        MeNet.设置教材范围.SelectedItem = "小学英语" '选了教材当即按它查
+        SearchAndSelect("英语\词汇", "c", 0)
+        Assert.Equal({"care"}, MeNet.TreeView2.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
     End Sub
 
     <Fact>
