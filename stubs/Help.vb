@@ -8,7 +8,10 @@ Namespace Global.System.Windows.Forms
             Dim popup As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual,
                 .Location = location, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .ShowInTaskbar = False,
                 .BackColor = SystemColors.Info}
-            Dim text As New Label With {.Text = caption, .AutoSize = True, .Padding = New Padding(6), .MaximumSize = New Size(400, 0)}
+            ' Mono's AutoSize label takes one line for each line of the caption, however long, so the
+            ' label is given the height of the caption wrapped at 400 pixels.
+            Dim text As New Label With {.Text = caption, .Padding = New Padding(6)}
+            text.Size = TextRenderer.MeasureText(caption, text.Font, New Size(388, 0), TextFormatFlags.WordBreak) + New Size(12, 12)
             popup.Controls.Add(text)
             AddHandler text.Click, Sub() popup.Close()
             AddHandler popup.Deactivate, Sub() popup.Close()
