@@ -11,7 +11,7 @@ Namespace Global.System.Windows.Forms
             ' Mono's AutoSize label takes one line for each line of the caption, however long, so the
             ' label is given the height of the caption wrapped at 400 pixels.
             Dim text As New Label With {.Text = caption, .Padding = New Padding(6)}
-            text.Size = TextRenderer.MeasureText(caption, text.Font, New Size(388, 0), TextFormatFlags.WordBreak) + New Size(12, 12)
+            text.Size = TextRenderer.MeasureText(caption, text.Font, New Size(400 - text.Padding.Horizontal, 0), TextFormatFlags.WordBreak) + text.Padding.Size
             popup.Controls.Add(text)
             AddHandler text.Click, Sub() popup.Close()
             AddHandler popup.Deactivate, Sub() popup.Close()
