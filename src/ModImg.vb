@@ -788,7 +788,7 @@ Module ModImg
         End If
         If ssUrl <> Nothing Then
             Dim ssI As String = ReadWebCode(ssUrl, mType)
-            If InStr(ssI, "未找到任何有关") > 0 Then
+            If ssI = Nothing OrElse InStr(ssI, "未找到任何有关") > 0 Then '取不到结果页(网络断了)同样作罢
                 SeekImgRun = False
                 Exit Sub
             End If
