@@ -134,16 +134,17 @@ Public Class ClsZip
                             Continue Do
                         End If
                     End If
-                    Dim sbFileStream As FileStream = File.Create(filePath)
-                    Dim size As Integer
-                    ' An upper bound of 2048 gives a 2049-byte buffer.
-                    Dim buffer As Byte() = New Byte(2048) {}
-                    Do
-                        size = sZipInputstream.Read(buffer, 0, buffer.Length)
-                        If size = 0 Then Exit Do
-                        sbFileStream.Write(buffer, 0, size)
-                    Loop
-                    sbFileStream.Close()
+                    Directory.CreateDirectory(Path.GetDirectoryName(filePath)) 'zip中未必有文件夹的条目
+                    Using sbFileStream As FileStream = File.Create(filePath)
+                        Dim size As Integer
+                        ' An upper bound of 2048 gives a 2049-byte buffer.
+                        Dim buffer As Byte() = New Byte(2048) {}
+                        Do
+                            size = sZipInputstream.Read(buffer, 0, buffer.Length)
+                            If size = 0 Then Exit Do
+                            sbFileStream.Write(buffer, 0, size)
+                        Loop
+                    End Using
                     ' The timestamp is set after Close so that the write does not replace it.
                     File.SetLastWriteTime(filePath, sZipEntry.DateTime)
                 End If
@@ -151,6 +152,7 @@ Public Class ClsZip
             sZipInputstream.Close()
             Return True
         Catch ex As Exception
+            sZipInputstream.Close()
             Return False
         End Try
     End Function
@@ -170,7 +172,7 @@ Public Class ClsZip
     ''' <summary>
     ''' 调用Rar.exe执行压缩解压
     ''' </summary>
-    ''' <param name="comd">执行的命令 a为压缩 非a为解压</param>
+    ''' <param name="comd">执行的命令 a为压缩 非a为解压(到目的文件夹)</param>
     ''' <param name="sourFile">源文件或者文件夹</param>
     ''' <param name="descFile">目的文件或者文件夹</param>
     Public Shared Function Compress(ByVal comd As String, ByVal sourFile As String, ByVal descFile As String) As Boolean
@@ -192,7 +194,7 @@ Public Class ClsZip
                 comd = "a  """ & descFile & """" & Space(2) & """" & sourFile & """"
                 ps = New ProcessStartInfo(Application.StartupPath & "\Rar.exe")
             Else
-                comd = "e  """ & sourFile & """"
+                comd = "e  """ & sourFile & """" & Space(2) & """" & descFile & """"
                 ps = New ProcessStartInfo(Application.StartupPath & "\Rar.exe")
             End If
             ps.WindowStyle = ProcessWindowStyle.Hidden

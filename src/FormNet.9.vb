@@ -52,8 +52,8 @@ Partial Public Class FormNet
         Else
             Cursor = New Cursor(DhGb)
             Dim wzZf, Sx() As String
-            ' The category name is the file name of the list page on the server; the page is read
-            ' as UTF-8.
+            ' The category name is the file name of the list page on the server; ReadWebCode reads
+            ' every page as GB2312.
             wzZf = ModFunction.ReadWebCode("http://www.musicsite.example/telvivik/musicdata/" & CStr(cx) & ".htm", "utf")
             If wzZf <> Nothing Then
                 If CStr(cx) <> Nothing Then

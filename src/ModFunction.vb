@@ -135,7 +135,7 @@ Module ModFunction
         '计算文字行数
         Dim mySizeF As Drawing.SizeF = GetWordSize("中", New Font("宋体", 12))
         cmjsHeight = 4 * mySizeF.Height
-        Dim shr As Integer = (cyys.Length * mySizeF.Width) \ (MeNet.PanelUp.Width - 40)
+        Dim shr As Integer = (Len(cyys) * mySizeF.Width) \ (MeNet.PanelUp.Width - 40)
         cmjsHeight = cmjsHeight + shr * mySizeF.Height
 
         Dim myWz As String = GetHyzj(cmm)
@@ -270,11 +270,11 @@ Module ModFunction
         Dim part1, part2 As String
         Dim yn As Boolean
         '取左半部
-        Dim arrCg() As String = Nothing
+        Dim arrCg() As String = {} '没有这个表文件时为空表
         ReadFileToArray2("E:\第二编程项目\telvivik-.Net2.0\数据库\原始数据文件\English\词根.txt", arrCg)
-        Dim arrCz() As String = Nothing
+        Dim arrCz() As String = {} '没有这个表文件时为空表
         ReadFileToArray2("E:\第二编程项目\telvivik-.Net2.0\数据库\原始数据文件\English\前缀.txt", arrCz)
-        Dim arrHz() As String = Nothing
+        Dim arrHz() As String = {} '没有这个表文件时为空表
         ReadFileToArray2("E:\第二编程项目\telvivik-.Net2.0\数据库\原始数据文件\English\后缀.txt", arrHz)
 
         '检查连接符“-”是否以二个以上，如是的
@@ -651,8 +651,8 @@ FjEnd:
     ''' <param name="PicFile">图片文件</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetImgForArray(ByVal PicFile As String) As Bitmap
-        '如果 PicFile 为 null 或 空或 读取失败，返回 无图片 图片
+    Public Function GetImgForArray(ByVal PicFile As String, Optional ByVal useWtbj As Boolean = True) As Bitmap
+        '如果 PicFile 为 null 或 空或 读取失败，返回 无图片 图片(useWtbj为False时返回Nothing)
         '校验文件是否存在及是否有效
         Dim mybit As Bitmap = Nothing
         If (IO.File.Exists(PicFile)) Then
@@ -667,7 +667,7 @@ FjEnd:
                 End Try
             End If
         End If
-        If mybit Is Nothing Then
+        If mybit Is Nothing AndAlso useWtbj Then
             mybit = My.Resources.wtbj
         End If
         Return mybit
@@ -686,7 +686,7 @@ FjEnd:
         End If
 
         '读取文件
-        Dim MyPic As Image = GetImgForArray(SourcePic)
+        Dim MyPic As Image = GetImgForArray(SourcePic, False)
         If MyPic Is Nothing Then
             Return False
         End If
@@ -756,6 +756,7 @@ FjEnd:
             netHttp.KeepAlive = False
             Dim mysteream As New StreamReader(mywebresponse.GetResponseStream, System.Text.Encoding.GetEncoding("GB2312"))
             Dim myHead As String = mysteream.ReadToEnd()
+            mysteream.Close() '连同响应一起关闭，放回连接
             Return myHead
         Catch ex As Exception
             Return Nothing
@@ -875,7 +876,7 @@ FjEnd:
                      ByVal strType As String _
                      ) _
                      As Boolean
-        Dim strFilePath As String = Dir() & "music_dhx\sx\rw\"
+        Dim strFilePath As String = DirPath & "music_dhx\sx\rw\"
         Try
             Dim myDataSet As New DataSet()
             Dim strCon As String = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
@@ -884,6 +885,7 @@ FjEnd:
             Dim myOleCon As New OleDb.OleDbConnection(strCon)
             Dim myOleDa As New OleDb.OleDbDataAdapter(strSql, myOleCon)
             myOleDa.Fill(myDataSet, strTabName)
+            MdbTable = myDataSet.Tables(intTableNo) '同DataSeek，交给MdbTable
             Return True
         Catch ex As Exception
             Return False
@@ -942,7 +944,7 @@ FjEnd:
                 shrStartIndex = SonIndexMonth(strSource, strDivide, shrNo)
                 shrFinishIndex = SonIndexMonth(strSource, strDivide, CShort(shrNo + 1))
 
-                If CShort(shrStartIndex * shrFinishIndex) > 1 Then
+                If CInt(shrStartIndex) * shrFinishIndex > 1 Then
                     strSub = Mid(strSource, shrStartIndex + 1, CShort(shrFinishIndex - shrStartIndex) - 1)
                 End If
             End If
@@ -1477,6 +1479,8 @@ FjEnd:
 
         If countZj = 0 Then
             strText = strZj
+            textData(1) = Len(strZj).ToString
+            textData(2) = strText
         Else
             strText = Nothing
             For countLine = 1 To countZj + 1
@@ -1509,7 +1513,7 @@ FjEnd:
                 countPath = InStrRev(myFile.FullName, "\")
                 strDay = Mid(Mid(strPath, countPath + 1), 3)
                 strName = Mid(strPath, 1, CInt(countPath)) & strDay
-                System.IO.File.Copy(strPath, strName, True)
+                System.IO.File.Copy(strPath, strName, False) '同名的已在：不覆盖，出错返回False
                 System.IO.File.Delete(strPath)
             Next
         Catch ex As Exception
@@ -2063,6 +2067,7 @@ FjEnd:
         Vby = 0
         Vlgz = 0
         Do
+            If Vlgz > UBound(Ywd) Then Return Nothing '表只到2020年，之后的日期没有农历
             If Ywd(Vlgz) < 4095 Then
                 Vlgx = 11
             Else
@@ -2261,7 +2266,7 @@ FjEnd:
             Case 2
                 Try
                     Dim PasswordHashByteArray() As Byte
-                    PasswordHashByteArray = System.Text.Encoding.Default.GetBytes(MyPassword)
+                    PasswordHashByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
                     '待解密的流
                     Dim MyByte() As Byte = Convert.FromBase64String(MyData)
                     Dim ms As New MemoryStream()

@@ -37,16 +37,16 @@ Public Class oFile
 
     End Sub
     ''' <summary>
-    ''' Takes the text after the last "\" and splits it at dots, so "C:\img\a.png" gives Path
-    ''' "C:\img", FileName "a", Exten "png". A name with no dot throws, because jd2 then has one
-    ''' element.
+    ''' Takes the text after the last "\" and splits it at its last dot, so "C:\img\a.b.png" gives
+    ''' Path "C:\img", FileName "a.b", Exten "png". A name with no dot throws, because jd2 then has
+    ''' one element.
     ''' </summary>
     Public Sub New(thisFullFileName As String)
         Dim jd As String() = Split(thisFullFileName, "\")
         Dim fileNameEx = jd(jd.Length - 1)
         Dim jd2 As String() = Split(fileNameEx, ".")
-        m_Exten = jd2(1)
-        m_FileName = Replace(fileNameEx, "." & m_Exten, "")
+        m_Exten = jd2(UBound(jd2))
+        m_FileName = Left(fileNameEx, Len(fileNameEx) - Len(m_Exten) - 1)
         m_Path = Replace(thisFullFileName, "\" & fileNameEx, "")
     End Sub
 End Class

@@ -89,6 +89,9 @@ Public Class MenuTests
         Raise(MeNet.Label2, "OnClick")
         Console.SetOut(out)
         Assert.Contains("SpVoice.Speak: 专心致志", heard.ToString())
+        ShowMode = "多媒体" '解释库中没有它的记录：画面只写词目
+        MeNet.TreeView2.SelectedNode = MeNet.TreeView2.Nodes(0)
+        Assert.Contains(MeNet.TreeView2.Nodes(0).Text, Word.cy)
     End Sub
 
     <Fact>
