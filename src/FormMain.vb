@@ -44,6 +44,7 @@ Public Class FormMain
                     Dim rect As New Rectangle(20, 20, 48, 48)
 
                     e.Graphics.DrawIconUnstretched(ico, rect)
+                    ico.Dispose()
                 End If
                 '注册相关
                 If Sub_Main.RegYN Then
@@ -351,11 +352,11 @@ Public Class FormMain
     End Sub
 
     Private Function DownLoadData(ByVal URL As String, ByVal saveFile As String) As Boolean
+        Dim dResponse As System.Net.HttpWebResponse = Nothing
+        Dim wStream As System.IO.Stream = Nothing
         Try
             Dim dRequest As System.Net.HttpWebRequest
-            Dim dResponse As System.Net.HttpWebResponse
             Dim dStream As System.IO.Stream
-            Dim wStream As System.IO.Stream
             ' request
             dRequest = System.Net.HttpWebRequest.Create(URL)
             dRequest.Timeout = 10000
@@ -377,10 +378,13 @@ Public Class FormMain
                 wStream.Write(byt, 0, n)
                 n = dStream.Read(byt, 0, CInt(byt.Length))
             Loop
+            If dl > 0 AndAlso old < dl Then Throw New IO.IOException("连接中断") '没收全
             wStream.Close()
             dStream.Close()
             DownLoadData = True
         Catch exception As Exception
+            If wStream IsNot Nothing Then wStream.Close() : IO.File.Delete(saveFile) '不留半截文件：下次再下载
+            If dResponse IsNot Nothing Then dResponse.Close()
             MsgBox("下载文件【" & saveFile & "】失败！", 64, "友情提示")
             DownLoadData = False
         End Try
@@ -429,7 +433,10 @@ Public Class FormMain
                         IO.File.Delete(rarFile2)
                         '把压缩包解压后的文件加密
                         toPath = Replace(fromPath, ".rar", ".mdb")
-                        JmjmFile(toPath, Sub_Main.YSMM, "in")
+                        If JmjmFile(toPath, Sub_Main.YSMM, "in") = False Then
+                            MsgBox("数据处理3失败，请重启或重新安装！", 64, "提示") '数据库标签未改，下次启动再更新
+                            End
+                        End If
                         IO.File.Delete(toPath)
                         rarFile1 = Replace(toPath, ".mdb", "mi.mdb")
                         toPath = Replace(toPath, ".mdb", ".db")

@@ -240,7 +240,7 @@ Partial Public Class FormNet
             End If
         End If
         MdbTable.Dispose()
-        MdbRow.Delete()
+        MdbRow = Nothing '查不到时MdbRow是上一次查询的行(或没有)：放掉，不删
         If Word.zj <> vbNullString Then
             MsgBox(Word.zj)
             PlaySx("通")

@@ -150,7 +150,7 @@ Partial Public Class FormNet
                     End If
                 Else
                     '离线版本，多媒体模式时，默认为纯文本模式
-                    If MRegValue = "多媒体" Then
+                    If ShowMode = "多媒体" Then
                         ShowMode = "纯文本"
                     End If
                 End If
@@ -550,8 +550,8 @@ Partial Public Class FormNet
     End Sub
     '语音文件-修改 --2009.11.10
     Private Sub mnuSyxg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSyxg.Click
-        Dim XGType As Byte = CType(mnuTxtBox.Text, Byte) '  0-1时间反转 2-5音高
-        If Not (Not XGType = 1 Or Not XGType = 2) Then
+        Dim XGType As Integer = Val(mnuTxtBox.Text) '  0-1时间反转 2-5音高
+        If Not (XGType = 1 Or XGType = 2) Then
             MsgBox("请在文本框中输入1或2")
             Exit Sub
         End If

@@ -10,27 +10,27 @@ Partial Public Class FormNet
         Dim strPs As String
         strPs = "d:\namelist.txt"
         If IO.File.Exists(strPs) Then IO.File.Delete(strPs)
-        Dim swA As New System.IO.StreamWriter(strPs, False, Encoding.Default)
+        Using swA As New System.IO.StreamWriter(strPs, False, Encoding.Default)
 
-        Dim strGddz As String
-        strGddz = "F:\wma总集\mid"
-        Dim strSz As String
-        Dim i As Integer = 1
-        For Each strSz In IO.Directory.GetFiles(strGddz)
-            swA.WriteLine(strSz)
-            i += 1
-            ' i starts at 1 and is raised before it is shown, so after 3 files the title reads 4.
-            Me.Text = i.ToString
-        Next
-        swA.Close()
+            Dim strGddz As String
+            strGddz = "F:\wma总集\mid"
+            Dim strSz As String
+            Dim i As Integer = 1
+            For Each strSz In IO.Directory.GetFiles(strGddz)
+                swA.WriteLine(strSz)
+                i += 1
+                ' i starts at 1 and is raised before it is shown, so after 3 files the title reads 4.
+                Me.Text = i.ToString
+            Next
+        End Using
         MsgBox("ok!")
     End Sub
 
     Function GetFTPFile(ByVal sFtpPath As String, ByVal sFtpUserID As String, ByVal sFtpPassword As String, ByVal nLen As Integer) As String()
         '得到FTP目录下的所有文件名和目录名,所有内容放在数组里
         Dim i As Integer = 0 '数组元素从零开始
-        ' Holds nLen+1 slots, 0 to nLen. The listing may have at most nLen names, since the
-        ' closing Nothing takes a slot too. With nLen 10, ten names fit.
+        ' Holds nLen+1 slots, 0 to nLen, and grows when the listing has more names. The closing
+        ' Nothing takes a slot too.
         Dim Files(nLen) As String '定义数组
         '设置数组下标nLen为最大文件数
 
@@ -50,6 +50,7 @@ Partial Public Class FormNet
         ' Nothing.
         While Not IsNothing(Files(i)) '循环赋值直到文件名读完为止
             i += 1
+            If i > UBound(Files) Then ReDim Preserve Files(i)
             Files(i) = reader.ReadLine
 
         End While

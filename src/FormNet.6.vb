@@ -521,6 +521,7 @@ Partial Public Class FormNet
                 If File.Exists(strBmz) Then
                     File.Delete(strBmz)
                 End If
+                Cursor = Cursors.Arrow
                 Exit Sub
             End If
             tName = DirPath & "data\hzck.mdb"
@@ -535,11 +536,13 @@ Partial Public Class FormNet
                 Catch
 
                 End Try
+                Cursor = Cursors.Arrow
                 Exit Sub
             End Try
 
         Else
             DrawInfor("词库文件损坏！", False, "失败")
+            Cursor = Cursors.Arrow
             Exit Sub
         End If
 

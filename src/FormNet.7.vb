@@ -117,7 +117,7 @@ Partial Public Class FormNet
                     ' counts the move. Clicking the selected cell again changes nothing.
                     If xy >= 0 Then
                         If gox <> xy Then
-                            If InStr(mozfs(xy), gox.ToString) > 0 Then      '第1,第2,第3位
+                            If Array.IndexOf(mozfs(xy).Split(","c), gox.ToString) >= 0 Then      '第1,第2,第3位
                                 ZjLockYN = True
                                 Dim cmstr1, cmstr2, cyh As String
                                 cmstr1 = WordInfor(gox, 0)
@@ -188,6 +188,7 @@ Partial Public Class FormNet
                         Call GetGroupMj(Me.mnuTCBox.Text)
                         Word.cm = jlMj(0, 0)
                         Dim thd As New System.Threading.Thread(AddressOf SeekSltImg)
+                        thd.IsBackground = True
                         thd.Start()
 
                         cjRecod = False

@@ -507,8 +507,8 @@ Partial Public Class FormNet
     ''' starting it.
     ''' </summary>
     Friend Sub StrToMp3(ByVal str As String)
+        Dim SpFileStream As SpeechLib.SpFileStream = New SpeechLib.SpFileStream
         Try
-            Dim SpFileStream As SpeechLib.SpFileStream = New SpeechLib.SpFileStream
             Dim Outfile As String = DirPath & "temp.wav"
             ' An old temp.wav is removed first so the create-for-write stream starts from an empty
             ' file.
@@ -520,13 +520,14 @@ Partial Public Class FormNet
             MyVoice.Speak(Word.cm, SpeechLib.SpeechVoiceSpeakFlags.SVSFlagsAsync)
             ' The asynchronous Speak is awaited here, so the wave file is complete before the
             ' stream is closed and handed to the player.
-            MyVoice.WaitUntilDone(CInt(CObj(MyVoice).Timeout.Infinite))
+            MyVoice.WaitUntilDone(Threading.Timeout.Infinite)
             SpFileStream.Close()
             MeNet.APlayer.URL = Outfile
             MeNet.APlayer.settings.autoStart = False '不自动播放
         Catch ex As Exception
-            ' On any speech or file error the player is cleared, so the previous temp.wav is never
-            ' replayed.
+            ' On any speech or file error the stream is closed and the player is cleared, so the
+            ' previous temp.wav is never replayed.
+            SpFileStream.Close()
             MeNet.APlayer.URL = Nothing
         End Try
     End Sub
@@ -612,7 +613,7 @@ Partial Public Class FormNet
         str.Append("<body bgcolor=""#A5DDE7"" >")
         ' The image links back to yphtm.htm, the page itself, so clicking it just reloads the
         ' score.
-        str.Append("<a href=""yphtm.htm""><img border=""0"" src=" & httpUrl & "></a>")
+        str.Append("<a href=""yphtm.htm""><img border=""0"" src=""" & httpUrl & """></a>")
 
         str.Append("</body>" & vbCrLf)
         str.Append("</html>" & vbCrLf)

@@ -189,9 +189,10 @@ Public Class FormPj
             sw.Close()
 
         Catch ex As Exception
-
+            PlaySx("失败")
+            Exit Sub
         End Try
-        ' This line follows the Try block, so the sound plays whether or not the write succeeded.
+        ' Reached only after the line was written.
         PlaySx("嘎")
     End Sub
 

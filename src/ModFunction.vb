@@ -175,7 +175,7 @@ Module ModFunction
             GetCyPy = Nothing
         End If
         MdbTable.Dispose()
-        MdbRow.Delete()
+        MdbRow = Nothing '查不到时MdbRow是上一次查询的行(或没有)：放掉，不删
     End Function
     Public Function FindTimePoint(ByVal dqsj As Single, ByVal arrTime As Array, ByVal oldIndex As Integer) As Integer
         '用于播讲顺序查找

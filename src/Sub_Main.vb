@@ -128,8 +128,8 @@ Module Sub_Main
         End If
         SCREEN_W = Screen.PrimaryScreen.Bounds.Width
         SCREEN_H = Screen.PrimaryScreen.Bounds.Height
-        ' Only a primary screen of exactly 800*600 is stopped here; every other size goes on.
-        If SCREEN_W = 800 AndAlso SCREEN_H = 600 Then
+        ' A primary screen narrower than 1024 or lower than 768 is stopped here.
+        If SCREEN_W < 1024 OrElse SCREEN_H < 768 Then
             MsgBox("您的屏幕分辨率设置过低，至少要设置为1024*768。", MsgBoxStyle.Information, "提示")
             End
         End If

@@ -107,6 +107,12 @@ Public Class GameTests
         PartLockYN = True
         Click(300, 300)
         Assert.True(PartLockYN) '打乱的还没解开
+        Dim before = Enumerable.Range(0, 16).Select(Function(i) WordInfor(i, 0)).ToArray()
+        FormNet.mfR = 35 '窗体载入时定的格宽
+        WordInfor(4, 3) = "h" '选中第4格(第1行第0列)，再点不同行也不同列的第1格：不换
+        Click(125 + FormNet.mfR \ 2 + FormNet.mfR, 55 + FormNet.mfR \ 2)
+        Assert.Equal(before, Enumerable.Range(0, 16).Select(Function(i) WordInfor(i, 0)))
+        WordInfor(4, 3) = ""
         For i As Integer = 0 To 15
             WordInfor(i, 0) = board(i)(0) : WordInfor(i, 1) = board(i)(1) : WordInfor(i, 2) = board(i)(2)
         Next

@@ -90,9 +90,8 @@ Public Class StartTests
         Assert.Equal(config, File.ReadAllText(Path.Combine(folder, "data", "config.xml")))
     End Sub
 
-    <Fact>
-    Public Sub TheVersionFileListsMachineCodesAndTheDataVersion()
-        File.Copy(Path.Combine(bin, "data", "config.xml"), Path.Combine(folder, "data", "config.xml"))
+    '本机端口上的站点：版本文件(数据库版本 3)，别的文件都空；数据包 kysb.rar 只发出所报长度的一部分就断开
+    Private Function StartSite() As TcpListener
         Dim site As New TcpListener(IPAddress.Loopback, 0)
         site.Start()
         Dim versionFile As String = "版本号：5.5" & vbCrLf & "核心代码：Ab1Cd2Ef其他" & vbCrLf & "数据库版本：3" & vbCrLf &
@@ -104,7 +103,8 @@ Public Class StartTests
                         Using client = site.AcceptTcpClient(), stream = client.GetStream()
                             Dim request As String = New StreamReader(stream).ReadLine()
                             Dim body As Byte() = If(request.Contains("bbh55178new.txt"), Text.Encoding.GetEncoding("gb2312").GetBytes(versionFile), New Byte() {})
-                            Dim head As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                            If request.Contains("kysb.rar") Then body = New Byte(9) {}
+                            Dim head As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: " & If(request.Contains("kysb.rar"), 1000, body.Length) & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
                             stream.Write(head, 0, head.Length)
                             stream.Write(body, 0, body.Length)
                         End Using
@@ -114,9 +114,27 @@ Public Class StartTests
             End Sub) With {.IsBackground = True}
         server.Start()
         StartProgram(CType(site.LocalEndpoint, IPEndPoint).Port)
+        Return site
+    End Function
+
+    <Fact>
+    Public Sub TheVersionFileListsMachineCodesAndTheDataVersion()
+        File.Copy(Path.Combine(bin, "data", "config.xml"), Path.Combine(folder, "data", "config.xml"))
+        Dim site As TcpListener = StartSite()
         '数据库版本 3 高于本地的 1：问是否更新。之前已把名单中的本机机器码写回 用户注册
         WaitForMessage("提示", "数据库有新数据，是否马上更新？" & vbCrLf & "若此次不升级或升级失败，你还可以选择手工升级！", vbYesNo Or vbDefaultButton1)
         site.Stop()
         Assert.Equal(GetMachineId(), ReadXml(Path.Combine(folder, "data", "config.xml"), "用户注册", "title"))
+    End Sub
+
+    <Fact>
+    Public Sub AnInterruptedDataDownloadFailsAndLeavesNoPartOfThePackage()
+        File.Copy(Path.Combine(bin, "data", "config.xml"), Path.Combine(folder, "data", "config.xml"))
+        Dim site As TcpListener = StartSite()
+        WaitForMessage("提示", "数据库有新数据，是否马上更新？" & vbCrLf & "若此次不升级或升级失败，你还可以选择手工升级！", vbYesNo Or vbDefaultButton1)
+        Process.Start("xdotool", "key --clearmodifiers Return").WaitForExit() '是：下载数据包
+        WaitForMessage("友情提示", "下载文件【" & folder & "\data\kysb.rar】失败！", 64)
+        site.Stop()
+        Assert.False(File.Exists(Path.Combine(folder, "data", "kysb.rar"))) '留下半截，下次启动就不再下载
     End Sub
 End Class
