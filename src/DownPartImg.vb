@@ -32,6 +32,7 @@ Public Class DownPartImg
                 res = req.GetResponse
                 bmp(i) = New Bitmap(res.GetResponseStream)
                 bmp(i) = New Bitmap(bmp(i), 50, 40)
+                res.Close()
             Next
             req.Abort()
             res.Close()
@@ -147,6 +148,7 @@ Public Class DownPartImg
                     res = req.GetResponse
                     flowerImgs(i) = New Bitmap(res.GetResponseStream)
                     flowerImgs(i) = New Bitmap(flowerImgs(i), 40, 30)
+                    res.Close()
                 Next
                 req.Abort()
                 res.Close()
@@ -183,6 +185,7 @@ Public Class DownPartImg
                     ' Black is made transparent before scaling so the resized copy keeps it.
                     flowerImgs(i).MakeTransparent(Color.Black)
                     flowerImgs(i) = New Bitmap(flowerImgs(i), 40, 30)
+                    res.Close()
                 Next
                 req.Abort()
                 res.Close()
@@ -209,13 +212,13 @@ Public Class DownPartImg
             End If
         End If
 
-        flower11.Dispose()
+        flower11 = Nothing '画出的花片留给粒子用，不释放
         flower12 = Nothing
         flower13 = Nothing
         flower14 = Nothing
         flower15 = Nothing
         flower16 = Nothing
-        leaf21.Dispose()
+        leaf21 = Nothing
         GC.Collect()
         PartLockYN = False
     End Sub

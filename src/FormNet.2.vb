@@ -28,8 +28,8 @@ Partial Public Class FormNet
         d = MeNet.APlayer.currentMedia.duration
         Dim w As Integer
         ' Single division rounded into an Integer on assignment; e.g. t=30, d=120 and width 400
-        ' give a 100-pixel bar.
-        w = t / d * MeNet.APlayer.Width
+        ' give a 100-pixel bar. Before the media opens d is 0 and the bar stays empty.
+        If d > 0 Then w = t / d * MeNet.APlayer.Width
         Dim gp As Graphics = MeNet.APlayer.CreateGraphics()
         gp.FillRectangle(Brushes.Blue, New Rectangle(6, 5, w, 3))
         gp.Dispose()

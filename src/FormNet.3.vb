@@ -354,7 +354,9 @@ GraphicsUnit.Pixel)
                                     ForeImgDtx = ForeImgDtx + 2
 
                                     ms_moveinfor.Graphics.DrawImageUnscaled(BackImg0, x00, y00)
-                                    ms_moveinfor.Graphics.DrawImageUnscaled(RotateImage(ForeImg0.Clone, ForeImgDtx), x00, y00)
+                                    Using flip As Bitmap = RotateImage(ForeImg0.Clone, ForeImgDtx) 'RotateImage已释放克隆
+                                        ms_moveinfor.Graphics.DrawImageUnscaled(flip, x00, y00)
+                                    End Using
                                 Else
                                     ms_moveinfor.Graphics.DrawImageUnscaled(BackImg, x00, y00)
                                     clickJs = 1
@@ -655,8 +657,10 @@ GraphicsUnit.Pixel)
                         End Using
 
                         il.DrawImage(yxjf, New Rectangle(x, y, Word.size.Width * gcxsjd, 30), New Rectangle(x, y, Word.size.Width * gcxsjd, 30), GraphicsUnit.Pixel)
+                        yxjf.Dispose()
                     End Using
                     ms_moveinfor.Graphics.DrawImageUnscaled(lrcimg, x00 + 10, y00 + 335)
+                    lrcimg.Dispose() : hgfont.Dispose()
                 End If
             End If
 
@@ -674,8 +678,8 @@ lsdty:
                         x = 11 + i_hxjf * 20
                         y = 40 + 30 * Math.Sin(((xcgd + i_hxjf * 25) * Math.PI) / 180)
 
-                        ms_moveinfor.Graphics.DrawString(Word.zj(i_hxjf), New Font("宋体", 14, FontStyle.Bold), Brushes.White, x, y)
-                        ms_moveinfor.Graphics.DrawString(Word.zj(i_hxjf), New Font("宋体", 14, FontStyle.Bold), Brushes.Blue, x - 1, y - 1)
+                        ms_moveinfor.Graphics.DrawString(Word.zj(i_hxjf), fontByhz, Brushes.White, x, y)
+                        ms_moveinfor.Graphics.DrawString(Word.zj(i_hxjf), fontByhz, Brushes.Blue, x - 1, y - 1)
                     Next
                 ElseIf CxFs = "图片词展" Then
                     Dim PicFx As Graphics = MeNet.CreateGraphics()
@@ -881,7 +885,7 @@ lsdty:
                                             Next
                                             size_x.Width = GetStrLeng(jlbz & " ", fontZjbd)
                                         End If
-                                        ms_moveinfor.Graphics.DrawString(cmzz(i), fontZjbd, solid_rnx(i), size_x.Width, 10)
+                                        ms_moveinfor.Graphics.DrawString(cmzz(i), fontZjbd, solid_rnx(i Mod solid_rnx.Length), size_x.Width, 10)
                                     Next
 
                                     Dim shc As String, wzx As Integer, font_sapi As New Font("宋体", 15, FontStyle.Bold)
@@ -924,7 +928,9 @@ lsdty:
             End If
 
 renderFrame:
-            ms_moveinfor.Render(upPanel.CreateGraphics)
+            Using upG As Graphics = upPanel.CreateGraphics
+                ms_moveinfor.Render(upG)
+            End Using
             System.Threading.Thread.Sleep(50)
         Loop
     End Sub

@@ -137,6 +137,7 @@ Partial Public Class FormNet
 #End Region
     '=====================================================================================
     Friend Sub ShowLrc(ByVal MusicText As String, ByVal s As Double, ByVal wordLeng As Integer)
+        If SCREEN_W - Left - Width - 200 <= 0 Then Exit Sub '窗体右边没有地方显示
         Dim scrBmp As New Bitmap(SCREEN_W - Left - Width - 200, 50)
         Dim font As New Font("幼圆", 40, FontStyle.Regular, GraphicsUnit.Pixel)
         Using gp As Graphics = Graphics.FromImage(scrBmp)
@@ -187,6 +188,7 @@ Partial Public Class FormNet
             ' = 5 and is 40 high, so it covers rows 5 to 44 of the 50-pixel bitmap. With wordLeng
             ' 400 and s 0.25 the strip is 100 pixels wide.
             gp.DrawImage(scrBmp2, New Rectangle(X, Y, CInt(wordLeng * s), 40), New Rectangle(X, Y, CInt(wordLeng * s), 40), GraphicsUnit.Pixel)
+            scrBmp2.Dispose()
         End Using
         Try
             ' GetDC(0) gives the device context of the whole screen, so the strip lands on the
@@ -194,8 +196,10 @@ Partial Public Class FormNet
             ' the line is simply not shown.
             Dim MonitorGp As Graphics = Graphics.FromHdc(API.GetDC(0))
             MonitorGp.DrawImageUnscaled(scrBmp, Left + Width + 5, 0)
+            MonitorGp.Dispose()
         Catch ex As Exception
         End Try
+        scrBmp.Dispose() : font.Dispose()
     End Sub
 
 #Region "选择版图"
@@ -429,7 +433,7 @@ Partial Public Class FormNet
                 fx = x00 + 10 + (xcW - fw) / 2
                 fy = y00 + 10 + (xcH - fh) / 2
             Case 5
-                fx = x00 + 10 + xcW - fw
+                fx = x00 + xcW - fw - 10
                 fy = y00 + 10 + (xcH - fh) / 2
             Case 6
                 fx = x00 + 10

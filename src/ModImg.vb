@@ -23,14 +23,14 @@ Module ModImg
     End Structure
     ''' <summary>
     ''' qjInfor is "file,position,motion" separated by commas, and only the file part is required.
-    ''' With exactly two parts, reading picSz(2) throws. The empty Catch then ends the call after
-    ''' ForeImg, fw and fh have been replaced, with only part of fx, fy and ForeMoveWay updated.
+    ''' A missing motion means 不动.
     ''' </summary>
     Friend Sub GetTelvivikQj(ByVal qjInfor As String)
         '// 进行一个换皮操作.
         '// 1.更新背景，将ForeLockYN = true。
         Dim picSz As String()
         picSz = qjInfor.Split(",")
+        If picSz.Length = 2 Then ReDim Preserve picSz(2) : picSz(2) = "不动"
         '// 3.进行网络下载。
         ForeLockYN = True
         ForeImgWebPath = "http://www.imagesite.example/allimg/" & picSz(0)
@@ -117,7 +117,7 @@ Module ModImg
                     Case "上移"
                         ForeMoveWay = BackMoveWayLb.自下向上
                     Case "下移"
-                        ForeMoveWay = BackMoveWayLb.自下向上
+                        ForeMoveWay = BackMoveWayLb.自上向下
                     Case "不动"
                         ForeMoveWay = BackMoveWayLb.原地不动
                     Case Else
@@ -209,13 +209,14 @@ Module ModImg
                 forePath = dirImgPath + "foreimage" + Right(ForeImgWebPath, 4)
                 '//判断是动态图片还是静态图片
                 If ForeDhzs = 1 Then  '//静态图
-                    ' A still foreground file is written only for jpg or png extensions. For other
-                    ' extensions no file is written, but the path still goes into the
-                    ' configuration.
+                    ' A still foreground is written as jpg or png by its extension, any other (a
+                    ' single-frame gif) in its own format.
                     If Right(ForeImgWebPath, 3).ToLower = "jpg" Then
                         ForeImg.Save(forePath, ImageFormat.Jpeg)
                     ElseIf Right(ForeImgWebPath, 3).ToLower = "png" Then
                         ForeImg.Save(forePath, ImageFormat.Png)
+                    Else
+                        ForeImg.Save(forePath)
                     End If
                 ElseIf ForeDhzs > 1 Then  '//动态图
                     If Mid(ForeImgWebPath, 1, 7) = "http://" Then
@@ -267,9 +268,9 @@ Module ModImg
             cfs += fw.ToString + "," + fh.ToString + "|"
             cfs += CInt(PartName).ToString + "|"
             cfs += musicUrl
-            ' The values go into the XML text unescaped. An "&" or "<" in a path or URL makes
-            ' LoadXml throw, and the outer Catch reports failure.
-            xmldoc.LoadXml("<pic><imginfor>" & cfs & "</imginfor></pic>")
+            ' The values are escaped for the XML text ("&" in a URL's query); GetTpForXml reads them
+            ' back through InnerText.
+            xmldoc.LoadXml("<pic><imginfor>" & Security.SecurityElement.Escape(cfs) & "</imginfor></pic>")
             Dim xmlPath As String
             xmlPath = dirImgPath & "pzinfor.xml"
             If File.Exists(xmlPath) Then
@@ -564,14 +565,14 @@ Module ModImg
                 End If
             Next
             Randomize() : Dim rs As Integer
-            ' With no matching line, netImgs(0) throws before the Try, and the exception leaves
-            ' the method with BackLockYN unchanged.
+            ' With no matching line, netImgs(0) throws inside the Try, and the Catch falls back to
+            ' wtbj.
             rs = Int(Rnd() * netImgs.Count)
-            ' This local ForeImgWebPath hides the module-level one, so the module value is not
-            ' changed.
-            Dim ForeImgWebPath As String = "http://www.imagesite.example/allimg/" & CStr(netImgs(rs))
             BackLockYN = True
             Try
+                ' This local ForeImgWebPath hides the module-level one, so the module value is not
+                ' changed.
+                Dim ForeImgWebPath As String = "http://www.imagesite.example/allimg/" & CStr(netImgs(rs))
                 Dim wRequest As System.Net.WebRequest
                 wRequest = System.Net.WebRequest.Create(ForeImgWebPath)    '// 注:Create 是静态方法, 也可以用 Dim myRequest As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(strPicUrl) 替代
                 wRequest.Timeout = 5000
@@ -1139,8 +1140,7 @@ Module ModImg
             Dim dd As Integer = Rnd() * 12
             Dim netUrl As String = AimageUrl(dd)
             Dim massImage As String = DirPath + "tempImg\xwxs.gif"
-            ' If xwxs.gif exists it is deleted and TmpImg stays the 1 × 1 placeholder. A fresh
-            ' download happens only on a call that finds no file, and the existing file is shown
+            ' An existing xwxs.gif is deleted and a fresh one downloaded; the existing file is shown
             ' only when the delete fails.
             If File.Exists(massImage) Then
                 Try
@@ -1153,7 +1153,8 @@ Module ModImg
                     Catch
                     End Try
                 End Try
-            Else
+            End If
+            If Not File.Exists(massImage) Then
                 Try
                     Dim wc = New System.Net.WebClient()
                     wc.DownloadFile(netUrl, massImage)

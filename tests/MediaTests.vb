@@ -84,7 +84,7 @@ Public Class MediaTests
         ForeImgWebPath = fore : ForeImg = New Bitmap(fore) : ForeDhzs = 1 : ForeMoveWay = BackMoveWayLb.缓入 : ForeLockYN = False
         fx = 12 : fy = 34 : fw = 56 : fh = 78 : PartName = PartWay.snow
         Word.cm = "高高兴兴"
-        saveDmtInfor(Word.cm, "http://www.media-site.example/allmusic/春晓.mp3")
+        saveDmtInfor(Word.cm, "http://www.media-site.example/allmusic/春晓.mp3?from=词展&loop=1")
         Assert.Equal("保存成功!", MeNet.mnuTxtBox.Text)
 
         BackImg = Nothing : ForeImg = Nothing : fx = 0 : fy = 0 : fw = 0 : fh = 0 : PartName = PartWay.粒子
@@ -97,7 +97,15 @@ Public Class MediaTests
         Assert.Equal(New Size(200, 150), BackImg.Size) '背景是存下的图，不是缺省图
         Assert.True(BackImg.GetPixel(0, 0).R > 200 AndAlso BackImg.GetPixel(0, 0).B < 100)
         Assert.Equal(0, ForeImg.GetPixel(0, 0).A) '前景是存下的透明PNG
-        Assert.Equal("http://www.media-site.example/allmusic/春晓.mp3", MeNet.APlayer.URL)
+        Assert.Equal("http://www.media-site.example/allmusic/春晓.mp3?from=词展&loop=1", MeNet.APlayer.URL)
+        Dim foreGif As String = Path.Combine(dir, "fore.gif") '单帧的GIF前景也存下
+        ForeImg.Save(foreGif, Imaging.ImageFormat.Gif)
+        ForeImgWebPath = foreGif : ForeDhzs = 1
+        saveDmtInfor(Word.cm, Nothing)
+        ForeImg = Nothing
+        GetTpForXml(DirPath & "image\高高兴兴.tif")
+        Assert.False(ForeLockYN)
+        Assert.Equal(New Size(60, 60), ForeImg.Size)
     End Sub
 
     <Fact>
@@ -121,6 +129,11 @@ Public Class MediaTests
         Dim colours = From x In Enumerable.Range(0, 150) From y In Enumerable.Range(0, 150) Select shot.GetPixel(x, y)
         Assert.True(colours.Count(Function(c) c.ToArgb() = Color.Navy.ToArgb()) > 150 * 150 / 2)
         Assert.Contains(colours, Function(c) c.B > 200 AndAlso c.R > 150) '雪花
+        CxFs = "英语" : WordInfor = New String(0, 2) {} '七段的英语词：各段轮用五种颜色画
+        Word.py = Nothing : Word.zj = Nothing : Word.cy = "反对国教主义" : Word.cm = "anti+dis+establish+ment+ari+an+ism" : TextLockYN = False
+        Threading.Thread.Sleep(500)
+        Call (New DownPartImg With {.w0 = 800, .h0 = 300, .flowerWay = 3}).GetFlowerArr() '画出的落花：片片都画得出
+        Assert.All(PartImgSz, Sub(p) Assert.True(p.img.Width > 0))
     End Sub
 
     <Fact>
@@ -153,14 +166,15 @@ Public Class MediaTests
     Public Sub AQingciLijuEntryPlaysItsScene()
         Dzlb = {"春", "晓", "眠", "不", "觉", "一", "心", "意"}
         CjyyArray = {"一心一意|" & DcJmJmZf("一心一意：专心。", DcDm.加密, YSMM),
-                     "春晓(chun.jpg-落花-chunxiao.mid-flower1.gif,中中,不动/flower2.gif,下中,左移)|" & DcJmJmZf("春晓/春眠不觉晓", DcDm.加密, YSMM)}
+                     "春晓(chun.jpg-落花-chunxiao.mid-flower1.gif,上中,下移/flower2.gif,下中,左移)|" & DcJmJmZf("春晓/春眠不觉晓", DcDm.加密, YSMM),
+                     "咏鹅(chun.jpg-落花-chunxiao.mid-bird1.gif,下中)|" & DcJmJmZf("咏鹅/鹅鹅鹅", DcDm.加密, YSMM)}
         ShowMode = "多媒体"
         FormNet.dmtRun = True '不另起动画线程
         Assert.NotEqual(IntPtr.Zero, MeNet.TreeView1.Handle)
         Assert.NotEqual(IntPtr.Zero, MeNet.TreeView2.Handle)
         MeNet.TreeView1.Nodes.Clear()
         MeNet.TreeView1.SelectedNode = MeNet.TreeView1.Nodes.Add("清词丽句")
-        Assert.Equal({"春晓"}, MeNet.TreeView2.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        Assert.Equal({"春晓", "咏鹅"}, MeNet.TreeView2.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
         MeNet.TreeView2.SelectedNode = MeNet.TreeView2.Nodes(0)
         Assert.Equal("春晓" & vbCrLf & "春眠不觉晓" & vbCrLf, Word.cy)
         Assert.Equal(PartWay.flower, PartName)
@@ -168,5 +182,10 @@ Public Class MediaTests
         Assert.Equal("http://www.musicsite.example/allmusic/midi/chunxiao.mid", MeNet.APlayer.URL)
         Assert.Equal("http://www.imagesite.example/allimg/flower1.gif", ForeImgWebPath)
         Assert.Equal(New Size(60, 60), ForeImg.Size) '前景图从站点取来
+        Assert.Equal(BackMoveWayLb.自上向下, ForeMoveWay) '在上中，下移
+        Assert.Equal(1.0F, fy)
+        MeNet.TreeView2.SelectedNode = MeNet.TreeView2.Nodes(1) '只写了位置：在下中不动
+        Assert.Equal(BackMoveWayLb.原地不动, ForeMoveWay)
+        Assert.Equal(FormNet.xcH - fh, fy)
     End Sub
 End Class
