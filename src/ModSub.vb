@@ -158,9 +158,11 @@ Module ModSub
             Dim strjl, strxd1, strxd2, strsx As String
             Dim pos As Short
             Randomize()
-            Dim i As Integer = 0
+            Dim i As Integer = 0, tries As Integer = 0
             Do
-                Sjsl = Int(Rnd() * (szWjZj - 1))
+                tries += 1 '每句平均抽到百次还凑不满十句就作罢
+                If tries > szWjZj * 100 Then Exit Do
+                Sjsl = Int(Rnd() * szWjZj)
                 MdbRow = MdbTable.Rows(Sjsl)
                 Word.cm = CStr(MdbRow(0))
                 pos = InStr(Word.cm, strFgf)
@@ -843,8 +845,10 @@ Module ModSub
                 If szWjZj < 100 Then
                     MdbRow = MdbTable.Rows(k)
                     zdl = CStr(MdbRow(0))
-                    jscm.Add(zdl, zdl)
-                    cy1.Add(MdbRow(1))
+                    If Not jscm.Contains(zdl) Then
+                        jscm.Add(zdl, zdl)
+                        cy1.Add(MdbRow(1))
+                    End If
                 Else
                     If szWjZj < 250 Then
                         tp = Int(Rnd() * szWjZj)
@@ -921,6 +925,7 @@ Module ModSub
                     If sg > 0 Then
                         bl = True
                     Else
+                        sg1 = 0 : fjz = Nothing : fjz1 = Nothing '没有前(后)部分的词不沿用上一个词的
                         cm1 = Mid$(zdl, 1, InStr(zdl, cz) - 1)
                         If cm1.Length >= 1 Then
                             sg = Array.IndexOf(FormNet.yyqzcm, cm1)
@@ -1016,7 +1021,7 @@ Module ModSub
             For b = 0 To UBound(strzd)
                 cm0 = strzd(b)
                 If cm0.Length > lenWord Then
-                    If Mid$(cm0, 1, lenWord - 1) = Word Then
+                    If Mid$(cm0, 1, lenWord) = Word Then
                         jscm.Add(cm0 & "  " & strcy(b))
                     ElseIf Mid(cm0, 2) = Word Then
                         jscm.Add(cm0 & "  " & strcy(b))
@@ -1221,8 +1226,8 @@ Module ModSub
     Friend Sub FileDown(ByVal URL As String, ByVal saveFile As String)
 
         Dim Myrq As HttpWebRequest = CType(HttpWebRequest.Create(URL), HttpWebRequest)
-        Dim str As Stream = CType(Myrq.GetResponse(), HttpWebResponse).GetResponseStream
         Myrq.Timeout = 60000
+        Dim str As Stream = CType(Myrq.GetResponse(), HttpWebResponse).GetResponseStream
 
         Dim data(2000000) As Byte
         Dim Length = data.Length
@@ -1233,7 +1238,7 @@ Module ModSub
             totalSize += CType(readSize, Integer)
             Length -= CType(readSize, Integer)
         End While
-        Dim writeStream As New FileStream(saveFile, FileMode.OpenOrCreate, FileAccess.Write)
+        Dim writeStream As New FileStream(saveFile, FileMode.Create, FileAccess.Write)
         writeStream.Write(data, 0, CType(totalSize, Integer))
         str.Close()
         writeStream.Close()

@@ -151,6 +151,8 @@ ExitFor:
                                 arrList.Add(zjh & "2" & curZh(j))
                                 fcyn = True
                                 collFc.Add(curZh(j), curZh(j))
+                            Else
+                                arrList.Add(zjh & "0" & curZh(j))
                             End If
                         Else
                             arrList.Add(zjh & "0" & curZh(j))
@@ -246,6 +248,7 @@ ExitFor:
                 ' SzcySz(i) is the first character of Szcy(i) after the sort in GetBcfCysz, so
                 ' IndexOf gives the start of the contiguous block of idioms beginning with curYM0.
                 CurIndex = Array.IndexOf(SzcySz, curYM0)
+                If CurIndex < 0 Then Continue For '没有以它开头的成语
                 ' Scans at most 301 idioms of that block; entries beyond that are never offered.
                 CurIndex0 = CurIndex + 300
                 If CurIndex0 > SzcySz.Length - 1 Then CurIndex0 = SzcySz.Length - 1
@@ -844,14 +847,14 @@ ExitFor:
                         ' At the first or last page strSql stays Nothing, and no query runs.
                         If curePage <= 0 Then Exit Select
                         curePage = curePage - 1
-                        strSql = "select * from " & tableName & " where (ID >= " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
+                        strSql = "select * from " & tableName & " where (ID > " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
                     Case "下一页"
                         If curePage >= Mx Then Exit Select
                         curePage = curePage + 1
-                        strSql = "select * from " & tableName & " where (ID >= " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
+                        strSql = "select * from " & tableName & " where (ID > " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
                     Case "最后页"
                         curePage = Mx
-                        strSql = "select * from " & tableName & " where (ID >= " & curePage * count1 & ")"
+                        strSql = "select * from " & tableName & " where (ID > " & curePage * count1 & ")"
                 End Select
             Case "字数"
 
@@ -1406,7 +1409,7 @@ ExitFor:
         End If
 
         ' Applied in list order; each Replace removes every occurrence, inside words too.
-        Dim strFC() As String = New String() {"n.", "v.", "vt.", "vi.", "a.", "adj.", "ad.", "/", "adv.", "interj.", "int.", "pron.", "&", "的"}
+        Dim strFC() As String = New String() {"interj.", "pron.", "adv.", "adj.", "int.", "vt.", "vi.", "ad.", "n.", "v.", "a.", "/", "&", "的"}
         Dim I As Integer
         For I = 0 To UBound(strFC)
             cy = Replace(cy, strFC(I), "")

@@ -15,7 +15,7 @@ Public Class DataTests
         Dzlb = New String() {}
         Const cols As String = " (ID integer, PY text, CM text, YM text, CX text, JG text, FL1 text, FL2 text, ZF text, JB integer, FL3 text);"
         MakeDatabase(dir, "hzck", "create table hzck" & cols & "create table cxjg" & cols &
-            "insert into hzck (ID, PY, CM, YM) values (1, 'g', '高高兴兴', 'gaogaoxingxing'), (2, 'y', '一心一意', 'yixinyiyi'), (3, 'h', '哈哈哈哈哈', 'hahahahaha'), (40, 'm', '明明白白', 'mingmingbaibai'), (70, 't', '天天向上', 'tiantianxiangshang');" &
+            "insert into hzck (ID, PY, CM, YM) values (1, 'g', '高高兴兴', 'gaogaoxingxing'), (2, 'y', '一心一意', 'yixinyiyi'), (3, 'h', '哈哈哈哈哈', 'hahahahaha'), (32, 'x', '心想事成', 'xinxiangshicheng'), (40, 'm', '明明白白', 'mingmingbaibai'), (70, 't', '天天向上', 'tiantianxiangshang');" &
             "insert into cxjg (ID) values (99)")
         MakeDatabase(dir, "zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
             "insert into zhck values ('apple', 'ˈæpl', '苹果', 'XC'), ('apply', 'əˈplaɪ', '申请', 'G'), ('ape', 'eɪp', '猿', 'X')")
@@ -67,7 +67,7 @@ Public Class DataTests
     Public Sub RecordNumberPagesFollowEachOther()
         CxFs = "记录号"
         recodNum = 70
-        For Each page In {({"第一页"}, {"高高兴兴", "一心一意", "哈哈哈哈哈"}), ({"下一页"}, {"明明白白"}), ({"下一页"}, {"天天向上"}), ({"上一页"}, {"明明白白"})}
+        For Each page In {({"第一页"}, {"高高兴兴", "一心一意", "哈哈哈哈哈", "心想事成"}), ({"下一页"}, {"明明白白"}), ({"下一页"}, {"天天向上"}), ({"上一页"}, {"明明白白"})}
             GetHyck("记录号", page.Item1(0), "原库", "记录号\" & page.Item1(0))
             Assert.Equal(page.Item2, Listed())
         Next

@@ -69,6 +69,9 @@ Public Class GameTests
         MeNet.mnuTxtBox.Text = "春x"
         MeNet.mnuSeek.PerformClick()
         Assert.Equal("搜索失败，请另选字！", MeNet.mnuTxtBox.Text)
+        MeNet.mnuTxtBox.Text = "龘h" '没有以它开头的成语
+        MeNet.mnuSeek.PerformClick()
+        Assert.Equal("请另选字或增大接龙深度！", MeNet.mnuTxtBox.Text)
     End Sub
 
     <Fact>
@@ -89,6 +92,10 @@ Public Class GameTests
         Click(FormNet.ylWz(tiles(0), 0) + 20, 170)
         Assert.NotNull(ForeImg) '对了：整句落下
         Assert.False(TextLockYN)
+        File.Delete(Path.Combine(dir, "hzck.gif")) : File.Delete(Path.Combine(dir, "data", "hzck.db")) '只有三个10字句的词库
+        MakeDatabase(dir, "hzck", "create table hzck (CM text, ID integer, CX text); insert into hzck values " &
+            String.Join(",", {"春眠不觉晓，处处闻啼鸟", "白日依山尽，黄河入海流", "床前明月光，疑是地上霜"}.Select(Function(s, i) "('" & DcJmJmZf(s, "1", YSMM) & "', " & i & ", '句')")))
+        Assert.True(Task.Run(Sub() GetGroupMj("10字句")).Wait(20000)) '凑不满十句也要结束
     End Sub
 
     <Fact>

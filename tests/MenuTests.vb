@@ -27,7 +27,8 @@ Public Class MenuTests
             "(3, 'z', '专心致志', 'zxzz', '形容状态表现', '并列动名', '素质意志', '常用－阳性', '专心', 2, '成语'), (4, 'x', '心不在焉', 'xbzy', '形容', '主谓', '素质', '常用', '专心', 4, '成语')")
         MakeDatabase(dir, "hfck", "create table hfck (ID integer, PY text, CY text); insert into hfck values (3, 'zhuān xīn zhì zhì', '把心思全放在上面。')")
         MakeDatabase(dir, "zhck", "create table zhck (CM text, YB text, CY text, JC text);" &
-            "insert into zhck values ('care', '[ke@]', '关心', 'X'), ('cure', '[kjU@]', '治愈', 'C'), ('dare', '[de@]', '敢', 'C'), ('careless', '[ke@l@s]', '粗心的', 'C'), ('less', '[les]', '较少的', 'C')")
+            "insert into zhck values ('care', '[ke@]', '关心', 'X'), ('cure', '[kjU@]', '治愈', 'C'), ('dare', '[de@]', '敢', 'C'), ('careless', '[ke@l@s]', '粗心的', 'C'), ('less', '[les]', '较少的', 'C')," &
+            "('export', '', '出口', 'G'), ('export', '', '输出', 'G'), ('portable', '', '便于携带的', 'G'), ('passport', '', '护照', 'G'), ('pass', '', '通过', 'G')")
     End Sub
 
     '像用户那样：左边选查询方式，输入关键字搜索，再在结果中选第 index 条
@@ -134,6 +135,19 @@ Public Class MenuTests
         Assert.Contains("dare  敢", page)
         MeNet.mnuTgc.PerformClick()
         Assert.Contains("careless : 粗心的【组合部分：less:较少的】", File.ReadAllText(Path.Combine(dir, "data", "temp.htm")))
+    End Sub
+
+    <Fact>
+    Public Sub SameRootWordsOfARootShowEachWordsOwnParts()
+        MakeDatabase(dir, "yycz", "create table yyqz (CM text, CY text); create table yyhz (CM text, CY text); create table yycg (CM text, CY text);" &
+            "insert into yyqz values ('ex', '出'); insert into yyhz values ('able', '能……的'); insert into yycg values ('port', '拿，运')")
+        FormNet.yyqzcm = Nothing '选英语时读入这里的词缀表
+        SearchAndSelect("英语\词缀\词根\port", "port", 0)
+        MeNet.mnuTgc.PerformClick() 'export在词库里有两条
+        Dim page As String = File.ReadAllText(Path.Combine(dir, "data", "temp.htm"))
+        Assert.Contains("export:出口" & vbCrLf & "-ex:出</font>", page)
+        Assert.Contains("portable:便于携带的" & vbCrLf & "-able:能……的</font>", page) '前面没有部分，不借上一词的
+        Assert.Contains("passport:护照" & vbCrLf & "-pass:通过</font>", page) '后面没有部分，也不借
     End Sub
 
     <Fact>
