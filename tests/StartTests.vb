@@ -103,8 +103,9 @@ Public Class StartTests
                         Using client = site.AcceptTcpClient(), stream = client.GetStream()
                             Dim request As String = New StreamReader(stream).ReadLine()
                             Dim body As Byte() = If(request.Contains("bbh55178new.txt"), Text.Encoding.GetEncoding("gb2312").GetBytes(versionFile), New Byte() {})
-                            If request.Contains("kysb.rar") Then body = New Byte(9) {}
-                            Dim head As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: " & If(request.Contains("kysb.rar"), 1000, body.Length) & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                            Dim length As Integer = body.Length
+                            If request.Contains("kysb.rar") Then body = New Byte(9) {} : length = 1000
+                            Dim head As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: " & length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
                             stream.Write(head, 0, head.Length)
                             stream.Write(body, 0, body.Length)
                         End Using
