@@ -174,8 +174,8 @@ Public Class ClsZip
     ''' </summary>
     ''' <param name="comd">执行的命令 a为压缩 非a为解压(到目的文件夹)</param>
     ''' <param name="sourFile">源文件或者文件夹</param>
-    ''' <param name="descFile">目的文件或者文件夹</param>
-    Public Shared Function Compress(ByVal comd As String, ByVal sourFile As String, ByVal descFile As String) As Boolean
+    ''' <param name="destFile">目的文件或者文件夹</param>
+    Public Shared Function Compress(ByVal comd As String, ByVal sourFile As String, ByVal destFile As String) As Boolean
         Try
             ' InStr greater than 1 means there is a space after the first character. A path whose
             ' only space is its first character keeps its long form.
@@ -184,17 +184,17 @@ Public Class ClsZip
             End If
             ' GetShortPathName only resolves paths that exist, so an empty placeholder file is
             ' created, its short name is read, and then it is deleted.
-            If InStr(descFile, Space(1)) > 1 AndAlso Not File.Exists(descFile) Then
-                File.Create(descFile).Close()
-                descFile = GetShortFileName(descFile)
-                File.Delete(descFile)
+            If InStr(destFile, Space(1)) > 1 AndAlso Not File.Exists(destFile) Then
+                File.Create(destFile).Close()
+                destFile = GetShortFileName(destFile)
+                File.Delete(destFile)
             End If
             Dim ps As ProcessStartInfo
             If comd = "a" Then
-                comd = "a  """ & descFile & """" & Space(2) & """" & sourFile & """"
+                comd = "a  """ & destFile & """" & Space(2) & """" & sourFile & """"
                 ps = New ProcessStartInfo(Application.StartupPath & "\Rar.exe")
             Else
-                comd = "e  """ & sourFile & """" & Space(2) & """" & descFile & """"
+                comd = "e  """ & sourFile & """" & Space(2) & """" & destFile & """"
                 ps = New ProcessStartInfo(Application.StartupPath & "\Rar.exe")
             End If
             ps.WindowStyle = ProcessWindowStyle.Hidden

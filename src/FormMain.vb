@@ -108,30 +108,30 @@ Public Class FormMain
                 Label8.Refresh()
 
                 Try
-                    Dim translateArray() As String
+                    Dim lineArray() As String
                     wb = ReadWebCode(netFile, "utf")
                     If wb = Nothing Then
                         MsgBox("获取远程数据失败，只能使用文本模式！", 64, "提示")
                         Sub_Main.NetLinkYN = False
                         Sub_Main.ShowMode = "纯文本"
                     Else
-                        translateArray = wb.Split(ChrW(13))  '以回车换行符分行合数组
-                        Sub_Main.NetBbh = Mid(translateArray(0), InStr(translateArray(0), "：") + 1)
-                        Sub_Main.Hxdm = Mid(translateArray(1), InStr(translateArray(1), "：") + 1)
+                        lineArray = wb.Split(ChrW(13))  '以回车换行符分行合数组
+                        Sub_Main.NetBbh = Mid(lineArray(0), InStr(lineArray(0), "：") + 1)
+                        Sub_Main.Hxdm = Mid(lineArray(1), InStr(lineArray(1), "：") + 1)
                         Sub_Main.YSMM = Mid(Sub_Main.Hxdm, 1, 8)
                         Sub_Main.Hxdm = Mid(Sub_Main.Hxdm, 9)
 
-                        Sub_Main.NetSjkBbh = Mid(translateArray(2), InStr(translateArray(2), "：") + 1)
-                        wb = translateArray(3)
+                        Sub_Main.NetSjkBbh = Mid(lineArray(2), InStr(lineArray(2), "：") + 1)
+                        wb = lineArray(3)
                         wb = Mid(wb, InStr(wb, "：") + 1)
                         Dim wArray() As String = wb.Split(","c)
                         If Array.IndexOf(wArray, Sub_Main.Jqm) > -1 Then
                             xmlOK = ModifyXml(xtpzFile, "用户注册", "title", Sub_Main.Jqm)
                         End If
 
-                        Sub_Main.stwz = Mid(translateArray(4), InStr(translateArray(4), "：") + 1)
+                        Sub_Main.stwz = Mid(lineArray(4), InStr(lineArray(4), "：") + 1)
 
-                        translateArray = Nothing
+                        lineArray = Nothing
                     End If
                 Catch exception As Exception
                     PlaySx("失败")
@@ -332,19 +332,19 @@ Public Class FormMain
         If wsj = Nothing Then
             MsgBox("读词句应用数据失败！", 64, "提示")
         Else
-            Dim translateArray() As String
+            Dim lineArray() As String
             Dim i As Integer
-            translateArray = wsj.Split(ChrW(13))
-            ReDim Sub_Main.CjyyArray(translateArray.Length - 1)
-            For i = 0 To translateArray.Length - 1
-                Sub_Main.CjyyArray(i) = translateArray(i).Replace(vbLf, "")
+            lineArray = wsj.Split(ChrW(13))
+            ReDim Sub_Main.CjyyArray(lineArray.Length - 1)
+            For i = 0 To lineArray.Length - 1
+                Sub_Main.CjyyArray(i) = lineArray(i).Replace(vbLf, "")
             Next
         End If
         '卸载web
-        Dim V1 As Control
-        For Each V1 In Me.Controls
-            If V1.Name = "myweb" Then
-                Me.Controls.Remove(V1)
+        Dim ctl As Control
+        For Each ctl In Me.Controls
+            If ctl.Name = "myweb" Then
+                Me.Controls.Remove(ctl)
             End If
         Next
 
@@ -371,14 +371,14 @@ Public Class FormMain
             Dim byt(1024) As Byte
             Dim n As Integer
             '下载速度
-            Dim old As Long = 0
+            Dim dReceived As Long = 0
             n = dStream.Read(byt, 0, byt.Length)
             Do While n > 0
-                old = n + old
+                dReceived = n + dReceived
                 wStream.Write(byt, 0, n)
                 n = dStream.Read(byt, 0, CInt(byt.Length))
             Loop
-            If dl > 0 AndAlso old < dl Then Throw New IO.IOException("连接中断") '没收全
+            If dl > 0 AndAlso dReceived < dl Then Throw New IO.IOException("连接中断") '没收全
             wStream.Close()
             dStream.Close()
             DownLoadData = True

@@ -193,19 +193,19 @@ Partial Public Class FormNet
             Dim tURL As String = WebBrowser1.Document.ActiveElement.GetAttribute("href")
             ' Holds the last four characters of the link, upper-cased, so the extension test
             ' ignores case.
-            Dim tUrlLeft As String = UCase(Microsoft.VisualBasic.Right(tURL, 4))
-            If tUrlLeft = ".WMA" OrElse tUrlLeft = ".MP3" OrElse tUrlLeft = ".WAV" OrElse tUrlLeft = ".MID" Then
+            Dim tUrlTail As String = UCase(Microsoft.VisualBasic.Right(tURL, 4))
+            If tUrlTail = ".WMA" OrElse tUrlTail = ".MP3" OrElse tUrlTail = ".WAV" OrElse tUrlTail = ".MID" Then
                 ' The file name is the text after the last "#". For example, "list.htm#a.mp3"
                 ' becomes ".../allmusic/a.mp3", and .MID files go under "midi/". A link without
                 ' "#" does nothing.
                 Dim intNum As Integer = InStrRev(tURL, "#")
                 If intNum > 0 Then
-                    If tUrlLeft = ".MID" Then
-                        tUrlLeft = Mid(tURL, intNum + 1)
-                        tURL = "http://www.media-site.example/allmusic/midi/" & tUrlLeft
+                    If tUrlTail = ".MID" Then
+                        tUrlTail = Mid(tURL, intNum + 1)
+                        tURL = "http://www.media-site.example/allmusic/midi/" & tUrlTail
                     Else
-                        tUrlLeft = Mid(tURL, intNum + 1)
-                        tURL = "http://www.media-site.example/allmusic/" & tUrlLeft
+                        tUrlTail = Mid(tURL, intNum + 1)
+                        tURL = "http://www.media-site.example/allmusic/" & tUrlTail
                     End If
                     ' Clicking the link that is already loaded does not restart playback.
                     If MeNet.APlayer.URL <> tURL Then
@@ -238,7 +238,7 @@ Partial Public Class FormNet
                         System.Net.ServicePointManager.DefaultConnectionLimit = 50
                         Dim wqqr As System.IO.Stream
                         wqqr = pic.GetResponseStream()
-                        Dim naryteDatas As Bitmap = New Bitmap(wqqr)
+                        Dim picBmp As Bitmap = New Bitmap(wqqr)
                         wqqr.Close()
                         wqqr = Nothing
                         requestPic.Abort()
@@ -250,9 +250,9 @@ Partial Public Class FormNet
                             ' is cleared only after the last one is set.
                             ForeLockYN = True
                             ForeImgWebPath = tURL
-                            ' Cloned so the stored image outlives the Dispose of naryteDatas
+                            ' Cloned so the stored image outlives the Dispose of picBmp
                             ' below.
-                            ForeImg = naryteDatas.Clone
+                            ForeImg = picBmp.Clone
                             Dim frameDimension = New System.Drawing.Imaging.FrameDimension(ForeImg.FrameDimensionsList(0))
                             ' Frame count is more than 1 for animated images.
                             ForeDhzs = ForeImg.GetFrameCount(frameDimension)
@@ -271,7 +271,7 @@ Partial Public Class FormNet
                         ElseIf LrcGch = "bj" Then
                             BackLockYN = True
                             BackImgWebPath = tURL
-                            BackImg = naryteDatas.Clone
+                            BackImg = picBmp.Clone
                             Dim frameDimension = New System.Drawing.Imaging.FrameDimension(BackImg.FrameDimensionsList(0))
                             BackDhzs = BackImg.GetFrameCount(frameDimension)
                             If BackDhzs = 1 Then '即便是张图，背景也是动态的，入存前就处理，这样ondraw时快一点
@@ -282,8 +282,8 @@ Partial Public Class FormNet
                             BackLockYN = False
 
                         End If
-                        naryteDatas.Dispose()
-                        naryteDatas = Nothing
+                        picBmp.Dispose()
+                        picBmp = Nothing
                         requestPic.Abort()
                         pic.Close()
 
@@ -349,7 +349,7 @@ Partial Public Class FormNet
                     d = InStr(otext, ".mp3")
                     url2 = Mid(otext, 1, d + 3)
 
-                    Dim cldio As New ImgDownlad
+                    Dim cldio As New ImgDownload
                     cldio.ImgUrl = url2
                     cldio.ImgName = "F:\telvivik-.Net5.0\wordmp3\" & hy & ".mp3"
 
@@ -467,7 +467,7 @@ Partial Public Class FormNet
 
     End Sub
 
-    Private Sub mnuGxjg2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGxjg.Click
+    Private Sub mnuGxjg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuGxjg.Click
 
         Cursor = New Cursor(DhGb) '使鼠标静止不能动
         If CxFs = "英语" Then
@@ -720,7 +720,7 @@ Partial Public Class FormNet
 
                 ' When ylYN is set, no rebuild is done and the choice goes back to 原库.
                 If Not ylYN Then
-                    mnuGxjg2_Click(sender, e)
+                    mnuGxjg_Click(sender, e)
                     mnuTCBox.Text = "新库"
                 Else
                     sender.text = "原库"

@@ -20,10 +20,10 @@ Partial Public Class FormNet
             If MyVoice.GetVoices("", "").Count = 1 Then '测试中文语音引擎是否存在
                 strHint = "无中文语音引擎，将不能正常朗读！" & vbCrLf
                 strHint = strHint & "若要安装中文语音引擎，请在网页上下载语音文件并安装。"
-                audoChinaOk = False
+                audioChinaOk = False
                 blnNoThat = True
             Else
-                audoChinaOk = True
+                audioChinaOk = True
             End If
         Catch ex As Exception
             strHint = "无中文语音引擎，将不能正常朗读！" & vbCrLf
@@ -33,7 +33,7 @@ Partial Public Class FormNet
         ' The hint is shown before the early exit so the user learns why nothing is read.
         If strHint <> vbNullString Then MsgBox(strHint, MsgBoxStyle.Information, "提示")
         If blnNoThat Then Exit Sub
-        If audoChinaOk Then '按国语发音
+        If audioChinaOk Then '按国语发音
             MyVoice.Rate = -2
             MyVoice.GetVoices("name=Microsoft Mary", "")
             If CxFs = "英语" Then '读英文
@@ -183,13 +183,13 @@ Partial Public Class FormNet
                     ForeLockYN = True
                     PartLockYN = True
                     PartName = PartWay.flower '----图片名称(随即图片)
-                    Dim refObj As New DownPartImg With {.h0 = xcH, .w0 = xcW, .flowerWay = 0}
-                    refObj.GetFlowerArr()
+                    Dim df As New DownPartImg With {.h0 = xcH, .w0 = xcW, .flowerWay = 0}
+                    df.GetFlowerArr()
                     ForeImg = My.Resources.乐队
                     ' ForeDhzs takes the frame count along the image's first frame dimension, so
                     ' animated resources report all their frames.
-                    Dim objGuid As New System.Drawing.Imaging.FrameDimension(ForeImg.FrameDimensionsList(0))
-                    ForeDhzs = ForeImg.GetFrameCount(objGuid)
+                    Dim fd As New System.Drawing.Imaging.FrameDimension(ForeImg.FrameDimensionsList(0))
+                    ForeDhzs = ForeImg.GetFrameCount(fd)
                     fw = ForeImg.Width
                     fh = ForeImg.Height
                     ' Leaving PartLockYN False makes later mouse-ups return at the top, so this

@@ -230,11 +230,11 @@ Partial Public Class FormNet
                                         dcfj2(Word.cm)
                                     End If
 
-                                    Dim linsCount As Integer = CountSonString(Word.cm, "+")
+                                    Dim lineCount As Integer = CountSonString(Word.cm, "+")
                                     ' One 20-pixel line per "+"-separated part on top of the base
                                     ' 20, e.g. "well+known" has one "+" and gives 20 + 2 * 20 =
                                     ' 60; an example sentence adds 40 more below.
-                                    Word.cyheight += (1 + linsCount) * 20
+                                    Word.cyheight += (1 + lineCount) * 20
                                     Dim strYwUrl As String = "http://www.musicsite.example/telvivik/wordmp3/" & CStr(strContent) & ".mp3"
                                     If GetFileExists(strYwUrl) = True Then
                                         ' The pronunciation is loaded but not started, and only if
@@ -506,7 +506,7 @@ Partial Public Class FormNet
     ''' Speaks Word.cm into DirPath &amp; "temp.wav" and loads that file into MeNet's player without
     ''' starting it.
     ''' </summary>
-    Friend Sub StrToMp3(ByVal str As String)
+    Friend Sub StrToWav(ByVal str As String)
         Dim SpFileStream As SpeechLib.SpFileStream = New SpeechLib.SpFileStream
         Try
             Dim Outfile As String = DirPath & "temp.wav"

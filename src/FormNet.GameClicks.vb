@@ -41,7 +41,7 @@ Partial Public Class FormNet
                 PlaySx("嘎")
 
                 ZjLockYN = True
-                cjRecod = False
+                cjRecord = False
                 Word.cm = ""
                 fh = 0
                 Call GetCymf()
@@ -158,7 +158,7 @@ Partial Public Class FormNet
                         Next
                         PlaySx("嘎")
                         clickJs = 0
-                        cjRecod = False
+                        cjRecord = False
                         TextLockYN = True
                         ForeLockYN = True
                         MjpdNo += 1
@@ -191,7 +191,7 @@ Partial Public Class FormNet
                         thd.IsBackground = True
                         thd.Start()
 
-                        cjRecod = False
+                        cjRecord = False
                         TextLockYN = True
                         ForeLockYN = True
                         PartLockYN = True
@@ -259,7 +259,7 @@ Partial Public Class FormNet
                     End If
                     MjpdNo = 1
                     upText = ""
-                    cjRecod = False
+                    cjRecord = False
                     TextLockYN = False
                     PlaySx("嘎")
                 ElseIf rect_上2.Contains(sMouse) Then
@@ -430,7 +430,7 @@ Partial Public Class FormNet
             If rect.Contains(sMouse) Then
                 MyVoice.GetVoices("name=Microsoft Mary", "")
                 MyVoice.Rate = -2
-                If audoChinaOk Then  '有中文
+                If audioChinaOk Then  '有中文
                     If CxFs = "英语" Then
                         ' Item(1) is taken as the US English voice and Item(0) as Chinese, so this
                         ' depends on the order of installed voices and needs at least two.

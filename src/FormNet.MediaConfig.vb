@@ -115,11 +115,11 @@ Partial Public Class FormNet
             GetYyTgc(sZf, tgcArr)
         End If
         If tgcArr IsNot Nothing Then
-            Dim ImgFilePath As String = DirPath & "data\temp.htm"
-            MakeWeb(tgcArr, ImgFilePath)
-            If ImgFilePath <> Nothing Then
+            Dim htmfile As String = DirPath & "data\temp.htm"
+            MakeWeb(tgcArr, htmfile)
+            If htmfile <> Nothing Then
                 With WebBrowser1
-                    .Navigate(ImgFilePath)
+                    .Navigate(htmfile)
                     .Visible = True
                     ' The browser is laid over PanelUp.
                     .Size = PanelUp.Size
@@ -206,21 +206,21 @@ Partial Public Class FormNet
     Private Sub CoBoxBjt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CoBoxBjt.SelectedIndexChanged
         ' Records the background picker as the active part.
         LrcGch = "bj"
-        Dim webPath As String = Nothing
+        Dim bjtLb As String = Nothing
         Dim n As Integer = 0
         Select Case CoBoxBjt.SelectedIndex
             Case 0
-                webPath = "意义"
+                bjtLb = "意义"
             Case 1
-                webPath = "景观"
+                bjtLb = "景观"
             Case 2
-                webPath = "行为"
+                bjtLb = "行为"
             Case 3
-                webPath = "动态"
+                bjtLb = "动态"
             Case 4
-                webPath = "本地背景图"
+                bjtLb = "本地背景图"
         End Select
-        If webPath = "本地背景图" Then
+        If bjtLb = "本地背景图" Then
             Dim openfile As New System.Windows.Forms.OpenFileDialog
             openfile.FileName = ""
             openfile.Title = "选择背景图文件"
@@ -236,14 +236,14 @@ Partial Public Class FormNet
                 BackLockYN = False
             End If
         Else
-            If webPath = "意义" Then
+            If bjtLb = "意义" Then
                 ' "意义" works on a copy, so later changes to SzcySz leave seekImgArr as it is.
                 SzcySz = seekImgArr.Clone
                 n = SzcySz.Length
             Else
                 Dim TxtArr() As String = Nothing
                 Dim sTemp As String = ReadWebCode("http://www.picshare.example/telvivik/BackImg.htm", "utf") '读背景图路径
-                If sTemp <> Nothing AndAlso webPath <> Nothing Then
+                If sTemp <> Nothing AndAlso bjtLb <> Nothing Then
                     TxtArr = sTemp.Split(vbCr)
                     ' Sized for every line, because each line adds at most one entry. It is
                     ' trimmed to n afterwards.
@@ -251,7 +251,7 @@ Partial Public Class FormNet
                     Dim i As Integer
                     For i = 0 To UBound(TxtArr)
                         TxtArr(i) = TxtArr(i).Replace(vbLf, "")   '在ReadTextFile中多了一个Chr(10),\n
-                        Select Case webPath
+                        Select Case bjtLb
                             Case "景观"
                                 ' Entries are picked by single characters of the file name:
                                 ' character 1 and character 7 for this type, character 1 or 7 for
@@ -298,25 +298,25 @@ Partial Public Class FormNet
     Private Sub CoBoxQjt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CoBoxQjt.SelectedIndexChanged
         ' Records the foreground picker as the active part.
         LrcGch = "qj"
-        Dim filePath As String = Nothing
+        Dim qjtLb As String = Nothing
         Dim n As Integer = 0
         Select Case CoBoxQjt.SelectedIndex
             Case 0
-                filePath = "透明"
+                qjtLb = "透明"
             Case 1
-                filePath = "动态"
+                qjtLb = "动态"
             Case 2
-                filePath = "人物"
+                qjtLb = "人物"
             Case 3
-                filePath = "动物"
+                qjtLb = "动物"
             Case 4
-                filePath = "植物"
+                qjtLb = "植物"
             Case 5
-                filePath = "器物"
+                qjtLb = "器物"
             Case 6
-                filePath = "取消前景图"
+                qjtLb = "取消前景图"
         End Select
-        If filePath = "本地前景图" Then
+        If qjtLb = "本地前景图" Then
             DrawInfor("本地前景图将不能保存！", 0, "嘎")
             Dim openfile As New System.Windows.Forms.OpenFileDialog
             openfile.FileName = ""
@@ -339,7 +339,7 @@ Partial Public Class FormNet
                 fy = SCREEN_H - 40 - fh - 10
                 ForeLockYN = False
             End If
-        ElseIf filePath = "取消前景图" Then
+        ElseIf qjtLb = "取消前景图" Then
             ' Cancelling disables the three foreground controls. No path in this method enables
             ' them again.
             ForeLockYN = True
@@ -352,13 +352,13 @@ Partial Public Class FormNet
             Cursor = New Cursor(DhGb)
             Dim TxtArr() As String = Nothing
             Dim sTemp As String = ReadWebCode("http://www.picshare.example/telvivik/foreImg.htm", "utf")
-            If filePath <> Nothing AndAlso sTemp <> Nothing Then
+            If qjtLb <> Nothing AndAlso sTemp <> Nothing Then
                 TxtArr = sTemp.Split(vbCr)
                 ReDim SzcySz(TxtArr.Length - 1)
                 Dim i As Integer
                 For i = 0 To UBound(TxtArr)
                     TxtArr(i) = TxtArr(i).Replace(vbLf, "")   '在ReadTextFile中多了一个Chr(10),\n
-                    Select Case filePath
+                    Select Case qjtLb
                         Case "透明"
                             ' The transparent type tests character 8 and the animated type
                             ' character 7; the other types test character 1.

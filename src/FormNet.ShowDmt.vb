@@ -645,8 +645,8 @@ GraphicsUnit.Pixel)
                             il.DrawString(LrcGch, hgfont, sdb, x, y)
                         End Using
 
-                        Dim yxjf As Image = New Bitmap(xcW, 30)
-                        Using im As Graphics = Graphics.FromImage(yxjf)
+                        Dim lrcJdImg As Image = New Bitmap(xcW, 30)
+                        Using im As Graphics = Graphics.FromImage(lrcJdImg)
                             im.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
                             im.CompositingMode = Drawing2D.CompositingMode.SourceOver
                             im.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
@@ -656,8 +656,8 @@ GraphicsUnit.Pixel)
                             End Using
                         End Using
 
-                        il.DrawImage(yxjf, New Rectangle(x, y, Word.size.Width * gcxsjd, 30), New Rectangle(x, y, Word.size.Width * gcxsjd, 30), GraphicsUnit.Pixel)
-                        yxjf.Dispose()
+                        il.DrawImage(lrcJdImg, New Rectangle(x, y, Word.size.Width * gcxsjd, 30), New Rectangle(x, y, Word.size.Width * gcxsjd, 30), GraphicsUnit.Pixel)
+                        lrcJdImg.Dispose()
                     End Using
                     ms_moveinfor.Graphics.DrawImageUnscaled(lrcimg, x00 + 10, y00 + 335)
                     lrcimg.Dispose() : hgfont.Dispose()

@@ -119,7 +119,7 @@ Partial Public Class FormNet
                 MdbRow.Delete()
             End If
         End If
-        curePage = 0
+        curPage = 0
         TreeView1.Enabled = True
         Dim Aiblj As String = DirPath & "data\config.xml"
         Dim MRegValue As String
@@ -258,7 +258,7 @@ Partial Public Class FormNet
     End Sub
 #End Region
     '文字框回车事件
-    Private Sub mnuTextBox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mnuTxtBox.KeyDown
+    Private Sub mnuTxtBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mnuTxtBox.KeyDown
         Dim CC = Microsoft.VisualBasic.Right(Trim(mnuTxtBox.Text), 1)
         ' This runs on key down. Enter searches only when the text is not blank and does not end
         ' in a full-width or half-width exclamation mark.

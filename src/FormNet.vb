@@ -80,7 +80,7 @@ Partial Public Class FormNet
     ''' There is one shared voice object for every form, and it stays Nothing until it is assigned.
     ''' </summary>
     Public Shared MyVoice As SpeechLib.SpVoice
-    Public Shared audoChinaOk As Boolean
+    Public Shared audioChinaOk As Boolean
     Dim gcjd As Single
     Dim gcxsjd As Single
     Dim oldTp As String
@@ -114,7 +114,7 @@ Partial Public Class FormNet
     Public Shared Ai As Single
     Public Shared ylYN As Boolean
     Public Shared mfR As Int16
-    Private cjRecod As Boolean
+    Private cjRecord As Boolean
     Public Shared startTime As Date
     Public Shared upText As String
     Public Shared yxjb As String

@@ -13,7 +13,7 @@ Public Class FormPj
     ''' </summary>
     Dim clickXm As String
 
-    Private Sub backColorSet()
+    Private Sub foreColorSet()
         Label3.ForeColor = Color.Aqua
         Label4.ForeColor = Color.Aqua
         Label5.ForeColor = Color.Aqua
@@ -169,23 +169,23 @@ Public Class FormPj
             ' code page, so whatever reads this file needs the same code page to get the Chinese
             ' text back.
             Dim sw As New StreamWriter(pjFile, True, System.Text.Encoding.Default)
-            Dim a As String = Nothing
+            Dim pjStr As String = Nothing
 
-            Dim b As String = Word.cy
+            Dim cyStr As String = Word.cy
             ' The meaning comes from a multi-line text and has to fit in one line, so line breaks
             ' are removed before joining.
-            b = b.Replace(vbCr, "").Replace(vbLf, "")
+            cyStr = cyStr.Replace(vbCr, "").Replace(vbLf, "")
 
             ' The line has ten fields separated by "+": pinyin, headword, meaning, 词性, 结构, 分类, 频度,
             ' 正反, 等次, 词类. This differs from the column order read in Load, where 词类 (FL3) comes
             ' before 等次 and 正反.
-            a = a & Word.py & "+" & Word.cm & "+" & b & "+"
+            pjStr = pjStr & Word.py & "+" & Word.cm & "+" & cyStr & "+"
 
             ' Mid(...,4) drops a three-character prefix, e.g. "词性:名词人物达人" gives "名词人物达人". Every
             ' label prefix must stay two characters plus one colon, half-width or full-width.
-            a = a & Mid(Label3.Text, 4) & "+" & Mid(Label4.Text, 4) & "+" & Mid(Label5.Text, 4) & "+"
-            a = a & Mid(Label6.Text, 4) & "+" & Mid(Label8.Text, 4) & "+" & Mid(Label9.Text, 4) & "+" & Mid(Label7.Text, 4)
-            sw.WriteLine(a)
+            pjStr = pjStr & Mid(Label3.Text, 4) & "+" & Mid(Label4.Text, 4) & "+" & Mid(Label5.Text, 4) & "+"
+            pjStr = pjStr & Mid(Label6.Text, 4) & "+" & Mid(Label8.Text, 4) & "+" & Mid(Label9.Text, 4) & "+" & Mid(Label7.Text, 4)
+            sw.WriteLine(pjStr)
             sw.Close()
 
         Catch ex As Exception

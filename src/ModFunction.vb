@@ -754,9 +754,9 @@ FjEnd:
             netHttp.Timeout = 5000
             Dim mywebresponse As HttpWebResponse = netHttp.GetResponse
             netHttp.KeepAlive = False
-            Dim mysteream As New StreamReader(mywebresponse.GetResponseStream, System.Text.Encoding.GetEncoding("GB2312"))
-            Dim myHead As String = mysteream.ReadToEnd()
-            mysteream.Close() '连同响应一起关闭，放回连接
+            Dim mystream As New StreamReader(mywebresponse.GetResponseStream, System.Text.Encoding.GetEncoding("GB2312"))
+            Dim myHead As String = mystream.ReadToEnd()
+            mystream.Close() '连同响应一起关闭，放回连接
             Return myHead
         Catch ex As Exception
             Return Nothing
@@ -951,7 +951,7 @@ FjEnd:
         End If
         Return strSub
     End Function
-    Public Function SonIndexMonth(ByVal strMonther As String, ByVal strSon As String, _
+    Public Function SonIndexMonth(ByVal strMother As String, ByVal strSon As String, _
                                   Optional ByVal shrNo As Int16 = 1) As Int16
         '依数尺返回指定的子字符位置,不指定数字则为"找第一个分隔符"
         'myPoystring,string,specified symbol, no N symbol in string
@@ -960,10 +960,10 @@ FjEnd:
 
         Dim shrMonthStartIndex, myIndex, myIndexNo As Int16
         SonIndexMonth = 0
-        If InStr(strMonther, strSon) > 0 Then
+        If InStr(strMother, strSon) > 0 Then
             myIndex = 1
             Do
-                myIndexNo = InStr(myIndex, strMonther, strSon)
+                myIndexNo = InStr(myIndex, strMother, strSon)
                 If myIndexNo > 0 Then
                     shrMonthStartIndex = shrMonthStartIndex + 1
                     If shrMonthStartIndex = shrNo Then
@@ -976,18 +976,18 @@ FjEnd:
 
         Return SonIndexMonth
     End Function
-    Public Function CountSonString(ByVal strMonther As String, ByVal strSon As String) As Int16
+    Public Function CountSonString(ByVal strMother As String, ByVal strSon As String) As Int16
         '统计子字符串个数
         'Return String Sum number
         '**************************
         Dim shrIndexNo As Int16
         Dim shrIndexTimes As Int16
         Dim shrCountSonString As Int16 = 0
-        If InStr(strMonther, strSon) > 0 Then
+        If InStr(strMother, strSon) > 0 Then
             shrIndexNo = 1
             Do
                 '判断起始点是否有关键字
-                shrIndexTimes = InStr(shrIndexNo, strMonther, strSon)
+                shrIndexTimes = InStr(shrIndexNo, strMother, strSon)
                 If shrIndexTimes > 0 Then
                     shrCountSonString = shrCountSonString + 1
                 End If
@@ -1237,7 +1237,7 @@ FjEnd:
     End Function
 #End Region
     Public Function GetWordType(ByVal strText As String) As String
-        Dim isChinese, isEnglish As Boolean
+        Dim isChinese, isQj As Boolean
         Dim strReturn As String
         '判断是否为中文
         isChinese = System.Text.RegularExpressions.Regex.IsMatch(strText, "[\u4e00-\u9fa5]")
@@ -1246,8 +1246,8 @@ FjEnd:
         Else
             strReturn = "Zm"
         End If
-        isEnglish = System.Text.RegularExpressions.Regex.IsMatch(strText, "[^\x00-\x7F]")
-        If isEnglish Then
+        isQj = System.Text.RegularExpressions.Regex.IsMatch(strText, "[^\x00-\x7F]")
+        If isQj Then
             strReturn = strReturn & "-Qj" '全角
         Else
             strReturn = strReturn & "-Bj" '半角
@@ -1509,10 +1509,10 @@ FjEnd:
             Dim myFile As System.IO.FileInfo
             For Each myFile In MyFiles
                 strPath = myFile.FullName
-                Dim strDay As String
+                Dim strShortName As String
                 countPath = InStrRev(myFile.FullName, "\")
-                strDay = Mid(Mid(strPath, countPath + 1), 3)
-                strName = Mid(strPath, 1, CInt(countPath)) & strDay
+                strShortName = Mid(Mid(strPath, countPath + 1), 3)
+                strName = Mid(strPath, 1, CInt(countPath)) & strShortName
                 System.IO.File.Copy(strPath, strName, False) '同名的已在：不覆盖，出错返回False
                 System.IO.File.Delete(strPath)
             Next
@@ -1920,14 +1920,14 @@ FjEnd:
         Dim rdlen, totlen As Long
         Dim outFilePath As String
         Dim MybyteArray(100) As Byte
-        Dim MyTripleDESCSP As New DESCryptoServiceProvider
+        Dim MyDESCSP As New DESCryptoServiceProvider
 
         'IV 必须是八个字节，可以理解为随机取的八个字符
         Dim DesIV() As Byte = {&H12, &H34, &H56, &H78, &H90, &HAB, &HCD, &HEF}
-        Dim PasswordHashByteArray() As Byte
+        Dim PasswordByteArray() As Byte
 
         '秘密密钥指定后创建编码
-        PasswordHashByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
+        PasswordByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
         '取文件名加上mi或me
         Dim myfileName As String
         Dim shr1, shr2 As Int16
@@ -1948,7 +1948,7 @@ FjEnd:
                     outFs.SetLength(0)
                     rdlen = 0
                     totlen = fs.Length '文件长度
-                    Dim mycrypt As New CryptoStream(outFs, MyTripleDESCSP.CreateEncryptor(PasswordHashByteArray, DesIV), CryptoStreamMode.Write)
+                    Dim mycrypt As New CryptoStream(outFs, MyDESCSP.CreateEncryptor(PasswordByteArray, DesIV), CryptoStreamMode.Write)
                     '读取文件流，并写到加密文件
                     Dim size As Integer
                     While (rdlen < totlen) '每次读取100个字节数
@@ -1967,7 +1967,7 @@ FjEnd:
                     outFs.SetLength(0)
                     totlen = fs.Length
                     rdlen = 0
-                    Dim Encstream As New CryptoStream(outFs, MyTripleDESCSP.CreateDecryptor(PasswordHashByteArray, DesIV), CryptoStreamMode.Write)
+                    Dim Encstream As New CryptoStream(outFs, MyDESCSP.CreateDecryptor(PasswordByteArray, DesIV), CryptoStreamMode.Write)
                     '读取加密文件流到以解密
                     While (rdlen < totlen)
                         Dim len As Integer = fs.Read(MybyteArray, 0, 100)
@@ -2023,7 +2023,7 @@ FjEnd:
         Dim Vlgz, Vlgs, Vlgx, Vyfs, Vyfh, Vby As Object
         Dim strLunar As Object
         Dim WeekdayArr(), TarArr(), MnArr(), SdArr(), LyArr(), RqArr(), YyArr() As Object
-        Dim WeekNumArr As Object
+        Dim strMonthDay As Object
         WeekdayArr = New Object() {" * ", "周日", "周一", "周二", "周三", "周四", "周五", "周六"}
         TarArr = New Object() {"甲", "乙", "丙", "丁", "戊", "己", "庚", "辛", "壬", "癸"}
         MnArr = New Object() {"子", "丑", "寅", "卯", "辰", "巳", "午", "未", "申", "酉", "戌", "亥"}
@@ -2106,14 +2106,14 @@ FjEnd:
         strLunar = "农历" & TarArr(((Bgz - 4) Mod 60) Mod 10) & MnArr(((Bgz - 4) Mod 60) Mod 12) & "年" & _
                    "(" & SdArr(((Bgz - 4) Mod 60) Mod 12) & ")"
         If Bgx < 1 Then
-            WeekNumArr = "闰" & RqArr(-1 * Bgx)
+            strMonthDay = "闰" & RqArr(-1 * Bgx)
         Else
-            WeekNumArr = RqArr(Bgx)
+            strMonthDay = RqArr(Bgx)
         End If
 
-        WeekNumArr = WeekNumArr & "月"
-        WeekNumArr = WeekNumArr & LyArr(Bsz)
-        Return (WeekNumArr)
+        strMonthDay = strMonthDay & "月"
+        strMonthDay = strMonthDay & LyArr(Bsz)
+        Return (strMonthDay)
     End Function
 #Region "获取地址用函数"
     ''' <summary>
@@ -2148,13 +2148,13 @@ FjEnd:
             '从反馈的信息中读取流数据。    
             Dim reader As StreamReader = New StreamReader(response.GetResponseStream(), Encoding.GetEncoding(strCodei))
             '获取抓取的网页源代码    
-            Dim myIP As String
-            Dim reslut As String = Nothing '设置临时变量,存储抓来的数据。    
+            Dim myLine As String
+            Dim result As String = Nothing '设置临时变量,存储抓来的数据。    
 
             Do
-                myIP = reader.ReadLine()
-                reslut = reslut + myIP & vbCrLf
-            Loop Until myIP Is Nothing
+                myLine = reader.ReadLine()
+                result = result + myLine & vbCrLf
+            Loop Until myLine Is Nothing
 
 
             reader.Close()
@@ -2164,13 +2164,13 @@ FjEnd:
 
             Dim strIp As String
             Dim myIdInt As Int32
-            myIdInt = InStr(reslut, "你的IP")
-            strIp = Mid(reslut, myIdInt + 21, 20)
+            myIdInt = InStr(result, "你的IP")
+            strIp = Mid(result, myIdInt + 21, 20)
             '计算值
             myIdInt = InStr(strIp, "<")
-            reslut = Mid(strIp, 1, myIdInt - 1)
+            result = Mid(strIp, 1, myIdInt - 1)
             '返回值
-            Return reslut
+            Return result
         Catch ex As Exception
             Return Nothing
         End Try
@@ -2254,23 +2254,23 @@ FjEnd:
 
             Case 1
 
-                Dim PasswordHashByteArray() As Byte
-                PasswordHashByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
+                Dim PasswordByteArray() As Byte
+                PasswordByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
                 Dim MyByte() As Byte = System.Text.Encoding.UTF8.GetBytes(MyData)
                 Dim ms As New MemoryStream()
-                Dim mycsc As New CryptoStream(ms, mydcs.CreateEncryptor(PasswordHashByteArray, DesIV), CryptoStreamMode.Write)
+                Dim mycsc As New CryptoStream(ms, mydcs.CreateEncryptor(PasswordByteArray, DesIV), CryptoStreamMode.Write)
                 mycsc.Write(MyByte, 0, MyByte.Length)
                 mycsc.FlushFinalBlock()
                 DcsfJmzfc = Convert.ToBase64String(ms.ToArray())
 
             Case 2
                 Try
-                    Dim PasswordHashByteArray() As Byte
-                    PasswordHashByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
+                    Dim PasswordByteArray() As Byte
+                    PasswordByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
                     '待解密的流
                     Dim MyByte() As Byte = Convert.FromBase64String(MyData)
                     Dim ms As New MemoryStream()
-                    Dim mycsc As New CryptoStream(ms, mydcs.CreateDecryptor(PasswordHashByteArray, DesIV), CryptoStreamMode.Write)
+                    Dim mycsc As New CryptoStream(ms, mydcs.CreateDecryptor(PasswordByteArray, DesIV), CryptoStreamMode.Write)
                     mycsc.Write(MyByte, 0, MyByte.Length)
                     mycsc.FlushFinalBlock()
                     DcsfJmzfc = New UTF8Encoding().GetString(ms.ToArray())

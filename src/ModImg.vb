@@ -39,8 +39,8 @@ Module ModImg
             myreq.Timeout = 3000
             myreq.KeepAlive = False
             System.Net.ServicePointManager.DefaultConnectionLimit = 50
-            Dim myRespone As System.Net.HttpWebResponse = myreq.GetResponse()
-            Dim ReStream As Stream = myRespone.GetResponseStream()
+            Dim myResponse As System.Net.HttpWebResponse = myreq.GetResponse()
+            Dim ReStream As Stream = myResponse.GetResponseStream()
             ForeImg = New Bitmap(ReStream)
             ' The frame count along the first dimension tells animated images (more than 1) from
             ' still ones. saveDmtInfor uses ForeDhzs to decide whether to fetch the file again.
@@ -129,8 +129,8 @@ Module ModImg
             ReStream.Close()
             ReStream = Nothing
             myreq.Abort()
-            myRespone.Close()
-            myRespone = Nothing
+            myResponse.Close()
+            myResponse = Nothing
         Catch ex As Exception
         End Try
     End Sub
@@ -163,7 +163,7 @@ Module ModImg
             ' The extension is the last four characters of the source path: ".gif" for "x.gif",
             ' but "jpeg" with no dot for "x.jpeg".
             backPath = dirImgPath + "backimage" + Right(BackImgWebPath, 4)
-            Dim stream1 As Stream
+            Dim rStream As Stream
             ' A still background is re-encoded from the bitmap in memory. An animated one is
             ' copied byte for byte from its source, because a JPEG keeps only one frame.
             If BackDhzs = 1 Then
@@ -174,19 +174,19 @@ Module ModImg
                         Dim myreq As System.Net.HttpWebRequest
                         myreq = Net.WebRequest.Create(BackImgWebPath)
                         myreq.Timeout = 3000
-                        Dim myRespone As System.Net.HttpWebResponse = myreq.GetResponse()
-                        stream1 = myRespone.GetResponseStream()
-                        Dim stream2 As Stream = New FileStream(backPath, FileMode.Create)
+                        Dim myResponse As System.Net.HttpWebResponse = myreq.GetResponse()
+                        rStream = myResponse.GetResponseStream()
+                        Dim sStream As Stream = New FileStream(backPath, FileMode.Create)
                         ' Dim by(1024) holds 1025 bytes. The loop always uses by.Length, so the
                         ' count stays consistent.
                         Dim by(1024) As Byte
-                        Dim osize As Integer = stream1.Read(by, 0, by.Length)
+                        Dim osize As Integer = rStream.Read(by, 0, by.Length)
                         While osize > 0
-                            stream2.Write(by, 0, osize)
-                            osize = stream1.Read(by, 0, by.Length)
+                            sStream.Write(by, 0, osize)
+                            osize = rStream.Read(by, 0, by.Length)
                         End While
-                        stream2.Close()
-                        stream1.Close()
+                        sStream.Close()
+                        rStream.Close()
                     Catch ex As Exception
                         DrawInfor("保存失败!", False, "失败")
                         ' On a failed copy the half-built folder is removed and no archive is
@@ -224,17 +224,17 @@ Module ModImg
                             Dim myreq As System.Net.HttpWebRequest
                             myreq = Net.WebRequest.Create(ForeImgWebPath)
                             myreq.Timeout = 3000
-                            Dim myRespone As System.Net.HttpWebResponse = myreq.GetResponse()
-                            stream1 = myRespone.GetResponseStream()
-                            Dim stream2 As Stream = New FileStream(forePath, FileMode.Create)
+                            Dim myResponse As System.Net.HttpWebResponse = myreq.GetResponse()
+                            rStream = myResponse.GetResponseStream()
+                            Dim sStream As Stream = New FileStream(forePath, FileMode.Create)
                             Dim by(1024) As Byte
-                            Dim osize As Integer = stream1.Read(by, 0, by.Length)
+                            Dim osize As Integer = rStream.Read(by, 0, by.Length)
                             While osize > 0
-                                stream2.Write(by, 0, osize)
-                                osize = stream1.Read(by, 0, by.Length)
+                                sStream.Write(by, 0, osize)
+                                osize = rStream.Read(by, 0, by.Length)
                             End While
-                            stream2.Close()
-                            stream1.Close()
+                            sStream.Close()
+                            rStream.Close()
                         Catch ex As Exception
                             DrawInfor("保存失败!", False, "失败")
                             My.Computer.FileSystem.DeleteDirectory(dirImgPath, FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -352,7 +352,7 @@ Module ModImg
         Dim fireCz As Char() = {"星"c, "火"c, "光"c}
         Dim circleCz As Char() = {"走"c, "奔"c, "跑"c, "步"c, "行"c, "舞"c}
         Dim ballCz As Char() = {"梦"c, "影"c, "幻"c, "消"c, "天"c}
-        Dim flag As Boolean = True
+        Dim matchYN As Boolean = True
         Dim w As Integer = MeNet.PanelUp.Width
         Dim h As Integer = MeNet.PanelUp.Height
         If yyName.IndexOfAny(rainCz) >= 0 Then
@@ -389,9 +389,9 @@ Module ModImg
             PartName = PartWay.ball
             GetBallArr(w, h)
         Else
-            flag = False
+            matchYN = False
         End If
-        If flag Then
+        If matchYN Then
             PartLockYN = False
         End If
         rainCz = Nothing
@@ -544,15 +544,15 @@ Module ModImg
     ''' decode failure.
     ''' </summary>
     Friend Sub GetSjBackImg()
-        Dim Url As String = ReadWebCode("http://www.imagesite.example/telvivik/BackImg.htm", "utf")
+        Dim urlCode As String = ReadWebCode("http://www.imagesite.example/telvivik/BackImg.htm", "utf")
         Dim netImg() As String = Nothing
         Dim netImgWz As String = Nothing
         Dim img As Bitmap
-        If Url <> Nothing Then
+        If urlCode <> Nothing Then
             ' vbNewLine is passed where Split expects characters, so only its first character, the
             ' carriage return, is used. Each following line keeps a leading line feed, which the
             ' Replace below removes.
-            netImg = Url.Split(vbNewLine) '存入img.htm
+            netImg = urlCode.Split(vbNewLine) '存入img.htm
             Dim netImgs As New ArrayList
             For i As Integer = 0 To netImg.Length - 1 '数组.length 数组长度
                 netImg(i) = netImg(i).Replace(Chr(10), "")
@@ -570,11 +570,9 @@ Module ModImg
             rs = Int(Rnd() * netImgs.Count)
             BackLockYN = True
             Try
-                ' This local ForeImgWebPath hides the module-level one, so the module value is not
-                ' changed.
-                Dim ForeImgWebPath As String = "http://www.imagesite.example/allimg/" & CStr(netImgs(rs))
+                Dim imgUrl As String = "http://www.imagesite.example/allimg/" & CStr(netImgs(rs))
                 Dim wRequest As System.Net.WebRequest
-                wRequest = System.Net.WebRequest.Create(ForeImgWebPath)    '// 注:Create 是静态方法, 也可以用 Dim myRequest As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(strPicUrl) 替代
+                wRequest = System.Net.WebRequest.Create(imgUrl)    '// 注:Create 是静态方法, 也可以用 Dim myRequest As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(strPicUrl) 替代
                 wRequest.Timeout = 5000
                 Dim myResponse As System.Net.WebResponse = wRequest.GetResponse()
                 img = New Bitmap(myResponse.GetResponseStream())
@@ -877,8 +875,8 @@ Module ModImg
                     myreq.Timeout = 2000
                     myreq.KeepAlive = False
                     System.Net.ServicePointManager.DefaultConnectionLimit = 50
-                    Dim myRespone As System.Net.HttpWebResponse = myreq.GetResponse()
-                    Dim ReStream As Stream = myRespone.GetResponseStream()
+                    Dim myResponse As System.Net.HttpWebResponse = myreq.GetResponse()
+                    Dim ReStream As Stream = myResponse.GetResponseStream()
                     BackLockYN = True
                     ' BackImg, BackDhzs and BackImg0 are replaced together under imgLock.
                     SyncLock imgLock
@@ -894,8 +892,8 @@ Module ModImg
                     ReStream.Close()
                     ReStream = Nothing
                     myreq.Abort()
-                    myRespone.Close()
-                    myRespone = Nothing
+                    myResponse.Close()
+                    myResponse = Nothing
                     GC.Collect()
                     If FormNet.ylYN = False Then
                         TextLockYN = True
@@ -907,7 +905,7 @@ Module ModImg
                     End If
                     BackLockYN = False
                     myreq.Abort()
-                    myRespone.Close()
+                    myResponse.Close()
                 Catch Ex As Exception
                     ' On failure, BackImg keeps its previous image and the lock flag is released.
                     BackLockYN = False
@@ -984,14 +982,14 @@ Module ModImg
             End If
             Dim qqjimgCodes() As String = qqjInfor.Split("/")
             Dim net As String = Nothing
-            ' curePage cycles: with three scenes it shows 0, 1, 2, then resets to 0 and ends at 1.
-            If curePage <= UBound(qqjimgCodes) Then
-                net = qqjimgCodes(curePage)
+            ' curPage cycles: with three scenes it shows 0, 1, 2, then resets to 0 and ends at 1.
+            If curPage <= UBound(qqjimgCodes) Then
+                net = qqjimgCodes(curPage)
             Else
-                curePage = 0
-                net = qqjimgCodes(curePage)
+                curPage = 0
+                net = qqjimgCodes(curPage)
             End If
-            curePage += 1
+            curPage += 1
             GetTelvivikQj(net)
             Exit Sub
         End If
@@ -1719,11 +1717,11 @@ Module ModImg
             ' colours. 0 and 6 are picked half as often as 1 to 5.
             wz = Rnd() * 6
             WW = CInt(Rnd() * w0 / 10) + 30
-            PartImgSz(i).img = DrawBobble(WW, WW, colorArr(wz))
+            PartImgSz(i).img = DrawBubble(WW, WW, colorArr(wz))
         Next
         Erase colorArr
     End Sub
-    Friend Function DrawBobble(ByVal w As Short, ByVal h As Short, ByVal clr As Color) As Bitmap
+    Friend Function DrawBubble(ByVal w As Short, ByVal h As Short, ByVal clr As Color) As Bitmap
         Dim tmpImg As Bitmap = New Bitmap(w, h)
         Dim g As Graphics = Graphics.FromImage(tmpImg)
         Dim clr1 As Color = Color.FromArgb(100, 255, 255, 255)
@@ -1784,18 +1782,18 @@ Module ModImg
 
     Public Function Draw3Wwz(ByVal strWord As String, ByVal wzFont As Font) As Bitmap
         strWord = CmFh(strWord)
-        Dim SizeF As SizeF = GetWordSize(strWord, wzFont)
+        Dim sSize As SizeF = GetWordSize(strWord, wzFont)
         ' The 50 extra pixels of width leave room for the extrusion.
-        Dim retnBitmap As New Bitmap(CInt(SizeF.Width + 50), CInt(SizeF.Height))
+        Dim retnBitmap As New Bitmap(CInt(sSize.Width + 50), CInt(sSize.Height))
         Dim myG As Graphics = Graphics.FromImage(retnBitmap)
         myG.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         Dim bc As SolidBrush = Nothing
         myG.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         myG.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
         Dim myPath As New Drawing2D.GraphicsPath
-        Dim format1 As New StringFormat()
+        Dim stf As New StringFormat()
         Dim s1 As New FontFamily(wzFont.Name)
-        myPath.AddString(strWord, s1, CInt(wzFont.Style), wzFont.Size, New Point(0, 0), format1)
+        myPath.AddString(strWord, s1, CInt(wzFont.Style), wzFont.Size, New Point(0, 0), stf)
         Dim pf As PointF() = myPath.PathPoints
         Dim types As Byte() = myPath.PathTypes
         Dim dGraph As Drawing2D.GraphicsPath = Nothing
@@ -1829,7 +1827,7 @@ Module ModImg
         myG.Dispose()
         dGraph.Dispose()
         s1.Dispose()
-        format1.Dispose()
+        stf.Dispose()
         myPath.Dispose()
         bc.Dispose()
         Return retnBitmap
@@ -1851,8 +1849,8 @@ Module ModImg
             stf = New StringFormat
             stf.Alignment = StringAlignment.Near
             Brush = New SolidBrush(Color.FromArgb(80, 0, 0, 255))
-            Dim size1 As SizeF = GetWordSize(text, New Font("宋体", 12))
-            pG.FillRectangle(Brush, New Rectangle(x, y, size1.Width + 10, size1.Height + 10))
+            Dim sSize As SizeF = GetWordSize(text, New Font("宋体", 12))
+            pG.FillRectangle(Brush, New Rectangle(x, y, sSize.Width + 10, sSize.Height + 10))
             pG.DrawString(text, New Font("宋体", 12), Brushes.White, x + 5, y + 5, stf)
             pG.Dispose()
         Catch ex As Exception

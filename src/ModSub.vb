@@ -132,7 +132,7 @@ Module ModSub
         Dim Path As String = DirPath & "data\" & strData & ".mdb"
         Dim strFgf As String = "，"
         Dim szWjZj As Short
-        Dim str() As Short
+        Dim arrSjs() As Short
         Dim cm0 As String = Nothing
         Select Case jzlx
             Case "8字句", "句子类型"
@@ -185,12 +185,12 @@ Module ModSub
             kck.Clear()
         End If
 
-        Call GetSjs(0, 9, str)
+        Call GetSjs(0, 9, arrSjs)
 
         For i As Integer = 0 To 9
             FormNet.ylWz(i, 0) = 18 + i * ((FormNet.xcW - 40) / 10)
             FormNet.ylWz(i, 1) = 150
-            FormNet.ylWz(i, 2) = str(i)
+            FormNet.ylWz(i, 2) = arrSjs(i)
             FormNet.ylWz(i, 3) = 100
         Next
 
@@ -206,7 +206,7 @@ Module ModSub
         Dim showStr As String
         Dim pos As Integer
         Try
-            Dim shellWindws As SHDocVw.ShellWindows = New SHDocVw.ShellWindowsClass()
+            Dim shellWindows As SHDocVw.ShellWindows = New SHDocVw.ShellWindowsClass()
             Dim ie As SHDocVw.InternetExplorer
             Dim wbDoc As mshtml.HTMLDocument
             Dim bl As Boolean = False
@@ -214,7 +214,7 @@ Module ModSub
             Do
                 Threading.Thread.Sleep(500)
                 sblx += 1
-                For Each ie In shellWindws
+                For Each ie In shellWindows
                     If ie.Document.ToString = "mshtml.HTMLDocumentClass" Then
                         wbDoc = TryCast(ie.Document, mshtml.HTMLDocument)
                         If wbDoc.title = "_百度图片搜索" Then
@@ -259,12 +259,12 @@ Module ModSub
 
     End Sub
 
-    Friend Sub GetTpForXml(ByVal xmlFile As String)
-        Dim xmlDir As String = Replace(xmlFile, ".tif", ".xml")
+    Friend Sub GetTpForXml(ByVal tifFile As String)
+        Dim xmlDir As String = Replace(tifFile, ".tif", ".xml")
         If Directory.Exists(xmlDir) Then My.Computer.FileSystem.DeleteDirectory(xmlDir, FileIO. _
             DeleteDirectoryOption.DeleteAllContents)
         Dim xmlFile0 As String = Nothing
-        If ClsZip.UnZipFile(xmlFile, xmlDir) Then
+        If ClsZip.UnZipFile(tifFile, xmlDir) Then
             xmlFile0 = DirPath & "image\" & Word.cm & ".xml\pzinfor.xml"
             If File.Exists(xmlFile0) Then
                 Try
@@ -312,10 +312,10 @@ Module ModSub
                             Case PartWay.rain
                                 Call GetRainArr(FormNet.xcW, FormNet.xcH)
                             Case PartWay.leaf
-                                Dim FlowerW As New DownPartImg
-                                FlowerW.h0 = FormNet.xcH
-                                FlowerW.w0 = FormNet.xcW
-                                FlowerW.GetLeafArr()
+                                Dim LeafW As New DownPartImg
+                                LeafW.h0 = FormNet.xcH
+                                LeafW.w0 = FormNet.xcW
+                                LeafW.GetLeafArr()
                             Case PartWay.lover
                                 Call GetHeartArr(FormNet.xcW, FormNet.xcH)
                             Case PartWay.ball
@@ -360,7 +360,7 @@ Module ModSub
                     End If
                     Try
 
-                        Dim dirStr As String = Replace(xmlFile, ".tif", ".xml")
+                        Dim dirStr As String = Replace(tifFile, ".tif", ".xml")
                         My.Computer.FileSystem.DeleteDirectory(dirStr, FileIO. _
                                                         DeleteDirectoryOption.DeleteAllContents)
 
@@ -379,18 +379,18 @@ Module ModSub
 
     Friend Sub DownZipCl(ByVal str As String)
         Try
-            Dim XmlPath As String
-            XmlPath = DirPath & "image\" & str & ".tif"
-            If File.Exists(XmlPath) Then
-                XmlPath = DirPath & "image\" & str & ".zip"
-                If File.Exists(XmlPath) Then
+            Dim zipPath As String
+            zipPath = DirPath & "image\" & str & ".tif"
+            If File.Exists(zipPath) Then
+                zipPath = DirPath & "image\" & str & ".zip"
+                If File.Exists(zipPath) Then
                     File.Delete(DirPath & "image\" & str & ".tif")
-                    Rename(XmlPath, DirPath & "image\" & str & ".tif")
+                    Rename(zipPath, DirPath & "image\" & str & ".tif")
                 End If
             Else
-                XmlPath = DirPath & "image\" & str & ".zip"
-                If File.Exists(XmlPath) Then
-                    Rename(XmlPath, DirPath & "image\" & str & ".tif")
+                zipPath = DirPath & "image\" & str & ".zip"
+                If File.Exists(zipPath) Then
+                    Rename(zipPath, DirPath & "image\" & str & ".tif")
                 End If
             End If
         Catch ex As Exception
@@ -469,7 +469,7 @@ Module ModSub
 
     End Sub
 
-    Friend Function getFistMaxWord(ByVal text As String, ByVal allWord As Boolean) As String
+    Friend Function getFirstMaxWord(ByVal text As String, ByVal allWord As Boolean) As String
         '分隔字符，检索最大的字
         Dim strFjz As String = Nothing
         If text.Length >= 5 Then
@@ -616,7 +616,7 @@ Module ModSub
         Dim sjgcm As String = Nothing, sjgcy As String = Nothing
         Dim sjhcm As String = Nothing, sjhcy As String = Nothing
         cy = Nothing
-        Dim firstYy, firstCm As String
+        Dim firstYy As String
         Dim k3 As Integer
         Word.py = Word.py & "|"
         For a As Integer = 1 To dc0.Length - 2
@@ -662,18 +662,18 @@ Module ModSub
                                 k3 = Array.IndexOf(FormNet.yyhzcm, j)
                                 If k3 >= 0 Then
                                     sjhcm = j
-                                    firstCm = FormNet.yyhzcy(k3)
+                                    sjhcy = FormNet.yyhzcy(k3)
                                 Else
                                     cy = findWord(j)
                                     If cy <> Nothing Then
                                         sjhcm = j
-                                        firstCm = cy
+                                        sjhcy = cy
                                     End If
                                 End If
                                 If sjhcm <> Nothing Then
                                     If sjjcm & sjgcm & sjhcm = dc0 Then
                                         Word.cm = sjjcm & "+" & sjgcm & "+" & sjhcm
-                                        Word.py = Word.py & firstYy & "\" & sjgcy & "\" & firstCm
+                                        Word.py = Word.py & firstYy & "\" & sjgcy & "\" & sjhcy
                                         Exit Sub
                                     End If
                                 End If
@@ -981,7 +981,7 @@ Module ModSub
         If Word = Nothing Then Exit Sub
 
         Dim cm0, cm1 As String, str As String = Nothing
-        Dim wordLength As Integer
+        Dim rowCount As Integer
         Dim j, k As Integer, lenWord As Integer
         Dim jscm As New Collection  '得到的词的集合
         lenWord = Len(Word)
@@ -990,10 +990,10 @@ Module ModSub
         Dim strzd(), strcy() As String
 
         If bl = True Then
-            wordLength = MdbTable.Rows.Count
-            ReDim strzd(wordLength - 1)
-            ReDim strcy(wordLength - 1)
-            For a = 0 To wordLength - 1
+            rowCount = MdbTable.Rows.Count
+            ReDim strzd(rowCount - 1)
+            ReDim strcy(rowCount - 1)
+            For a = 0 To rowCount - 1
                 MdbRow = MdbTable.Rows(a)
                 strzd(a) = CStr(MdbRow(0))
                 strcy(a) = DcJmJmZf(CStr(MdbRow(1)), 2, ysmm)
@@ -1064,20 +1064,20 @@ Module ModSub
 
     '目录树填充方式, 利用 ArrayStr ,或 Array ;
     Friend Sub fill_treeleaf(ByVal arraylb As System.Array, ByVal n As Byte)
-        Dim packagetext As String = Nothing
+        Dim nodeText As String = Nothing
         Dim treeNode1 As System.Windows.Forms.TreeNode = Nothing
         Dim j As Integer
 
         Try
             For j = 0 To arraylb.Length - 1
                 treeNode1 = New System.Windows.Forms.TreeNode
-                packagetext = arraylb(j)
+                nodeText = arraylb(j)
                 treeNode1.Tag = n + j 'n 作为节点Tag中的ID值
                 If n = 0 Then
-                    treeNode1.Text = packagetext
+                    treeNode1.Text = nodeText
                     MeNet.TreeView1.Nodes.Add(treeNode1)     '第一层的节点
                 ElseIf MeNet.TreeView1.SelectedNode.Nodes.Count < arraylb.Length Then
-                    treeNode1.Text = packagetext
+                    treeNode1.Text = nodeText
                     MeNet.TreeView1.SelectedNode.Nodes.Add(treeNode1)         '第二层的节点
                 End If
             Next
@@ -1227,20 +1227,20 @@ Module ModSub
 
         Dim Myrq As HttpWebRequest = CType(HttpWebRequest.Create(URL), HttpWebRequest)
         Myrq.Timeout = 60000
-        Dim str As Stream = CType(Myrq.GetResponse(), HttpWebResponse).GetResponseStream
+        Dim st As Stream = CType(Myrq.GetResponse(), HttpWebResponse).GetResponseStream
 
         Dim data(2000000) As Byte
         Dim Length = data.Length
         Dim totalSize As Integer = 0
         While Length > 0
-            Dim readSize As Integer = str.Read(data, totalSize, Length)
+            Dim readSize As Integer = st.Read(data, totalSize, Length)
             If readSize = 0 Then Exit While
             totalSize += CType(readSize, Integer)
             Length -= CType(readSize, Integer)
         End While
         Dim writeStream As New FileStream(saveFile, FileMode.Create, FileAccess.Write)
         writeStream.Write(data, 0, CType(totalSize, Integer))
-        str.Close()
+        st.Close()
         writeStream.Close()
 
     End Sub
@@ -1456,22 +1456,22 @@ Module ModSub
     End Sub
 
     Friend Function GetArrData(ByRef arrData() As String, ByVal strData As String, ByVal tableName As String, ByVal strSql As String, ByVal nodeText As String) As Boolean
-        Dim nwcm, cy As Integer, bl As Boolean
+        Dim nwcm, rowCount As Integer, bl As Boolean
 
         bl = DataSeek(strData, tableName, strSql)
 
         If bl = True Then
-            cy = MdbTable.Rows.Count
-            If cy > 0 Then
-                ReDim arrData(cy - 1)
+            rowCount = MdbTable.Rows.Count
+            If rowCount > 0 Then
+                ReDim arrData(rowCount - 1)
                 If CxFs = "趣味" And tableName = "hzck" Then
-                    For nwcm = 0 To cy - 1
+                    For nwcm = 0 To rowCount - 1
                         MdbRow = MdbTable.Rows(nwcm)
                         arrData(nwcm) = MdbRow(2) & MdbRow(0) & "," & MdbRow(1) _
                         & "," & MdbRow(3) & "," & MdbRow(4)
                     Next
                 Else
-                    For nwcm = 0 To cy - 1
+                    For nwcm = 0 To rowCount - 1
                         MdbRow = MdbTable.Rows(nwcm)
                         If InStr(strSql, "ID") > 0 Then
                             arrData(nwcm) = CStr(MdbRow(2) & MdbRow(0))

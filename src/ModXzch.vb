@@ -125,7 +125,7 @@ ExitFor:
     Private Function GetJlwzSz(ByVal arrFind As ArrayList, ByVal collBcf As Collection, ByVal zjh As String, ByRef arrJlzl() As String) As Boolean
 
         Randomize()
-        Dim sl, strTmp, zh As Short
+        Dim sl, rndNum, zh As Short
         Dim I As Integer
         Dim curZh As String
         Dim arrList As New ArrayList
@@ -142,9 +142,9 @@ ExitFor:
                 ' idioms are always shown whole.
                 If I >= 2 And I < sl - 2 Then
                     ' Int(Rnd() * sl) Mod 5 < 3 offers a blank on roughly three positions in five.
-                    strTmp = Int(Rnd() * sl) Mod 5
+                    rndNum = Int(Rnd() * sl) Mod 5
                     ' At most one blank per idiom (fcyn), and never the link character at j = 0.
-                    If strTmp < 3 And j > 0 And fcyn = False Then
+                    If rndNum < 3 And j > 0 And fcyn = False Then
                         If collBcf.Contains(curZh(j)) = True Then
                             ' collFc keeps a character from being blanked twice in the chain.
                             If collFc.Contains(curZh(j)) = False Then
@@ -674,25 +674,25 @@ ExitFor:
 
         jj = 0
         Dim idx1(3) As Integer
-        Dim frOder1(3) As String
+        Dim frOrder1(3) As String
         For i = 0 To WordInfor.Length - 1
             ysm = WordInfor(i, 2)
             ' Finds the four tiles with the hidden-word colour, and sorting by original position
             ' restores their order; with zwsl = 2 they sit at 1, 5, 9 and 13.
             If ysm = singzs(singzs.Length - 1) Then
                 idx1(jj) = WordInfor(i, 1)
-                frOder1(jj) = WordInfor(i, 0)
+                frOrder1(jj) = WordInfor(i, 0)
                 jj = jj + 1
             End If
             If jj >= 4 Then Exit For
         Next i
-        Array.Sort(idx1, frOder1)
+        Array.Sort(idx1, frOrder1)
         Word.cm = ""
-        For i = 0 To frOder1.Length - 1
-            Word.cm = Word.cm & frOder1(i)
+        For i = 0 To frOrder1.Length - 1
+            Word.cm = Word.cm & frOrder1(i)
         Next i
         idx1 = Nothing
-        frOder1 = Nothing
+        frOrder1 = Nothing
         Collect1.Clear()
         Collect0.Clear()
         WordInfor(16, 0) = 0
@@ -706,8 +706,8 @@ ExitFor:
     Public Function GetXwxsC(ByVal str As String) As Boolean
         Dim strTable As String = "hzck"
         Dim strData As String = DirPath & "data\" & strTable & ".mdb"
-        Dim strFile As String = "，"
-        Dim strSql As String = "select CM from " & strTable & " where ( instr(CM,'" & strFile & "' ) = 0 and len(CM)=4 )"
+        Dim strComma As String = "，"
+        Dim strSql As String = "select CM from " & strTable & " where ( instr(CM,'" & strComma & "' ) = 0 and len(CM)=4 )"
         GetArrData(Szcy, strData, strTable, strSql, str)
         Dim collBcf As New Collection
         If GetBcfCysz(collBcf, True) = False Then Return False
@@ -744,7 +744,7 @@ ExitFor:
         Return True
     End Function
 
-    Friend Sub QwchCl(ByVal GjcLb As String, ByVal ykxk As String, ByRef recondCount As Integer)
+    Friend Sub QwchCl(ByVal GjcLb As String, ByVal ykxk As String, ByRef recordCount As Integer)
         MeNet.Cursor = New System.Windows.Forms.Cursor(DhGb)
         Dim tableName As String = "hzck"
         If ykxk = "原库" Then
@@ -776,9 +776,9 @@ ExitFor:
 
             ' A record matching characters from two groups is listed once for each group.
             If ModSub.DataSeek(strData, tableName, strSql) = True Then
-                recondCount = MdbTable.Rows.Count
-                If recondCount > 0 Then
-                    For j As Integer = 0 To recondCount - 1
+                recordCount = MdbTable.Rows.Count
+                If recordCount > 0 Then
+                    For j As Integer = 0 To recordCount - 1
                         MdbRow = MdbTable.Rows(j)
                         ' Eleven columns are joined with commas and split back at 696, so a field
                         ' holding an ASCII comma would shift the columns after it.
@@ -789,12 +789,12 @@ ExitFor:
                 End If
             End If
         Next
-        recondCount = collResult.Count
+        recordCount = collResult.Count
         ' With no matches this gives an empty first dimension and an empty tree.
-        ReDim WordInfor(recondCount - 1, 10)
+        ReDim WordInfor(recordCount - 1, 10)
 
         Dim str() As String
-        For i As Integer = 0 To recondCount - 1
+        For i As Integer = 0 To recordCount - 1
             str = CStr(collResult(i)).Split(",")
             WordInfor(i, 0) = str(0)
             WordInfor(i, 1) = str(1)
@@ -822,8 +822,8 @@ ExitFor:
             tableName = "cxjg"
         End If
         Dim strData As String = DirPath & "data\hzck.mdb"
-        Dim strTabl As String = "，"
-        Dim strWrd5 As Short
+        Dim strComma As String = "，"
+        Dim cmLen As Short
         Select Case CxFs
             Case "音码"
                 cxKey = LCase(Trim(cxKey))
@@ -842,37 +842,37 @@ ExitFor:
                 Select Case cxKey
                     Case "第一页"
                         strSql = "select * from " & tableName & " where (ID <= " & count1 & ")"
-                        curePage = 0
+                        curPage = 0
                     Case "上一页"
                         ' At the first or last page strSql stays Nothing, and no query runs.
-                        If curePage <= 0 Then Exit Select
-                        curePage = curePage - 1
-                        strSql = "select * from " & tableName & " where (ID > " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
+                        If curPage <= 0 Then Exit Select
+                        curPage = curPage - 1
+                        strSql = "select * from " & tableName & " where (ID > " & curPage * count1 & " and ID<=" & (curPage + 1) * count1 & ")"
                     Case "下一页"
-                        If curePage >= Mx Then Exit Select
-                        curePage = curePage + 1
-                        strSql = "select * from " & tableName & " where (ID > " & curePage * count1 & " and ID<=" & (curePage + 1) * count1 & ")"
+                        If curPage >= Mx Then Exit Select
+                        curPage = curPage + 1
+                        strSql = "select * from " & tableName & " where (ID > " & curPage * count1 & " and ID<=" & (curPage + 1) * count1 & ")"
                     Case "最后页"
-                        curePage = Mx
-                        strSql = "select * from " & tableName & " where (ID > " & curePage * count1 & ")"
+                        curPage = Mx
+                        strSql = "select * from " & tableName & " where (ID > " & curPage * count1 & ")"
                 End Select
             Case "字数"
 
-                strWrd5 = Val(cxKey)
+                cmLen = Val(cxKey)
                 ' Values from 11 on mean longer than the key.
-                If strWrd5 < 11 Then
-                    strSql = "select * from " & tableName & " where (len(CM)= " & strWrd5 & " and instr(CM,'" & strTabl & "' ) = 0 )"
+                If cmLen < 11 Then
+                    strSql = "select * from " & tableName & " where (len(CM)= " & cmLen & " and instr(CM,'" & strComma & "' ) = 0 )"
                 Else
-                    strSql = "select * from " & tableName & " where (len(CM) > " & strWrd5 & " and instr(CM,'" & strTabl & "' ) = 0 )"
+                    strSql = "select * from " & tableName & " where (len(CM) > " & cmLen & " and instr(CM,'" & strComma & "' ) = 0 )"
                 End If
             Case "句子"
-                strWrd5 = Val(cxKey)
+                cmLen = Val(cxKey)
                 ' The sentence must contain the full-width comma and be key + 1 characters long,
                 ' so key 7 matches 8-character entries.
-                If strWrd5 < 15 Then
-                    strSql = "select *  from " & tableName & " where (len(CM)= " & strWrd5 + 1 & " and instr(CM,'" & strTabl & "' ) > 0 )"
+                If cmLen < 15 Then
+                    strSql = "select *  from " & tableName & " where (len(CM)= " & cmLen + 1 & " and instr(CM,'" & strComma & "' ) > 0 )"
                 Else
-                    strSql = "select *  from " & tableName & " where (len(CM)> " & strWrd5 + 1 & " and instr(CM,'" & strTabl & "' ) > 0 )"
+                    strSql = "select *  from " & tableName & " where (len(CM)> " & cmLen + 1 & " and instr(CM,'" & strComma & "' ) > 0 )"
                 End If
                 '********************************************************************************
             Case "叠字" '**********
@@ -1082,9 +1082,9 @@ ExitFor:
             Dim WordInfor1 As String = Trim(MeNet.mnuTxtBox.Text)
             Word.cy = getEngCy(WordInfor1)
             Dim sword, sword0, sword1, syb1, WordInfor0 As String
-            WordInfor0 = getFistMaxWord(WordInfor1, False)
+            WordInfor0 = getFirstMaxWord(WordInfor1, False)
             If WordInfor0 <> Nothing Then
-                ' getFistMaxWord results are read as part|rest and split at the first bar, so
+                ' getFirstMaxWord results are read as part|rest and split at the first bar, so
                 ' abc|xyz gives abc and xyz.
                 sword0 = Mid(WordInfor0, 1, InStr(WordInfor0, "|") - 1)
                 sword = Mid(WordInfor0, InStr(WordInfor0, "|") + 1)
@@ -1093,18 +1093,18 @@ ExitFor:
                 ' looked for. The three-part result is kept only if the parts join back to the
                 ' input exactly.
                 If sword0.Length >= 5 Then
-                    WordInfor0 = getFistMaxWord(sword0, False)
+                    WordInfor0 = getFirstMaxWord(sword0, False)
                     If WordInfor0 <> Nothing Then
                         sword1 = Mid(WordInfor0, 1, InStr(WordInfor0, "|") - 1)
                         syb1 = Mid(WordInfor0, InStr(WordInfor0, "|") + 1)
                         WordInfor0 = sword0.Replace(sword1, "")
-                        WordInfor0 = getFistMaxWord(WordInfor0, True)
+                        WordInfor0 = getFirstMaxWord(WordInfor0, True)
                         If WordInfor0 <> Nothing Then
                             Dim sword2 As String
                             sword2 = Mid(WordInfor0, 1, InStr(WordInfor0, "|") - 1)
                             Dim syb2 As String = Mid(WordInfor0, InStr(WordInfor0, "|") + 1)
                             WordInfor0 = WordInfor1.Replace(sword0, "")
-                            WordInfor0 = getFistMaxWord(WordInfor0, True)
+                            WordInfor0 = getFirstMaxWord(WordInfor0, True)
                             If WordInfor0 <> Nothing Then
                                 Dim sword3 As String
                                 sword3 = Mid(WordInfor0, 1, InStr(WordInfor0, "|") - 1)
@@ -1118,7 +1118,7 @@ ExitFor:
                         End If
                     End If
                 Else
-                    WordInfor0 = getFistMaxWord(WordInfor0, True)
+                    WordInfor0 = getFirstMaxWord(WordInfor0, True)
                     If WordInfor0 <> Nothing Then
                         sword1 = Mid(WordInfor0, 1, InStr(WordInfor0, "|") - 1)
                         syb1 = Mid(WordInfor0, InStr(WordInfor0, "|") + 1)
@@ -1159,12 +1159,12 @@ ExitFor:
         Select Case CxFs
             Case "音码"
 
-                Dim str5 As Integer
-                str5 = Val(strKey)
+                Dim keyId As Integer
+                keyId = Val(strKey)
                 ' A key with a leading number is taken as an ID: Val of 123 is 123. A key starting
                 ' with a letter gives 0 and falls through to the YM prefix search on its first
                 ' four letters.
-                If str5 > 0 Then
+                If keyId > 0 Then
                     strSql = "select * from " & tableName & " where (ID = " & Val(strKey) & ")"
                     Exit Select  '**********
                 End If
@@ -1439,18 +1439,18 @@ ExitFor:
             Next
             strWeb.Append("</body>" & ControlChars.CrLf)
             strWeb.Append("</html>" & ControlChars.CrLf)
-            Dim FStrem As System.IO.Stream
+            Dim FStream As System.IO.Stream
             If File.Exists(saveFile) Then
                 File.Delete(saveFile)
             End If
-            FStrem = New FileStream(saveFile, IO.FileMode.Create)
+            FStream = New FileStream(saveFile, IO.FileMode.Create)
             Dim SW As StreamWriter
             ' UTF-8 matches the charset declared in the meta tag.
-            SW = New StreamWriter(FStrem, System.Text.Encoding.UTF8)
+            SW = New StreamWriter(FStream, System.Text.Encoding.UTF8)
             SW.Write(strWeb.ToString)
             SW.Flush()
             SW.Close()
-            FStrem.Close()
+            FStream.Close()
         Catch ex As Exception
             saveFile = Nothing
         End Try

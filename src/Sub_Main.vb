@@ -112,7 +112,7 @@ Module Sub_Main
     Public CjyyArray As String()
     Public stwz As String = "sogou.com"
     Public Word As Cmjg
-    Public curePage, recodNum As Integer '记录当前的循环项ID号和当前页集合ID号
+    Public curPage, recodNum As Integer '记录当前的循环项ID号和当前页集合ID号
     Public ypjd, qqjbl As Integer
     ''' <summary>
     ''' Runs a chain of startup checks. Each failed check shows a message and ends the process

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports System.IO
 Imports System.Management
 
-Class ImgDownlad
+Class ImgDownload
     Friend ImgName As String
     Friend ImgUrl As String
 
