@@ -94,7 +94,7 @@ Public Class FormMain
                 Sub_Main.NetLinkYN = NetLinked("http://www.baidu.com")
             End If
             If Sub_Main.NetLinkYN = False Then
-                Dim a = MsgBox("网络可能不通，请检查网络！", 32, "提示")
+                Dim a = MsgBox("网络可能不通，请检查网络！", MsgBoxStyle.Question, "提示")
                 End
             End If
 
@@ -111,11 +111,11 @@ Public Class FormMain
                     Dim lineArray() As String
                     wb = ReadWebCode(netFile, "utf")
                     If wb = Nothing Then
-                        MsgBox("获取远程数据失败，只能使用文本模式！", 64, "提示")
+                        MsgBox("获取远程数据失败，只能使用文本模式！", MsgBoxStyle.Information, "提示")
                         Sub_Main.NetLinkYN = False
                         Sub_Main.ShowMode = "纯文本"
                     Else
-                        lineArray = wb.Split(ChrW(13))  '以回车换行符分行合数组
+                        lineArray = wb.Split(ControlChars.Cr)  '以回车换行符分行合数组
                         Sub_Main.NetBbh = Mid(lineArray(0), InStr(lineArray(0), "：") + 1)
                         Sub_Main.Hxdm = Mid(lineArray(1), InStr(lineArray(1), "：") + 1)
                         Sub_Main.YSMM = Mid(Sub_Main.Hxdm, 1, 8)
@@ -135,7 +135,7 @@ Public Class FormMain
                     End If
                 Catch exception As Exception
                     PlaySx("失败")
-                    MsgBox("获取网络数据失败，请检查网络！", 64, "提示")
+                    MsgBox("获取网络数据失败，请检查网络！", MsgBoxStyle.Information, "提示")
                     Sub_Main.NetLinkYN = False
                 End Try
             End If
@@ -157,7 +157,7 @@ Public Class FormMain
                 Sub_Main.BdBbh = Sub_Main.NetBbh
                 If xmlOK = False Then
                     PlaySx("嘎")
-                    MsgBox("写配置文件出错！", 64, "提示")
+                    MsgBox("写配置文件出错！", MsgBoxStyle.Information, "提示")
                 Else
                     IO.File.Delete(bdFile)
                 End If
@@ -183,7 +183,7 @@ Public Class FormMain
                         End
                     Else
                         PlaySx("嘎")
-                        MsgBox("文件【telvivikGx.exe】丢失，不能更新！", 64, "提示")
+                        MsgBox("文件【telvivikGx.exe】丢失，不能更新！", MsgBoxStyle.Information, "提示")
                     End If
                 End If
             Else
@@ -213,13 +213,13 @@ Public Class FormMain
                             End If
 
                             If wjdzYN = False Then
-                                MsgBox("本次更新数据失败！", 64, "提示")
+                                MsgBox("本次更新数据失败！", MsgBoxStyle.Information, "提示")
                             Else '表明下载成功，开始解压文件
                                 If IO.File.Exists(bdFile) Then
                                     Dim mlfzqmc As String = Sub_Main.DirPath & "data\"
                                     wjdzYN = ClsZip.UnZipFile(bdFile, mlfzqmc) '开始解压文件
                                     If wjdzYN = False Then
-                                        MsgBox("解压缩包失败！", 64, "提示")
+                                        MsgBox("解压缩包失败！", MsgBoxStyle.Information, "提示")
                                     Else '解压，完成后删除压缩包, 删除可能会失败(用户应用)，所以须有容错性，并且放后面
                                         Try
                                             System.IO.File.Delete(Sub_Main.DirPath & "data\kysb.rar")
@@ -230,7 +230,7 @@ Public Class FormMain
                                         End Try
                                     End If
                                 Else
-                                    MsgBox("本次下载数据失败！", 64, "提示")
+                                    MsgBox("本次下载数据失败！", MsgBoxStyle.Information, "提示")
                                     wjdzYN = False
                                 End If
 
@@ -238,7 +238,7 @@ Public Class FormMain
                                     Label8.Text = "修改本地配置文件..."
                                     xmlOK = ModifyXml(xtpzFile, "数据库标签", "title", Sub_Main.NetSjkBbh) '安装目录
                                     If xmlOK = False Then
-                                        MsgBox("数据库更新失败！", 64, "提示")
+                                        MsgBox("数据库更新失败！", MsgBoxStyle.Information, "提示")
                                     End If
                                 End If
                             End If
@@ -330,11 +330,11 @@ Public Class FormMain
         Label8.Refresh()
         Dim wsj As String = sender.Document.Body.InnerText
         If wsj = Nothing Then
-            MsgBox("读词句应用数据失败！", 64, "提示")
+            MsgBox("读词句应用数据失败！", MsgBoxStyle.Information, "提示")
         Else
             Dim lineArray() As String
             Dim i As Integer
-            lineArray = wsj.Split(ChrW(13))
+            lineArray = wsj.Split(ControlChars.Cr)
             ReDim Sub_Main.CjyyArray(lineArray.Length - 1)
             For i = 0 To lineArray.Length - 1
                 Sub_Main.CjyyArray(i) = lineArray(i).Replace(vbLf, "")
@@ -385,7 +385,7 @@ Public Class FormMain
         Catch exception As Exception
             If wStream IsNot Nothing Then wStream.Close() : IO.File.Delete(saveFile) '不留半截文件：下次再下载
             If dResponse IsNot Nothing Then dResponse.Close()
-            MsgBox("下载文件【" & saveFile & "】失败！", 64, "友情提示")
+            MsgBox("下载文件【" & saveFile & "】失败！", MsgBoxStyle.Information, "友情提示")
             DownLoadData = False
         End Try
     End Function
@@ -417,14 +417,14 @@ Public Class FormMain
                             IO.File.Delete(rarFile2)
                         Catch ex As Exception
                         End Try
-                        MsgBox("数据处理1失败，请重启或请重启或请重新安装！", 64, "提示")
+                        MsgBox("数据处理1失败，请重启或请重启或请重新安装！", MsgBoxStyle.Information, "提示")
                         End
                     End If
 
                     rarFile2 = Replace(fromPath, ".rar", "me.rar")
                     If ClsZip.UnZipFile(rarFile2, Sub_Main.DirPath & "data\") = False Then
                         IO.File.Delete(Replace(fromPath, ".rar", ".mdb"))
-                        MsgBox("数据处理2失败，请重启或请重新安装！", 64, "提示")
+                        MsgBox("数据处理2失败，请重启或请重新安装！", MsgBoxStyle.Information, "提示")
                         End
                     End If
 
@@ -434,7 +434,7 @@ Public Class FormMain
                         '把压缩包解压后的文件加密
                         toPath = Replace(fromPath, ".rar", ".mdb")
                         If JmjmFile(toPath, Sub_Main.YSMM, "in") = False Then
-                            MsgBox("数据处理3失败，请重启或重新安装！", 64, "提示") '数据库标签未改，下次启动再更新
+                            MsgBox("数据处理3失败，请重启或重新安装！", MsgBoxStyle.Information, "提示") '数据库标签未改，下次启动再更新
                             End
                         End If
                         IO.File.Delete(toPath)
@@ -471,7 +471,7 @@ Public Class FormMain
             For Each rarFile As String In rarFiles
                 IO.File.Delete(rarFile)
             Next
-            MsgBox("数据处理3失败，请重启或重新安装！", 64, "提示")
+            MsgBox("数据处理3失败，请重启或重新安装！", MsgBoxStyle.Information, "提示")
             End
         End Try
     End Sub

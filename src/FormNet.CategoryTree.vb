@@ -378,8 +378,8 @@ Partial Public Class FormNet
                         Dim p() As String = otext.Split("|")
                         For i As Integer = 0 To p.Length - 1
                             Sr = p(i)
-                            Sr = Sr.Replace(Chr(10), "")
-                            Sr = Sr.Replace(Chr(13), "")
+                            Sr = Sr.Replace(vbLf, "")
+                            Sr = Sr.Replace(vbCr, "")
                             If Mid(Sr, 1, 13) = "<strongclass=" Then
                                 sp1 = Mid(Sr, 19)
                                 sp1 = Mid(sp1, 1, InStr(sp1, "</") - 1)
@@ -455,7 +455,7 @@ Partial Public Class FormNet
         Dim zfc As String = Trim(mnuTxtBox.Text)
         If zfc <> Nothing Then
             ' The encrypted form is appended after the original text instead of replacing it.
-            zfc &= "加密结果：" & DcJmJmZf(zfc, "1", YSMM)
+            zfc &= "加密结果：" & DcJmJmZf(zfc, DcDm.加密, YSMM)
             mnuTxtBox.Text = zfc
 
         End If

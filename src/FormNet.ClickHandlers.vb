@@ -170,7 +170,7 @@ Partial Public Class FormNet
             If blnZjs Then
                 ' blnZjs is reused, and from here it means the answer was found in Szcy.
                 blnZjs = False
-                zh0 = DcJmJmZf(zh0, 1, YSMM)
+                zh0 = DcJmJmZf(zh0, DcDm.加密, YSMM)
                 For zz = 0 To UBound(Szcy)
                     ' Only the first four characters of each Szcy entry are compared with the
                     ' transformed answer.
@@ -217,7 +217,7 @@ Partial Public Class FormNet
             Else
                 ' The search text goes through DcJmJmZf first, so it can match only if CY holds
                 ' text in that same form.
-                Dim strH As String = DcJmJmZf(Word.cm & "；", 1, YSMM) '冰肌玉骨；
+                Dim strH As String = DcJmJmZf(Word.cm & "；", DcDm.加密, YSMM) '冰肌玉骨；
                 strSql = "select CM from zhck where ( instr(CY,'" & Replace(strH, "'", "''") & "')>0 )"
                 strData = DirPath & "data\zhck.mdb"
                 If ModSub.DataSeek(strData, "zhck", strSql) Then '找到
@@ -226,10 +226,10 @@ Partial Public Class FormNet
                 End If
             End If
         Else
-            Dim strH1 As String = DcJmJmZf(Word.cm & "；", 1, YSMM) '冰肌玉骨；
+            Dim strH1 As String = DcJmJmZf(Word.cm & "；", DcDm.加密, YSMM) '冰肌玉骨；
             ' The "的；" variant also catches entries where the word is followed by 的. Every match
             ' is joined with " ; ".
-            Dim strH2 As String = DcJmJmZf(Word.cm & "的；", 1, YSMM) ' 肌玉骨的；
+            Dim strH2 As String = DcJmJmZf(Word.cm & "的；", DcDm.加密, YSMM) ' 肌玉骨的；
             strSql = "select CM from zhck where ( instr(CY,'" & Replace(strH1, "'", "''") & "')>0 or instr(CY,'" & Replace(strH2, "'", "''") & "')>0)"
             strData = DirPath & "data\zhck.mdb"
             If ModSub.DataSeek(strData, "zhck", strSql) Then '找到

@@ -208,7 +208,7 @@ Partial Public Class FormNet
 
                                 TextLockYN = True
                                 Word.py = WordInfor(I, 1)
-                                Word.cy = DcJmJmZf(WordInfor(I, 2), 2, YSMM)
+                                Word.cy = DcJmJmZf(WordInfor(I, 2), DcDm.解密, YSMM)
 
                                 Word.cyheight = 20
                                 ' Only single words longer than 4 characters, with no space,
@@ -317,7 +317,7 @@ Partial Public Class FormNet
                         BackLockYN = True
                         TextLockYN = True
                         Word.zj = "1"
-                        strYy = DcJmJmZf(WordInfor(I, 2), 2, YSMM)
+                        strYy = DcJmJmZf(WordInfor(I, 2), DcDm.解密, YSMM)
                         Word.cy = CjyyFh(strYy)
                         yMove = 200
                         qqjbl = 0
@@ -459,7 +459,7 @@ Partial Public Class FormNet
                             Case Else
                                 '将音序转成中文
                                 Dim str = WordInfor(I, 1)
-                                Dim strJs = DcJmJmZf(WordInfor(I, 2), 2, YSMM)
+                                Dim strJs = DcJmJmZf(WordInfor(I, 2), DcDm.解密, YSMM)
                                 strYy = vbCrLf & Space(4) & CStr(strContent)
 
                                 If str <> Nothing Then
@@ -567,7 +567,7 @@ Partial Public Class FormNet
                 If CxFs = "英语" Then
                     Dim strYy As String = WordInfor(I, 0)
                     Dim strMmcm As String = WordInfor(I, 1)
-                    strMm = DcJmJmZf(WordInfor(I, 2), 2, YSMM)
+                    strMm = DcJmJmZf(WordInfor(I, 2), DcDm.解密, YSMM)
                     If strMmcm = Nothing Then
                         strYb = strYy & vbCrLf & strMm
                     Else

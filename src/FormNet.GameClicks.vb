@@ -607,7 +607,7 @@ Partial Public Class FormNet
                         MdbRow = MdbTable.Rows(k)
                         ghz = MdbRow.Item(0)
                         ' Stored values pass through DcJmJmZf with YSMM before display.
-                        ghz = DcJmJmZf(ghz, 2, YSMM)
+                        ghz = DcJmJmZf(ghz, DcDm.解密, YSMM)
                         hcjg = hcjg & ghz & "、"
                     Next
                     MdbTable.Dispose()

@@ -346,7 +346,7 @@ Partial Public Class FormNet
 
                 ' Only the first character is searched; the mode letter stays in the text box.
                 strKey = Mid(strKey, 1, 1)
-                strKey = DcJmJmZf(strKey, 1, YSMM) '需要解密再搜索
+                strKey = DcJmJmZf(strKey, DcDm.加密, YSMM) '需要解密再搜索
             End If
 
             Dim Ld As String = mnuTCBox.Text

@@ -2252,7 +2252,7 @@ FjEnd:
         Dim mydcs As New System.Security.Cryptography.DESCryptoServiceProvider()
         Select Case intWay
 
-            Case 1
+            Case DcDm.加密
 
                 Dim PasswordByteArray() As Byte
                 PasswordByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)
@@ -2263,7 +2263,7 @@ FjEnd:
                 mycsc.FlushFinalBlock()
                 DcsfJmzfc = Convert.ToBase64String(ms.ToArray())
 
-            Case 2
+            Case DcDm.解密
                 Try
                     Dim PasswordByteArray() As Byte
                     PasswordByteArray = System.Text.Encoding.UTF8.GetBytes(MyPassword)

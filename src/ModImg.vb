@@ -555,7 +555,7 @@ Module ModImg
             netImg = urlCode.Split(vbNewLine) '存入img.htm
             Dim netImgs As New ArrayList
             For i As Integer = 0 To netImg.Length - 1 '数组.length 数组长度
-                netImg(i) = netImg(i).Replace(Chr(10), "")
+                netImg(i) = netImg(i).Replace(vbLf, "")
                 netImgWz = Mid(netImg(i), 1, 2)
                 If netImgWz = "53" OrElse _
                 netImgWz = "54" OrElse _
@@ -622,7 +622,7 @@ Module ModImg
             Dim netImgs As New ArrayList   '声明图片
             For i As Integer = 0 To UBound(netImg)   '文字数
                 netImgWz = netImg(i)  '将文字赋予给，单元格里的文字
-                netImgWz = netImgWz.Replace(Chr(10), "")
+                netImgWz = netImgWz.Replace(vbLf, "")
 
                 If Mid(netImgWz, 5, 4) = "1222" Then    '截取样式 1222
                     netImgs.Add("http://www.imagesite.example/allimg/" & netImgWz)

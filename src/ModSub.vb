@@ -173,8 +173,8 @@ Module ModSub
                     strsx = Mid(strxd2, 1, 1)
                     If Not kck.Contains(strsx) Then
                         kck.Add(strsx, strsx)
-                        FormNet.jlMj(i, 0) = DcJmJmZf(strxd1, 2, ysmm)
-                        FormNet.jlMj(i, 1) = DcJmJmZf(strxd2, 2, ysmm)
+                        FormNet.jlMj(i, 0) = DcJmJmZf(strxd1, DcDm.解密, ysmm)
+                        FormNet.jlMj(i, 1) = DcJmJmZf(strxd2, DcDm.解密, ysmm)
                         FormNet.jlMj(i, 2) = CStr(MdbRow(1))
                         i = i + 1
                         If i > 9 Then Exit Do
@@ -427,7 +427,7 @@ Module ModSub
                                 strcy = "Select CY from zhck where (CM = '" & Replace(strWord, "'", "''") & "')"
                                 If DataSeek(DirPath & "data\zhck.mdb", "zhck", strcy) Then
                                     MdbRow = MdbTable.Rows(0)
-                                    Word.py = Word.py & DcJmJmZf(CStr(MdbRow(0)), 2, ysmm) & "\"
+                                    Word.py = Word.py & DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm) & "\"
                                     MdbTable.Dispose()
                                     MdbRow.Delete()
                                 Else
@@ -451,7 +451,7 @@ Module ModSub
                             strcy = "select CY from zhck where (CM = '" & Replace(strWord, "'", "''") & "')"
                             If DataSeek(DirPath & "data\zhck.mdb", "zhck", strcy) Then
                                 MdbRow = MdbTable.Rows(0)
-                                WordInfor(n, 4) = strWord & "：" & DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                                WordInfor(n, 4) = strWord & "：" & DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
                                 MdbTable.Dispose()
                                 MdbRow.Delete()
                             Else
@@ -488,7 +488,7 @@ Module ModSub
                 strCy = "select CY from zhck where (CM = '" & Replace(strCm, "'", "''") & "')"
                 If DataSeek(DirPath & "data\zhck.mdb", "zhck", strCy) Then
                     MdbRow = MdbTable.Rows(0)
-                    strdc = DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                    strdc = DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
                     ss1(index) = strCm & "|" & strdc
                     ss2(index) = strCm.Length
                     index = index + 1
@@ -517,7 +517,7 @@ Module ModSub
             strCm = "select CY from zhck where (CM = '" & Replace(text, "'", "''") & "')"
             If DataSeek(DirPath & "data\zhck.mdb", "zhck", strCm) Then
                 MdbRow = MdbTable.Rows(0)
-                strCy = DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                strCy = DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
                 strFjz = text & "|" & strCy
             Else
                 strFjz = getEngCy(text)
@@ -544,7 +544,7 @@ Module ModSub
                 k1 = k1 + 1
                 MdbRow = MdbTable.Rows(0)
                 cmFirst(k1) = cmf
-                cyFirst(k1) = DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                cyFirst(k1) = DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
             End If
         Next
 
@@ -557,7 +557,7 @@ Module ModSub
                 k2 = k2 + 1
                 MdbRow = MdbTable.Rows(0)
                 cmEnd(k2) = cmf
-                cyEnd(k2) = DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                cyEnd(k2) = DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
             End If
         Next
         bl = False
@@ -586,7 +586,7 @@ Module ModSub
             bl = DataSeek(DirPath & "data\zhck.mdb", "zhck", cmf)
             If bl = True Then
                 MdbRow = MdbTable.Rows(0)
-                cyf = DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                cyf = DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
                 strDcZF = dc & ":" & cyf
             End If
 
@@ -600,7 +600,7 @@ Module ModSub
         If DataSeek(DirPath & "data\zhck.mdb", "zhck", cmCy) Then
             Try
                 MdbRow = MdbTable.Rows(0)
-                cy = DcJmJmZf(CStr(MdbRow(0)), 2, ysmm)
+                cy = DcJmJmZf(CStr(MdbRow(0)), DcDm.解密, ysmm)
                 MdbTable.Dispose()
                 MdbRow.Delete()
             Catch ex As Exception
@@ -797,7 +797,7 @@ Module ModSub
                             tgc = cm1.Replace(cellValue, "")
                             cy2 = findWord(tgc)
                             If cy2 <> Nothing Then
-                                cm = DcJmJmZf(cy1, 2, ysmm)
+                                cm = DcJmJmZf(cy1, DcDm.解密, ysmm)
                                 Tmc1.Add(cm1 & " : " & cm & "【组合部分：" & tgc & ":" & cy2 & "】")
                             End If
                         End If
@@ -954,14 +954,14 @@ Module ModSub
                 If bl = True Then
                     If fjz & fjz1 <> Nothing Then
                         If fjz <> Nothing AndAlso fjz1 = Nothing Then
-                            Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), 2, ysmm) & vbCrLf & "-" & cm1 & ":" & fjz)
+                            Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), DcDm.解密, ysmm) & vbCrLf & "-" & cm1 & ":" & fjz)
                         ElseIf fjz = Nothing AndAlso fjz1 <> Nothing Then
-                            Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), 2, ysmm) & vbCrLf & "-" & fjz2 & ":" & fjz1)
+                            Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), DcDm.解密, ysmm) & vbCrLf & "-" & fjz2 & ":" & fjz1)
                         ElseIf fjz <> Nothing AndAlso fjz1 <> Nothing AndAlso cm1 <> Nothing Then
-                            Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), 2, ysmm) & vbCrLf & "-" & cm1 & ":" & fjz & vbCrLf & "-" & fjz2 & ":" & fjz1)
+                            Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), DcDm.解密, ysmm) & vbCrLf & "-" & cm1 & ":" & fjz & vbCrLf & "-" & fjz2 & ":" & fjz1)
                         End If
                     Else
-                        Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), 2, ysmm) & vbCrLf & "-" & cm1 & ":" & fjz2)
+                        Tempc.Add(zdl & ":" & DcJmJmZf(CStr(cy1(k)), DcDm.解密, ysmm) & vbCrLf & "-" & cm1 & ":" & fjz2)
                     End If
                 End If
             Next
@@ -996,7 +996,7 @@ Module ModSub
             For a = 0 To rowCount - 1
                 MdbRow = MdbTable.Rows(a)
                 strzd(a) = CStr(MdbRow(0))
-                strcy(a) = DcJmJmZf(CStr(MdbRow(1)), 2, ysmm)
+                strcy(a) = DcJmJmZf(CStr(MdbRow(1)), DcDm.解密, ysmm)
             Next
 
             MdbTable.Dispose()

@@ -24,7 +24,7 @@ Module ModXzch
                     ' 未找到.
                     ID = Int(Rnd() * recodNum)
                     MdbRow = MdbTable.Rows(ID)
-                    Word.cm = DcJmJmZf(MdbRow(0), 2, YSMM)
+                    Word.cm = DcJmJmZf(MdbRow(0), DcDm.解密, YSMM)
                     Word.ID = CInt(MdbRow(1))
                     MdbTable.Dispose()
                     MdbRow.Delete()
@@ -44,7 +44,7 @@ Module ModXzch
                     Randomize()
                     ID = Int(Rnd() * recodNum)
                     MdbRow = MdbTable.Rows(ID)
-                    Word.cm = DcJmJmZf(MdbRow(0), 2, YSMM)
+                    Word.cm = DcJmJmZf(MdbRow(0), DcDm.解密, YSMM)
                     Word.ID = CInt(MdbRow(1))
                     MdbTable.Dispose()
                     MdbRow.Delete()
@@ -63,7 +63,7 @@ Module ModXzch
                     Randomize()
                     ID = Int(Rnd() * recodNum)
                     MdbRow = MdbTable.Rows(ID)
-                    Word.cy = DcJmJmZf(MdbRow(1), 2, YSMM)
+                    Word.cy = DcJmJmZf(MdbRow(1), DcDm.解密, YSMM)
                     Word.cm = CStr(MdbRow(0))
                     MdbTable.Dispose()
                     MdbRow.Delete()
@@ -198,7 +198,7 @@ ExitFor:
             For I As Integer = 0 To arrFind.Count - 1
                 ' Every idiom is followed by a comma, so three idioms give A,B,C, with a trailing
                 ' comma.
-                strBuilder.Append(DcJmJmZf(arrFind(I), 2, YSMM) & ",")
+                strBuilder.Append(DcJmJmZf(arrFind(I), DcDm.解密, YSMM) & ",")
             Next
             CyjlStr = strBuilder.ToString
             strBuilder = Nothing
@@ -299,7 +299,7 @@ ExitFor:
             Dim zSan As Integer = Zjz.Length / 4
             For I = 1 To zSan
                 curYY0 = Mid(Zjz, (I - 1) * 4 + 1, 4)
-                curYY0 = DcJmJmZf(curYY0, 2, YSMM)
+                curYY0 = DcJmJmZf(curYY0, DcDm.解密, YSMM)
                 ' Every idiom is followed by a comma, including the last.
                 CyjlStr = CyjlStr & curYY0 & ","
             Next I
@@ -414,7 +414,7 @@ ExitFor:
             Dim zSan As Integer = Ysz.Length / 4
             For I = 1 To zSan
                 curYY0 = Mid(Ysz, (I - 1) * 4 + 1, 4)
-                curYY0 = DcJmJmZf(curYY0, 2, YSMM)
+                curYY0 = DcJmJmZf(curYY0, DcDm.解密, YSMM)
                 ' No separator here, unlike CyjlHx; GetXwxsC cuts the result at fixed
                 ' four-character steps.
                 CyjlStr = CyjlStr & curYY0
@@ -628,7 +628,7 @@ ExitFor:
         jj = 0
         For i = 0 To 3
 1:          ysm = Mid(Collect0(i), 1, 4)
-            ysm = DcJmJmZf(ysm, 2, YSMM)
+            ysm = DcJmJmZf(ysm, DcDm.解密, YSMM)
             Dim prevChecks1() As Char = ysm.ToCharArray
             For xy As Integer = 0 To 3
                 WordInfor(jj, 0) = prevChecks1(xy)
@@ -753,7 +753,7 @@ ExitFor:
             tableName = "cxjg"
         End If
         Dim strData As String = DirPath & "data\hzck.mdb"
-        Dim strCh As String = DcJmJmZf(GjcLb, 1, YSMM)
+        Dim strCh As String = DcJmJmZf(GjcLb, DcDm.加密, YSMM)
         Dim len As Short = strCh.Length - 1  '' 0开始
         Dim strSql As String = Nothing
         Dim collResult As New ArrayList
@@ -1211,7 +1211,7 @@ ExitFor:
                 ElseIf kwz < 100 Then
                     strKey = Mid(strKey, 1, 2)
                 End If
-                strKey = DcJmJmZf(strKey, 1, YSMM)
+                strKey = DcJmJmZf(strKey, DcDm.加密, YSMM)
 
                 Select Case kwz
                     Case 1234
@@ -1333,7 +1333,7 @@ ExitFor:
             Case Else
                 Dim chStr As String
                 For I As Integer = 0 To wordInfor.GetLength(0) - 1
-                    chStr = DcJmJmZf(wordInfor(I, 2), 2, YSMM)
+                    chStr = DcJmJmZf(wordInfor(I, 2), DcDm.解密, YSMM)
                     MeNet.TreeView2.Nodes.Add(chStr)
                 Next
         End Select
@@ -1346,7 +1346,7 @@ ExitFor:
         End If
     End Sub
     Function GetHyzj(ByVal cmmw As String) As String
-        Dim cmm As String = DcJmJmZf(cmmw, "1", YSMM)
+        Dim cmm As String = DcJmJmZf(cmmw, DcDm.加密, YSMM)
         Dim cjyy As String = Nothing
 
         Dim indexV, index As Integer
@@ -1366,13 +1366,13 @@ ExitFor:
         ElseIf collect.Count = 1 Then
             strIdx = collect(0).split(",")
             cjyy = Mid(CjyyArray(strIdx(1)), strIdx(0))
-            cjyy = DcJmJmZf(cjyy, "2", YSMM)
+            cjyy = DcJmJmZf(cjyy, DcDm.解密, YSMM)
         ElseIf collect.Count > 1 Then
             Randomize()
             index = Int(Rnd() * collect.Count)
             strIdx = collect(index).split(",")
             cjyy = Mid(CjyyArray(strIdx(1)), strIdx(0))
-            cjyy = DcJmJmZf(cjyy, "2", YSMM)
+            cjyy = DcJmJmZf(cjyy, DcDm.解密, YSMM)
         End If
         If cjyy <> Nothing Then
             ' Each slash-separated part becomes a line indented by four spaces, so a/b gives two

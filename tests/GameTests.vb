@@ -26,7 +26,7 @@ Public Class GameTests
             End Using
             For Each cm In words
                 Dim cmd As New SqliteCommand("update hzck set CM = @code where CM = @cm", cn)
-                cmd.Parameters.AddWithValue("@code", DcJmJmZf(cm, "1", YSMM))
+                cmd.Parameters.AddWithValue("@code", DcJmJmZf(cm, DcDm.加密, YSMM))
                 cmd.Parameters.AddWithValue("@cm", cm)
                 cmd.ExecuteNonQuery()
             Next
@@ -94,7 +94,7 @@ Public Class GameTests
         Assert.False(TextLockYN)
         File.Delete(Path.Combine(dir, "hzck.gif")) : File.Delete(Path.Combine(dir, "data", "hzck.db")) '只有三个10字句的词库
         MakeDatabase(dir, "hzck", "create table hzck (CM text, ID integer, CX text); insert into hzck values " &
-            String.Join(",", {"春眠不觉晓，处处闻啼鸟", "白日依山尽，黄河入海流", "床前明月光，疑是地上霜"}.Select(Function(s, i) "('" & DcJmJmZf(s, "1", YSMM) & "', " & i & ", '句')")))
+            String.Join(",", {"春眠不觉晓，处处闻啼鸟", "白日依山尽，黄河入海流", "床前明月光，疑是地上霜"}.Select(Function(s, i) "('" & DcJmJmZf(s, DcDm.加密, YSMM) & "', " & i & ", '句')")))
         Assert.True(Task.Run(Sub() GetGroupMj("10字句")).Wait(20000)) '凑不满十句也要结束
     End Sub
 

@@ -85,7 +85,7 @@ Public Class StartTests
         Dim port As Integer = CType(closed.LocalEndpoint, IPEndPoint).Port
         closed.Stop()
         StartProgram(port)
-        WaitForMessage("提示", "网络可能不通，请检查网络！", 32)
+        WaitForMessage("提示", "网络可能不通，请检查网络！", MsgBoxStyle.Question)
         AnswerAndSeeItEnd()
         Assert.Equal(config, File.ReadAllText(Path.Combine(folder, "data", "config.xml")))
     End Sub
@@ -134,7 +134,7 @@ Public Class StartTests
         Dim site As TcpListener = StartSite()
         WaitForMessage("提示", "数据库有新数据，是否马上更新？" & vbCrLf & "若此次不升级或升级失败，你还可以选择手工升级！", vbYesNo Or vbDefaultButton1)
         Process.Start("xdotool", "key --clearmodifiers Return").WaitForExit() '是：下载数据包
-        WaitForMessage("友情提示", "下载文件【" & folder & "\data\kysb.rar】失败！", 64)
+        WaitForMessage("友情提示", "下载文件【" & folder & "\data\kysb.rar】失败！", MsgBoxStyle.Information)
         site.Stop()
         Assert.False(File.Exists(Path.Combine(folder, "data", "kysb.rar"))) '留下半截，下次启动就不再下载
     End Sub

@@ -34,7 +34,7 @@ Module Site
 
     '版本文件第二行“：”后的前8个字符是数据密钥
     Private Function DataKey() As String
-        Dim lines = File.ReadAllText("www/" & DataHost & "bbh55178new.txt", Gb2312).Split(ChrW(13))
+        Dim lines = File.ReadAllText("www/" & DataHost & "bbh55178new.txt", Gb2312).Split(ControlChars.Cr)
         Return Mid(lines(1), InStr(lines(1), "：") + 1, 8)
     End Function
 
