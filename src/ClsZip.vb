@@ -40,9 +40,8 @@ Public Class ClsZip
             End If
             Dim s As New ZipOutputStream(File.Create(TargetFile))
             s.SetLevel(9) '设置压缩级别，0-9
-            Dim srcFile As String = SourceFile
             Dim [oF] As New oFile(SourceFile)
-            Dim fs As FileStream = File.OpenRead(srcFile)
+            Dim fs As FileStream = File.OpenRead(SourceFile)
             ' The upper bound is Length - 1, so the buffer holds the whole file. An empty file
             ' gives a zero-length array.
             Dim buffer(fs.Length - 1) As Byte

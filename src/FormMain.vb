@@ -30,9 +30,7 @@ Public Class FormMain
 
     Private Sub FormMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim wb As String
-        Dim wFont As Font
         Dim wBrush As Brush = Brushes.Black
-        Dim wColor As Color
 
         If Application.OpenForms.Item("FormNet") Is Nothing = False Then
             If Me.Text = "关于清词丽句" Then
@@ -94,7 +92,7 @@ Public Class FormMain
                 Sub_Main.NetLinkYN = NetLinked("http://www.baidu.com")
             End If
             If Sub_Main.NetLinkYN = False Then
-                Dim a = MsgBox("网络可能不通，请检查网络！", MsgBoxStyle.Question, "提示")
+                MsgBox("网络可能不通，请检查网络！", MsgBoxStyle.Question, "提示")
                 End
             End If
 
@@ -376,7 +374,7 @@ Public Class FormMain
             Do While n > 0
                 dReceived = n + dReceived
                 wStream.Write(byt, 0, n)
-                n = dStream.Read(byt, 0, CInt(byt.Length))
+                n = dStream.Read(byt, 0, byt.Length)
             Loop
             If dl > 0 AndAlso dReceived < dl Then Throw New IO.IOException("连接中断") '没收全
             wStream.Close()
@@ -447,27 +445,23 @@ Public Class FormMain
             Next
 
             fromPath = Sub_Main.DirPath & "data\"
-            toPath = "*.mdb"
-            Dim mdbFiles() As String = IO.Directory.GetFiles(fromPath, toPath)
+            Dim mdbFiles() As String = IO.Directory.GetFiles(fromPath, "*.mdb")
             For Each mdbFile In mdbFiles
                 IO.File.Delete(mdbFile)
             Next
-            toPath = "*.rar"
-            Dim rarFiles() As String = IO.Directory.GetFiles(fromPath, toPath)
+            Dim rarFiles() As String = IO.Directory.GetFiles(fromPath, "*.rar")
             For Each rarFile As String In rarFiles
                 IO.File.Delete(rarFile)
             Next
         Catch exception As Exception
 
-            Dim fromPath, toPath As String
+            Dim fromPath As String
             fromPath = Sub_Main.DirPath & "data\"
-            toPath = "*.mdb"
-            Dim mdbFiles() As String = IO.Directory.GetFiles(fromPath, toPath)
+            Dim mdbFiles() As String = IO.Directory.GetFiles(fromPath, "*.mdb")
             For Each mdbFile In mdbFiles
                 IO.File.Delete(mdbFile)
             Next
-            toPath = "*.rar"
-            Dim rarFiles() As String = IO.Directory.GetFiles(fromPath, toPath)
+            Dim rarFiles() As String = IO.Directory.GetFiles(fromPath, "*.rar")
             For Each rarFile As String In rarFiles
                 IO.File.Delete(rarFile)
             Next

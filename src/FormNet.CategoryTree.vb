@@ -444,9 +444,7 @@ Partial Public Class FormNet
     End Sub
 
     Private Sub 从网页上自动取拼音ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 从网页上自动取拼音ToolStripMenuItem.Click
-        Dim cm As String = "F:\wma总集\声效\打架的声音.swf"
-
-        APlayer.URL = cm
+        APlayer.URL = "F:\wma总集\声效\打架的声音.swf"
         APlayer.Ctlcontrols.play()
 
     End Sub

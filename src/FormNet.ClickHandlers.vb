@@ -58,7 +58,7 @@ Partial Public Class FormNet
     Public Shared Sub web_click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim strTagName As String = MeNet.WebBrowser1.Document.ActiveElement.TagName
         Dim strURL As String
-        Select Case MeNet.WebBrowser1.Document.ActiveElement.TagName
+        Select Case strTagName
             Case "A"
                 strURL = MeNet.WebBrowser1.Document.ActiveElement.GetAttribute("href")
                 ' Only links not starting with "file:" (case-sensitive) are opened in the default

@@ -54,9 +54,9 @@ Partial Public Class FormNet
             Dim wzZf, Sx() As String
             ' The category name is the file name of the list page on the server; ReadWebCode reads
             ' every page as GB2312.
-            wzZf = ModFunction.ReadWebCode("http://www.musicsite.example/telvivik/musicdata/" & CStr(cx) & ".htm", "utf")
+            wzZf = ModFunction.ReadWebCode("http://www.musicsite.example/telvivik/musicdata/" & cx & ".htm", "utf")
             If wzZf <> Nothing Then
-                If CStr(cx) <> Nothing Then
+                If cx <> Nothing Then
                     ' With a String argument, Split receives only the first character of vbCrLf,
                     ' so the text is cut at each CR and every following piece still begins with
                     ' its LF.
@@ -196,9 +196,9 @@ Partial Public Class FormNet
                                 Cursor = New Cursor(DhGb)
                                 xMove = 10
                                 yMove = -10
-                                cmwzImg = Draw3DCm(CStr(strContent))
+                                cmwzImg = Draw3DCm(strContent)
                                 mnuXsc.Enabled = True
-                                Dim strTifName As String = DirPath & "\image\" & CStr(strContent) & ".tif"
+                                Dim strTifName As String = DirPath & "\image\" & strContent & ".tif"
                                 If IO.File.Exists(strTifName) Then
                                     GetTpForXml(strTifName)
                                 ElseIf SeekImgRun = False Then '查找csdn网站图象的线程    防止面窗时重复启动
@@ -214,7 +214,7 @@ Partial Public Class FormNet
                                 ' Only single words longer than 4 characters, with no space,
                                 ' ellipsis or parenthesis, are split into parts; phrases go
                                 ' straight to the audio lookup below.
-                                If InStr(CStr(strContent), " ") + InStr(CStr(strContent), "…") + InStr(CStr(strContent), "(") = 0 AndAlso CStr(strContent).Length > 4 Then '英语音序一般不超过4个字母
+                                If InStr(strContent, " ") + InStr(strContent, "…") + InStr(strContent, "(") = 0 AndAlso strContent.Length > 4 Then '英语音序一般不超过4个字母
                                     If InStr(Word.cm, "-") > 0 Then '处理复合词
                                         Dim szFhc() As String = Word.cm.Split("-")
                                         Word.cm = Nothing
@@ -235,7 +235,7 @@ Partial Public Class FormNet
                                     ' 20, e.g. "well+known" has one "+" and gives 20 + 2 * 20 =
                                     ' 60; an example sentence adds 40 more below.
                                     Word.cyheight += (1 + lineCount) * 20
-                                    Dim strYwUrl As String = "http://www.musicsite.example/telvivik/wordmp3/" & CStr(strContent) & ".mp3"
+                                    Dim strYwUrl As String = "http://www.musicsite.example/telvivik/wordmp3/" & strContent & ".mp3"
                                     If GetFileExists(strYwUrl) = True Then
                                         ' The pronunciation is loaded but not started, and only if
                                         ' the file exists on the server; the user starts playback.
@@ -244,7 +244,7 @@ Partial Public Class FormNet
                                     End If
 
                                 Else
-                                    Dim strYwUrl As String = "http://www.musicsite.example/telvivik/wordmp3/" & CStr(strContent) & ".mp3"
+                                    Dim strYwUrl As String = "http://www.musicsite.example/telvivik/wordmp3/" & strContent & ".mp3"
                                     If GetFileExists(strYwUrl) = True Then
                                         APlayer.settings.autoStart = False '不自动播放
                                         APlayer.URL = strYwUrl
@@ -255,7 +255,7 @@ Partial Public Class FormNet
 
                                 APlayer.Visible = False
 
-                                Word.zj = ModSub.GetYyLj(CStr(strContent))
+                                Word.zj = ModSub.GetYyLj(strContent)
                                 If Word.zj <> Nothing Then
                                     Word.cyheight += 40
                                 End If
@@ -432,8 +432,8 @@ Partial Public Class FormNet
                     Else
                         xMove = 10
                         yMove = -10
-                        cmwzImg = Draw3DCm(CStr(strContent))
-                        Dim strTifName As String = DirPath & "\image\" & CStr(strContent) & ".tif"
+                        cmwzImg = Draw3DCm(strContent)
+                        Dim strTifName As String = DirPath & "\image\" & strContent & ".tif"
                         If IO.File.Exists(strTifName) Then
                             GetTpForXml(strTifName)
                         ElseIf SeekImgRun = False Then '查找csdn网站图象的线程    防止面窗时重复启动
@@ -460,14 +460,14 @@ Partial Public Class FormNet
                                 '将音序转成中文
                                 Dim str = WordInfor(I, 1)
                                 Dim strJs = DcJmJmZf(WordInfor(I, 2), DcDm.解密, YSMM)
-                                strYy = vbCrLf & Space(4) & CStr(strContent)
+                                strYy = vbCrLf & Space(4) & strContent
 
                                 If str <> Nothing Then
                                     strYy &= vbCrLf & Vbcrlf & Space(4) & str
                                 End If
                                 strYy &= vbCrLf & Vbcrlf & Space(4) & strJs
                                 '从WEB上下载音序的句子
-                                Dim strYwjz = ModSub.GetYyLj(CStr(strContent))
+                                Dim strYwjz = ModSub.GetYyLj(strContent)
                                 If strYwjz <> Nothing Then
                                     ' Same CR-only split as above. The example text must have at
                                     ' least two lines, because Sx(1) is read unconditionally; line
@@ -487,9 +487,9 @@ Partial Public Class FormNet
                         Dim strCy = GetCyPy(WordInfor(I, 0), strPy2)
                         Word.ID = WordInfor(I, 0) : Word.py = strPy2
                         strMm = vbCrLf & Space(4) & strPy2
-                        strMm &= vbCrLf & Vbcrlf & Space(4) & CStr(strContent)
+                        strMm &= vbCrLf & Vbcrlf & Space(4) & strContent
                         strMm &= vbCrLf & Vbcrlf & Space(4) & strCy
-                        Dim hyzj As String = ModXzch.GetHyzj(CStr(strContent))
+                        Dim hyzj As String = ModXzch.GetHyzj(strContent)
                         If hyzj <> Nothing Then
                             strMm &= vbCrLf & Vbcrlf & hyzj
                         End If

@@ -434,13 +434,11 @@ Partial Public Class FormNet
                     If CxFs = "英语" Then
                         ' Item(1) is taken as the US English voice and Item(0) as Chinese, so this
                         ' depends on the order of installed voices and needs at least two.
-                        Dim nn As SpeechLib.ISpeechObjectToken = MyVoice.GetVoices(String.Empty, String.Empty).Item(1)  '美国英语
-                        MyVoice.Voice = nn
+                        MyVoice.Voice = MyVoice.GetVoices(String.Empty, String.Empty).Item(1)  '美国英语
                         ' SVSFlagsAsync returns without waiting for the speech to finish.
                         MyVoice.Speak(Word.cm & "," & Word.cy, SpeechLib.SpeechVoiceSpeakFlags.SVSFlagsAsync)
                     Else
-                        Dim nn As SpeechLib.ISpeechObjectToken = MyVoice.GetVoices(String.Empty, String.Empty).Item(0)  '中文
-                        MyVoice.Voice = nn
+                        MyVoice.Voice = MyVoice.GetVoices(String.Empty, String.Empty).Item(0)  '中文
                         Dim yysp As String = Word.cm
                         ' Comparing with Nothing also treats an empty string as Nothing, so an
                         ' empty note is not read. Colons become Chinese commas, and Word.zj itself
@@ -454,8 +452,7 @@ Partial Public Class FormNet
                 Else '无中文
                     ' Without a Chinese voice only English mode speaks.
                     If CxFs = "英语" Then
-                        Dim nn As SpeechLib.ISpeechObjectToken = MyVoice.GetVoices(String.Empty, String.Empty).Item(1)  '美国英语
-                        MyVoice.Voice = nn
+                        MyVoice.Voice = MyVoice.GetVoices(String.Empty, String.Empty).Item(1)  '美国英语
                         MyVoice.Speak(Word.cm & Word.cy, SpeechLib.SpeechVoiceSpeakFlags.SVSFlagsAsync)
                     End If
                 End If
@@ -600,8 +597,7 @@ Partial Public Class FormNet
                     Case 5
                         bhstr = "select CM from hzck where (ZF= '" & zf & "' and JB= " & 1 & ")"
                 End Select
-                Dim bbm As String = "hzck"
-                If ModSub.DataSeek(DirPath & "data\hzck.mdb", bbm, bhstr) = True Then
+                If ModSub.DataSeek(DirPath & "data\hzck.mdb", "hzck", bhstr) = True Then
                     Dim ghz As String
                     For k = 0 To MdbTable.Rows.Count - 1
                         MdbRow = MdbTable.Rows(k)

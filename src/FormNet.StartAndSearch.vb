@@ -278,8 +278,7 @@ Partial Public Class FormNet
                 Dim tempNode As TreeNode = Nothing
                 Dim tempTextA As String
                 Dim index As Integer = -1
-                Dim tempNodeViewA As Integer = TreeView2.Nodes.Count - 1
-                For ii As Integer = 0 To tempNodeViewA
+                For ii As Integer = 0 To TreeView2.Nodes.Count - 1
                     tempNode = TreeView2.Nodes.Item(ii)
                     tempTextA = tempNode.Text
                     If IsNumeric(strKey) AndAlso Val(tempTextA) = Val(strKey) Then
@@ -349,10 +348,7 @@ Partial Public Class FormNet
                 strKey = DcJmJmZf(strKey, DcDm.加密, YSMM) '需要解密再搜索
             End If
 
-            Dim Ld As String = mnuTCBox.Text
-            Dim J2 = TreeView1.SelectedNode.Text
-            Dim J3 = mnuTxtBox.Text
-            SearchChAn(strKey, Ld, J2, J3)
+            SearchChAn(strKey, mnuTCBox.Text, TreeView1.SelectedNode.Text, mnuTxtBox.Text)
             If CxFs = "成语接龙" Then
                 ShowHelpWeb("成语接龙结果：" & CyjlStr)
             End If
@@ -372,7 +368,7 @@ Partial Public Class FormNet
             ' gives no empty last entry.
             If Microsoft.VisualBasic.Right(CyjlStr, 1) = "," Then
                 CyjlStr = Mid(CyjlStr, 1, CyjlStr.Length - 1)
-                Dim ArrZjl() As String = CyjlStr.Split(CType(",", Char))
+                Dim ArrZjl() As String = CyjlStr.Split(","c)
                 ReDim Zjl(UBound(ArrZjl))
                 ArrZjl.CopyTo(Zjl, 0)
             End If
@@ -427,8 +423,7 @@ Partial Public Class FormNet
                 ' not drawn.
                 For j As Integer = 0 To 6
                     X = Zxd.X
-                    Dim ii As Single = 2 * Rz + j * 2 * Rh
-                    Dim fr As Single = (ii) / 2
+                    Dim fr As Single = (2 * Rz + j * 2 * Rh) / 2
                     ' The number of circles on a half ring is half the circumference divided by
                     ' the circle diameter, rounded on the Int16 assignment. For example, with fr =
                     ' 80 and Zdk = 12, 3.1416 * 80 / 24 ≈ 10.5 gives 10 circles, so At1 is 18

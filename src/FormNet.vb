@@ -1,5 +1,3 @@
-Imports telvivik.MdiForm
-Imports telvivik.CoComboBox
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FormNet

@@ -1117,8 +1117,8 @@ line100:
         ' Must match the path built in Button1_Click.
         pjFile = dirpath & "data\" & "yhpj-" & jqm & ".txt"
         If System.IO.File.Exists(pjFile) Then
-            Dim DirInfo As New System.IO.FileInfo(pjFile)
-            If DirInfo.Length > 10 Then
+            Dim pjInfo As New System.IO.FileInfo(pjFile)
+            If pjInfo.Length > 10 Then
                 MsgBox("上传请先加入到""清词丽句""QQ群，再上传到群共享中，群号是：100000000", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")
             Else
                 MsgBox("词条编辑文件中还没有内容，请先保存！", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "提示")

@@ -32,7 +32,7 @@ Class ImgDownload
             ' Read returns 0 only at end of stream, so this copies the whole body.
             Do While save_size > 0
                 save_stream.Write(rcvBytes, 0, save_size)
-                save_size = rcv_stream.Read(rcvBytes, 0, CType(rcvBytes.Length, Integer))
+                save_size = rcv_stream.Read(rcvBytes, 0, rcvBytes.Length)
             Loop
             save_stream.Close()
             rcv_stream.Close()

@@ -723,7 +723,7 @@ FjEnd:
             End If
         Next
         Try
-            myCode.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, Convert.ToInt64(70))
+            myCode.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, 70L)
 
             Dim saveimg As String = DirPath & "tempImg\" & Word.ID & ".jpg"
             If IO.File.Exists(saveimg) Then IO.File.Delete(saveimg)
@@ -945,7 +945,7 @@ FjEnd:
                 shrFinishIndex = SonIndexMonth(strSource, strDivide, CShort(shrNo + 1))
 
                 If CInt(shrStartIndex) * shrFinishIndex > 1 Then
-                    strSub = Mid(strSource, shrStartIndex + 1, CShort(shrFinishIndex - shrStartIndex) - 1)
+                    strSub = Mid(strSource, shrStartIndex + 1, shrFinishIndex - shrStartIndex - 1)
                 End If
             End If
         End If
@@ -1287,10 +1287,10 @@ FjEnd:
             mystr = Mid(fileName, 1, i - 1)
             If InStr(mystr, "image_dhx") > 0 Then
                 j = InStrRev(fileName, "image_dhx")
-                myWov = Mid(fileName, CInt(j))
+                myWov = Mid(fileName, j)
             ElseIf InStr(mystr, "music_dhx") > 0 Then
                 j = InStrRev(fileName, "music_dhx")
-                myWov = Mid(fileName, CInt(j))
+                myWov = Mid(fileName, j)
             Else
                 myWov = fileName
                 '以后添加其它目录
@@ -1434,7 +1434,7 @@ FjEnd:
         Dim mytNo As Int16
 
         TransPy = ""
-        mytSum = CInt(strHz.Length - 1)
+        mytSum = strHz.Length - 1
         For mytNo = 0 To mytSum
             TransPy = TransPy & Hz2Py(strHz.Substring(mytNo, 1))
         Next
@@ -1512,7 +1512,7 @@ FjEnd:
                 Dim strShortName As String
                 countPath = InStrRev(myFile.FullName, "\")
                 strShortName = Mid(Mid(strPath, countPath + 1), 3)
-                strName = Mid(strPath, 1, CInt(countPath)) & strShortName
+                strName = Mid(strPath, 1, countPath) & strShortName
                 System.IO.File.Copy(strPath, strName, False) '同名的已在：不覆盖，出错返回False
                 System.IO.File.Delete(strPath)
             Next
@@ -1890,7 +1890,7 @@ FjEnd:
         '做出改变:
         Dim result As Bitmap = New Bitmap(mySize.Width, mySize.Height)
         Dim g As Graphics = Graphics.FromImage(result)
-        Dim bm As SolidBrush = New SolidBrush(System.Drawing.Color.FromArgb(CInt(myAlp), myColor))
+        Dim bm As SolidBrush = New SolidBrush(System.Drawing.Color.FromArgb(myAlp, myColor))
         g.FillEllipse(bm, 0, 0, mySize.Width, mySize.Height)
 
         Dim img As Image = result.Clone

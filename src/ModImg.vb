@@ -245,9 +245,8 @@ Module ModImg
                     End If
                 End If
             Else
-                ' The string "0" is converted to the frame count. 0 marks a scene saved without a
-                ' foreground.
-                ForeDhzs = "0"
+                ' 0 marks a scene saved without a foreground.
+                ForeDhzs = 0
             End If
             '//最后保存配置文件。
             '//先保存xml中，再压缩到zip中。
@@ -314,13 +313,13 @@ Module ModImg
             ' 18, 0 and the end alphas 80, 60, 40, 20, 0. The brush spans one pixel and tiles, so
             ' each pass reads as a near-flat tint.
             For i As Integer = 1 To 5
-                Using tmpBrush As New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb(CInt(90 - 18 * i), 0, 0, 0), Color.FromArgb(100 - i * 20, 0, 0, 0))
+                Using tmpBrush As New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb(90 - 18 * i, 0, 0, 0), Color.FromArgb(100 - i * 20, 0, 0, 0))
                     g.DrawString(txt, wzFont, tmpBrush, x + i, y + i)
                 End Using
             Next
             ' Outline at distance 1, 2 and 3 in all eight directions, with alpha 60, 30 and 0.
             For i As Integer = 1 To 3
-                Using tmpBrush As New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb(CInt(90 - 30 * i), 0, 0, 0), Color.FromArgb(CInt(90 - 30 * i), 0, 0, 0))
+                Using tmpBrush As New LinearGradientBrush(New Point(0, 0), New Point(0, 1), Color.FromArgb(90 - 30 * i, 0, 0, 0), Color.FromArgb(90 - 30 * i, 0, 0, 0))
                     g.DrawString(txt, wzFont, tmpBrush, x - i, y)
                     g.DrawString(txt, wzFont, tmpBrush, x - i, y - i)
                     g.DrawString(txt, wzFont, tmpBrush, x, y - i)

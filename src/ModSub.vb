@@ -55,7 +55,7 @@ Module ModSub
                     stb.Append("<p style=""margin-top: 0; margin-bottom: 0""><a name=""图片" & StrName & """ href=""#图片" & StrName & """><font size=""2"">图片" & StrName & "</font></a></td>")
                     stb.Append("<td><p style=""margin-top: 0; margin-bottom: 0""> <font size=""2"">")
                     stb.Append("<img border=""0"" src=""" & WebUtility.HtmlEncode(SzcySz(k + 1)) & """ width=""80"" height=""60""></a></font></p>")
-                    StrName = Microsoft.VisualBasic.Right("00" & CStr(k + 1).ToString, 3)
+                    StrName = Microsoft.VisualBasic.Right("00" & CStr(k + 1), 3)
                     stb.Append("<p style=""margin-top: 0; margin-bottom: 0""><a name=""图片" & StrName & """ href=""#图片" & StrName & """><font size=""2"">图片" & StrName & "</font></a></td>")
                     stb.Append("</tr>")
                     stb.Append("")
@@ -115,7 +115,7 @@ Module ModSub
         If File.Exists(Path) Then File.Delete(Path)
         Dim fs As New FileStream(Path, FileMode.Create)
         Dim sw As New StreamWriter(fs, System.Text.Encoding.UTF8)
-        sw.Write(htmlText.ToString())
+        sw.Write(htmlText)
         sw.Flush()
         sw.Close()
         fs.Close()
@@ -155,7 +155,7 @@ Module ModSub
             MsgBox("没有查到任何数据！", MsgBoxStyle.Information, "友情提示")
         Else
             Dim kck As New Collection, Sjsl As Integer
-            Dim strjl, strxd1, strxd2, strsx As String
+            Dim strxd1, strxd2, strsx As String
             Dim pos As Short
             Randomize()
             Dim i As Integer = 0, tries As Integer = 0
@@ -360,8 +360,7 @@ Module ModSub
                     End If
                     Try
 
-                        Dim dirStr As String = Replace(tifFile, ".tif", ".xml")
-                        My.Computer.FileSystem.DeleteDirectory(dirStr, FileIO. _
+                        My.Computer.FileSystem.DeleteDirectory(xmlDir, FileIO. _
                                                         DeleteDirectoryOption.DeleteAllContents)
 
                     Catch ex As Exception
@@ -774,7 +773,7 @@ Module ModSub
     End Function
 
     Friend Sub GetYyTgc(ByVal cellValue As String, ByRef tgcArray() As String)
-        Dim cm, tgc, cm1, cy1, cy2 As String
+        Dim tgc, cm1, cy1, cy2 As String
         Dim strSp As String = " "
         Dim strCmd As String = "select CM,CY from zhck where (instr(CM,'" & Replace(cellValue, "'", "''") & "') > 0 and instr(CM,'" & strSp & "')=0)"
         Dim j As Integer
@@ -797,8 +796,7 @@ Module ModSub
                             tgc = cm1.Replace(cellValue, "")
                             cy2 = findWord(tgc)
                             If cy2 <> Nothing Then
-                                cm = DcJmJmZf(cy1, DcDm.解密, ysmm)
-                                Tmc1.Add(cm1 & " : " & cm & "【组合部分：" & tgc & ":" & cy2 & "】")
+                                Tmc1.Add(cm1 & " : " & DcJmJmZf(cy1, DcDm.解密, ysmm) & "【组合部分：" & tgc & ":" & cy2 & "】")
                             End If
                         End If
                     End If
@@ -816,7 +814,7 @@ Module ModSub
     End Sub
 
     Friend Sub GetXtcz(ByVal cz As String, ByRef xtczWordArray() As String)
-        Dim strzdl, cytext As String
+        Dim strzdl As String
         Dim lenZdl As Integer = cz.Length
         Dim tp0 As Integer = lenZdl + 5
         Dim czSql As String = Replace(cz, "'", "''")
@@ -834,7 +832,7 @@ Module ModSub
         bl = DataSeek(DirPath & "data\zhck.mdb", "zhck", strzdl)
         jscm = New Collection
         cy1 = New Collection
-        Dim szWjZj, Sjsl As Integer, tp, tp_1 As Integer
+        Dim szWjZj As Integer, tp As Integer
         Dim zdl As String
         If bl = True Then
             szWjZj = MdbTable.Rows.Count
@@ -878,7 +876,7 @@ Module ModSub
         End If
 
         If bl = True Then
-            Dim cm1, cy2, fjz, fjz1, fjz2 As String
+            Dim cm1, fjz, fjz1, fjz2 As String
             fjz = Nothing : cm1 = Nothing : fjz1 = Nothing : fjz2 = Nothing
             Dim Tempc As New Collection, sg, sg1 As Short
             For k As Integer = 1 To jscm.Count
@@ -982,7 +980,7 @@ Module ModSub
 
         Dim cm0, cm1 As String, str As String = Nothing
         Dim rowCount As Integer
-        Dim j, k As Integer, lenWord As Integer
+        Dim lenWord As Integer
         Dim jscm As New Collection  '得到的词的集合
         lenWord = Len(Word)
         Dim strsql = "select CM,CY from zhck where (len(CM)>=" & lenWord - 1 & " and len(CM)<= " & lenWord + 1 & ")"
@@ -1217,7 +1215,7 @@ Module ModSub
         IntSize = st.Read(by, 0, by.Length)
         While IntSize > 0
             so.Write(by, 0, IntSize)
-            IntSize = st.Read(by, 0, CType(by.Length, Integer))
+            IntSize = st.Read(by, 0, by.Length)
         End While
         so.Close()
         st.Close()
@@ -1235,11 +1233,11 @@ Module ModSub
         While Length > 0
             Dim readSize As Integer = st.Read(data, totalSize, Length)
             If readSize = 0 Then Exit While
-            totalSize += CType(readSize, Integer)
-            Length -= CType(readSize, Integer)
+            totalSize += readSize
+            Length -= readSize
         End While
         Dim writeStream As New FileStream(saveFile, FileMode.Create, FileAccess.Write)
-        writeStream.Write(data, 0, CType(totalSize, Integer))
+        writeStream.Write(data, 0, totalSize)
         st.Close()
         writeStream.Close()
 
@@ -1754,12 +1752,12 @@ Module ModSub
         stream.Close()
         streamReader.Close()
 
-        Dim gcxs, kszj, jszj, klc As Integer
+        Dim jszj, klc As Integer
         Dim SjCxLc(3 * jsq) As Single    '时间参数
         Dim SjCgc(3 * jsq) As String        '显示的歌词
 
         Dim strhlc, strgc, tp_Str, tplzqbl As String
-        Dim sxs, kszj_1, jszj_1, kssj, xssj As Integer
+        Dim sxs, kszj_1, kssj, xssj As Integer
         Dim bl As Boolean
         For j As Integer = 0 To jsq - 1
             strgc = Trim(gcText(j))

@@ -366,7 +366,7 @@ ExitFor:
                 If curZh0.Length = 1 Then curZh0 = Nothing
                 CurIndex = Array.IndexOf(SzcySz, curYM0)
                 ' A character with no idiom starting with it sends control back to pick a new
-                ' random start. The function gets past 359 only once a ring is found.
+                ' random start. The function gets past this search only once a ring is found.
                 If CurIndex = -1 Then GoTo 100
                 CurIndex0 = CurIndex + 300
                 If CurIndex0 > SzcySz.Length - 1 Then CurIndex0 = SzcySz.Length - 1
@@ -523,7 +523,7 @@ ExitFor:
         Dim ysmu As String
         Dim ysbcf As Collection
         ysbcf = New Collection
-        ' Bcfsz gets each distinct first character once. The loop at 474 then keeps only those
+        ' Bcfsz gets each distinct first character once. The For Each loop below then keeps only those
         ' that also occur as a fourth character: characters where a chain can both arrive and
         ' leave.
         Bcfsz = New Collection
@@ -780,7 +780,7 @@ ExitFor:
                 If recordCount > 0 Then
                     For j As Integer = 0 To recordCount - 1
                         MdbRow = MdbTable.Rows(j)
-                        ' Eleven columns are joined with commas and split back at 696, so a field
+                        ' Eleven columns are joined with commas and split back below, so a field
                         ' holding an ASCII comma would shift the columns after it.
                         collResult.Add(MdbRow(0) & "," & MdbRow(1) & "," & MdbRow(2) & "," & MdbRow(3) & "," & MdbRow(4) & "," & MdbRow(5) & "," & MdbRow(6) & "," & MdbRow(7) & "," & MdbRow(8) & "," & MdbRow(9) & "," & MdbRow(10))
                     Next
@@ -1023,14 +1023,14 @@ ExitFor:
                         WordInfor(j, 1) = CStr(MdbRow(1))
                         strCY = CStr(MdbRow(2))
                         WordInfor(j, 2) = strCY
-                        WordInfor(j, 3) = MdbRow(3).ToString.ToString
-                        WordInfor(j, 4) = MdbRow(4).ToString.ToString
-                        WordInfor(j, 5) = MdbRow(5).ToString.ToString
-                        WordInfor(j, 6) = MdbRow(6).ToString.ToString
-                        WordInfor(j, 7) = MdbRow(7).ToString.ToString
-                        WordInfor(j, 8) = MdbRow(8).ToString.ToString
-                        WordInfor(j, 9) = MdbRow(9).ToString.ToString
-                        WordInfor(j, 10) = MdbRow(10).ToString.ToString
+                        WordInfor(j, 3) = MdbRow(3).ToString
+                        WordInfor(j, 4) = MdbRow(4).ToString
+                        WordInfor(j, 5) = MdbRow(5).ToString
+                        WordInfor(j, 6) = MdbRow(6).ToString
+                        WordInfor(j, 7) = MdbRow(7).ToString
+                        WordInfor(j, 8) = MdbRow(8).ToString
+                        WordInfor(j, 9) = MdbRow(9).ToString
+                        WordInfor(j, 10) = MdbRow(10).ToString
                     Next
 
                     MdbTable.Dispose()
@@ -1257,12 +1257,10 @@ ExitFor:
                 Exit Sub
             Case "英语"
                 Dim sk As String = strKey.ToLower
-                Dim tev As String = FormNet.treePath(1)
-                Select Case tev
+                Select Case FormNet.treePath(1)
                     Case "词缀"
                         strData = DirPath & "data\yycz.mdb"
-                        Dim tev0 As String = FormNet.treePath(2)
-                        Select Case tev0
+                        Select Case FormNet.treePath(2)
                             Case "前缀"
                                 tableName = "yyqz"
                             Case "后缀"
